@@ -78,7 +78,7 @@ Public Class SqlHelper
     ''' The caller owns the connection and transaction: this overload neither opens nor closes the
     ''' connection, so it must already be open and enlisted in objTrans.
     ''' </summary>
-    Public Function ExecuteStoredProcedure(ByRef objConn As SqlConnection, ByRef objTrans As SqlTransaction, ByVal strSPName As String, ByRef params As Dictionary(Of String, Object), ByVal outParams As List(Of String)) As Integer
+    Public Function ExecuteStoredProcedure(ByRef objConn As SqlConnection, ByRef objTrans As SqlTransaction, ByVal strSPName As String, ByRef params As Dictionary(Of String, Object), Optional ByVal outParams As List(Of String) = Nothing) As Integer
         Dim strKey As String
         Dim objCmd As SqlCommand
         Dim intNumRowsEffected As Integer
@@ -115,7 +115,7 @@ Public Class SqlHelper
         End Try
     End Function
 
-    Public Function ExecuteStoredProcedure(ByVal strSPName As String, ByRef params As Dictionary(Of String, Object), ByVal outParams As List(Of String)) As Integer
+    Public Function ExecuteStoredProcedure(ByVal strSPName As String, Optional ByRef params As Dictionary(Of String, Object) = Nothing, Optional ByVal outParams As List(Of String) = Nothing) As Integer
         Dim strKey As String
         Dim objCmd As SqlCommand
         Dim intNumRowsEffected As Integer
@@ -292,7 +292,7 @@ Public Class SqlHelper
     ''' <summary>
     ''' This overload has no output parameters, so params is only read.
     ''' </summary>
-    Public Function GetMultipleResultSets(ByVal strSqlSPName As String, ByRef params As Dictionary(Of String, Object)) As DataSet
+    Public Function GetMultipleResultSets(ByVal strSqlSPName As String, Optional ByRef params As Dictionary(Of String, Object) = Nothing) As DataSet
         Dim strKey As String
         Dim outputDataSet As DataSet
         Dim sqlSelectCmd As SqlCommand

@@ -1,0 +1,6 @@
+Namespace Global.BusinessLogicLayer
+    Public Class Project
+        Public Property Id As Object
+        Public Property Name As Object
+    End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Global.EntityFramework
+    Public Enum BudgetRefType
+        SourceBILL
+    End Enum
+End Namespace

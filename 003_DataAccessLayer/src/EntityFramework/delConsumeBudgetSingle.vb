@@ -1,0 +1,3 @@
+Namespace Global.EntityFramework
+    Public Delegate Function delConsumeBudgetSingle(ByVal consumeBudget As BudgetConsumeRecovery) As Boolean
+End Namespace
