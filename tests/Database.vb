@@ -1,0 +1,43 @@
+Imports Newtonsoft.Json.Linq
+
+''' <summary>
+''' Starts the SQL Server stand-in once for the tests of the "Database" collection, on a free port
+''' with a fresh data folder, and points SqlHelper at it as the program does.
+''' </summary>
+Public Class Database
+    Implements IDisposable
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "standin-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly Server As SqlServer.Server
+
+    Public Sub New()
+        Server = New SqlServer.Server(0, Folder)
+        Server.Start()
+        DataAccessLayer.SqlHelper.strConnectionString = "Data Source=127.0.0.1," & Server.Port & ";Initial Catalog=highriseSales;User ID=sa;Password=standin"
+    End Sub
+
+    ''' <summary>Writes a procedure's data file; JSON may use single quotes.</summary>
+    Public Sub Answer(ByVal procedure As String, ByVal json As String)
+        File.WriteAllText(Path.Combine(Folder, procedure & ".json"), JToken.Parse(json).ToString())
+    End Sub
+
+    ''' <summary>The parameters of the last call of a procedure, from the journal.</summary>
+    Public Function LastCall(ByVal procedure As String) As JObject
+        Return File.ReadAllLines(Path.Combine(Folder, "journal.jsonl")).Select(Function(line) JObject.Parse(line)).
+            Last(Function(entry) entry("proc").ToString().EndsWith(procedure))("params")
+    End Function
+
+    ''' <summary>The journal's entries, procedure names only.</summary>
+    Public Function Journal() As String()
+        Return File.ReadAllLines(Path.Combine(Folder, "journal.jsonl")).Select(Function(line) JObject.Parse(line)("proc").ToString()).ToArray()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Server.Stop()
+        Directory.Delete(Folder, True)
+    End Sub
+End Class
+
+<CollectionDefinition("Database")>
+Public Class DatabaseCollection
+    Implements ICollectionFixture(Of Database)
+End Class
