@@ -20,10 +20,15 @@ Public Class Database
         File.WriteAllText(Path.Combine(Folder, procedure & ".json"), JToken.Parse(json).ToString())
     End Sub
 
-    ''' <summary>The parameters of the last call of a procedure, from the journal.</summary>
+    ''' <summary>The parameters of the last call of a procedure (named without database or brackets), from the journal.</summary>
     Public Function LastCall(ByVal procedure As String) As JObject
         Return File.ReadAllLines(Path.Combine(Folder, "journal.jsonl")).Select(Function(line) JObject.Parse(line)).
-            Last(Function(entry) entry("proc").ToString().EndsWith(procedure))("params")
+            Last(Function(entry) String.Equals(entry("proc").ToString().Split("."c).Last().Trim("["c, "]"c), procedure, StringComparison.OrdinalIgnoreCase))("params")
+    End Function
+
+    ''' <summary>One parameter's value in the last call of a procedure.</summary>
+    Public Function Sent(ByVal procedure As String, ByVal parameter As String) As Object
+        Return CType(LastCall(procedure)(parameter), JValue).Value
     End Function
 
     ''' <summary>The journal's entries, procedure names only.</summary>
@@ -36,6 +41,14 @@ Public Class Database
         Directory.Delete(Folder, True)
     End Sub
 End Class
+
+Public Module Rows
+    ''' <summary>The values of one column of the first table.</summary>
+    Public Function Values(ByVal result As Object, ByVal column As String) As Object()
+        Dim table As DataTable = If(TypeOf result Is DataSet, CType(result, DataSet).Tables(0), CType(result, DataTable))
+        Return table.Rows.Cast(Of DataRow)().Select(Function(r) r(column)).ToArray()
+    End Function
+End Module
 
 <CollectionDefinition("Database")>
 Public Class DatabaseCollection

@@ -42,7 +42,7 @@ Public Class FinanceDL
         Dim params As New Dictionary(Of String, Object)
         params.Add("@GUID", intGUID)
         ' Every result set from SP_Web_GetCity is returned, not only the first.
-        ds = objSqlhelper.GetMultipleResultSets("SP_Web_GetCity", Nothing)
+        ds = objSqlhelper.GetMultipleResultSets("SP_Web_GetCity", params)
         Return ds
     End Function
 

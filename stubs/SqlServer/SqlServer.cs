@@ -242,7 +242,7 @@ namespace SqlServer
 
         static bool Same(string column, string parameter)
         {
-            return string.Equals(column, parameter.StartsWith("@") ? parameter.Substring(1) : parameter, StringComparison.OrdinalIgnoreCase);
+            return string.Equals(column, parameter.TrimStart('@').TrimEnd(), StringComparison.OrdinalIgnoreCase);
         }
 
         // A row answers the call when every input parameter sent with a value that names one of its
@@ -328,6 +328,7 @@ namespace SqlServer
         public int MaxLength;
         public byte[] Collation;
         public int Precision, Scale;
+        public List<TypeInfo> Columns;
 
         public TypeInfo(int type, int maxLength) { Type = type; MaxLength = maxLength; }
 
@@ -345,6 +346,18 @@ namespace SqlServer
             int type = r.Byte();
             var info = new TypeInfo(type, 0);
             if (type == 0x28) return info;
+            if (type == 0xF3)
+            {
+                r.Skip(r.Byte() * 2); r.Skip(r.Byte() * 2); r.Skip(r.Byte() * 2);
+                info.Columns = new List<TypeInfo>();
+                for (int n = r.UShort(), i = 0; n != 0xFFFF && i < n; i++)
+                {
+                    r.Skip(6);
+                    info.Columns.Add(Read(r));
+                    r.Skip(r.Byte() * 2);
+                }
+                return info;
+            }
             if (type == 0x29 || type == 0x2A || type == 0x2B) { info.Scale = r.Byte(); return info; }
             info.MaxLength = info.LongLength ? r.UShort() : r.Byte();
             if (type == 0x6A || type == 0x6C) { info.Precision = r.Byte(); info.Scale = r.Byte(); }
@@ -365,6 +378,13 @@ namespace SqlServer
         public object ReadValue(Reader r)
         {
             byte[] data;
+            if (Type == 0xF3)
+            {
+                for (int token; (token = r.Byte()) != 0; ) r.Skip(r.UShort() * (token == 0x10 ? 3 : 2));
+                var rows = new List<object[]>();
+                while (r.Byte() == 0x01) rows.Add(Columns.Select(c => c.ReadValue(r)).ToArray());
+                return rows;
+            }
             if (Plp)
             {
                 if (r.Long() == -1) return null;
