@@ -77,7 +77,7 @@ Public Class EmployeeDL
     End Function
     Public Function GetEmployeeForEdit(ByVal params As Dictionary(Of String, Object)) As DataTable
         Dim dst As DataSet
-        dst = mobjSQlHelper.GetMultipleResultSets("SP_Web_Get_Employees")
+        dst = mobjSQlHelper.GetMultipleResultSets("SP_Web_Get_Employees", params)
         Return dst.Tables(0)
     End Function
 
