@@ -279,7 +279,7 @@ Public Class EventDL
             params.Add("@Reminder_Date", Date.Parse(objFilter.Reminder_Date))
         End If
         params.Add("@Reminder_Remark", objFilter.Reminder_Remark)
-        params.Add("@MediaGroupId", objFilter.Reminder_Employee_Id)
+        params.Add("@Reminder_Employee_Id", objFilter.Reminder_Employee_Id)
         Return objCon.ExecuteStoredProcedure(strSPname, params, Nothing)
     End Function
 
@@ -341,7 +341,7 @@ Public Class EventDL
             params.Add("@Reminder_Date", Date.Parse(Reminder_Date))
         End If
         params.Add("@Reminder_Remark", Reminder_Remark)
-        params.Add("@MediaGroupId", Reminder_Employee_Id)
+        params.Add("@Reminder_Employee_Id", Reminder_Employee_Id)
         Return objCon.ExecuteStoredProcedure(strSPname, params, Nothing)
     End Function
 
