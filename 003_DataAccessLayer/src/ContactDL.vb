@@ -228,7 +228,7 @@ Public Class ContactDL
         Return sqlHelper.ExecuteStoredProcedure(storedProcedureName, parameters, Nothing)
     End Function
     Public Function AlertSelectInsert(ByVal Contactchecklist As Contactchecklist, ByVal pageIndex As Integer, ByVal pageSize As Integer, ByVal contactType As Integer, ByVal alert As Object) As Integer
-        Dim storedProcedureName As String = "TELDAREXAmin..SP_Web_AlertSelectInsert"
+        Dim storedProcedureName As String = "TELDAREXAdmin..SP_Web_AlertSelectInsert"
         Dim sqlHelper As New SqlHelper
         Dim parameters As Dictionary(Of String, Object)
         Dim result As New Data.DataSet
