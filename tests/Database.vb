@@ -36,6 +36,14 @@ Public Class Database
         Return File.ReadAllLines(Path.Combine(Folder, "journal.jsonl")).Select(Function(line) JObject.Parse(line)("proc").ToString()).ToArray()
     End Function
 
+    ''' <summary>Answers each procedure with one row naming it, and checks that its call returns that row.</summary>
+    Public Sub AnswersEach(Of T)(ByVal calls As Dictionary(Of String, Func(Of T)))
+        For Each procedureCall In calls
+            Answer(procedureCall.Key.Split("."c).Last(), "[[{'Label':'" & procedureCall.Key & "'}]]")
+            Assert.Equal({procedureCall.Key}, Values(procedureCall.Value.Invoke(), "Label"))
+        Next
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Server.Stop()
         Directory.Delete(Folder, True)

@@ -109,19 +109,13 @@ Public Class EnquiryDLTests
             {"HighriseAlerts..SP_Web_GetAlertTray", Function() dl.GetAlertTray(5)},
             {"HighriseCRM..SP_Web_GetCampaign_Recipients", Function() dl.GetCampaignRecipients(1, "2,3", 5, 0, 10)},
             {"HighriseCRM..SP_Web_GetProspect_Category_Multiple", Function() dl.GetCategoryMultiple("Investor", 5)}}
-        For Each list In lists
-            Db.Answer(list.Key.Split("."c).Last(), "[[{'Label':'" & list.Key & "'}]]")
-            Assert.Equal({list.Key}, Values(list.Value.Invoke(), "Label"))
-        Next
+        Db.AnswersEach(lists)
         Dim sets As New Dictionary(Of String, Func(Of DataSet)) From {
             {"SP_Web_EnqAnalysis_Master_StageSearch", Function() dl.LoadEnqAnalysisStageSearch(5)}, {"SP_Web_EnqAnalysis_Master_OfficialSearch", Function() dl.LoadEnqAnalysisOfficialSearch("ravi", 5)},
             {"SP_Web_EnqAnalysis_Master_ReqSearch", Function() dl.LoadEnqAnalysisREQSearch(5)}, {"SP_Web_EnqAnalysis_Master_PersonSearch", Function() dl.LoadEnqAnalysisPersonalInfoSearch(5)},
             {"SP_Web_GetAllProjects", Function() dl.GetProjects("ravi", 5)}, {"SP_Web_GetProspect_Category", Function() dl.GetCategory("Investor")},
             {"sp_Web_GetContactTypesCategoryWise", Function() dl.GetCategories(5)}}
-        For Each dataSet In sets
-            Db.Answer(dataSet.Key, "[[{'Label':'" & dataSet.Key & "'}],[{'Count':1}]]")
-            Assert.Equal(2, dataSet.Value.Invoke().Tables.Count)
-        Next
+        Db.AnswersEach(sets)
     End Sub
 
     <Fact>
@@ -202,10 +196,7 @@ Public Class EnquiryDLTests
             {"SP_Web_GetClickToCallStatus", Function() dl.CheckClickToCall(5)}, {"SP_Web_CheckPhoneNumberMasking", Function() dl.CheckPhoneNumberMasking(5)},
             {"SP_Web_GetPhysicalNumberByVirtualNumber", Function() dl.GetPhysicalNumberByVirtualNumber("020-1", 5)},
             {"SP_Web_GetVirtualNumberByPhysical", Function() dl.GetVirtualNumberByPhysical("9800000001", 5)}}
-        For Each table In tables
-            Db.Answer(table.Key, "[[{'Label':'" & table.Key & "'}]]")
-            Assert.Equal({table.Key}, Values(table.Value.Invoke(), "Label"))
-        Next
+        Db.AnswersEach(tables)
         Db.Answer("SP_Web_GetMissedCallEntries", "[[{'Call_Type':1,'Caller':'9800000009'}],[{'RecordCount':1}]]")
         Assert.Equal({"9800000009"}, Values(dl.GetMissedCallList(1, 1, 0, New Date(2026, 3, 1), New Date(2026, 3, 31), 0, 10, 5, 0, "020-1", 0), "Caller"))
         Assert.Equal(1, dl.UpdateTransferEnquiryCall("u-1", 8, 7))
@@ -215,6 +206,16 @@ Public Class EnquiryDLTests
         Assert.Equal(1, dl.UpdateSequence(1, 41, 50, "sequential", "020-1"))
         Assert.Equal(1, dl.DeleteCall("u-1"))
     End Sub
+
+    ''' <summary>A call detail record as the telephony provider posts it.</summary>
+    Private Shared Function CallRecord(ByVal ParamArray values As Object()) As DataTable
+        Dim cdr As New DataTable()
+        For Each column In {"dispnumber", "caller_id", "call_type", "business_call_type", "resource_url", "destination", "start_time", "end_time", "uuid", "call_duration", "timezone_offset"}
+            cdr.Columns.Add(column)
+        Next
+        cdr.Rows.Add(values)
+        Return cdr
+    End Function
 
     <Fact>
     Public Sub SaveKnowlarity_Temp_CDR_DownloadsTheRecordingOfAnAnsweredCall()
@@ -229,11 +230,7 @@ Public Class EnquiryDLTests
                                      context.Response.OutputStream.Write({1, 2, 3}, 0, 3)
                                      context.Response.Close()
                                  End Sub, Nothing)
-        Dim cdr As New DataTable()
-        For Each column In {"dispnumber", "caller_id", "call_type", "business_call_type", "resource_url", "destination", "start_time", "end_time", "uuid", "call_duration", "timezone_offset"}
-            cdr.Columns.Add(column)
-        Next
-        cdr.Rows.Add("020-1", "9800000009", "Incoming", "Phone", "http://127.0.0.1:" & port & "/r.mp3", "9800000001", "2026-03-01 10:00:00", "", "u-2", "65", "+05:30")
+        Dim cdr = CallRecord("020-1", "9800000009", "Incoming", "Phone", "http://127.0.0.1:" & port & "/r.mp3", "9800000001", "2026-03-01 10:00:00", "", "u-2", "65", "+05:30")
         Try
             Assert.Equal(1, New EnquiryDL().SaveKnowlarity_Temp_CDR(cdr, 105, 77, 5, folder))
         Finally
@@ -248,11 +245,7 @@ Public Class EnquiryDLTests
 
     <Fact>
     Public Sub SaveKnowlarity_Temp_CDR_MarksAnUnansweredIncomingCallAsMissed()
-        Dim cdr As New DataTable()
-        For Each column In {"dispnumber", "caller_id", "call_type", "business_call_type", "resource_url", "destination", "start_time", "end_time", "uuid", "call_duration", "timezone_offset"}
-            cdr.Columns.Add(column)
-        Next
-        cdr.Rows.Add("020-1", "9800000009", "Incoming", "NO_ANSWER", "", "", "", "", "u-3", "0", "+05:30")
+        Dim cdr = CallRecord("020-1", "9800000009", "Incoming", "NO_ANSWER", "", "", "", "", "u-3", "0", "+05:30")
         Assert.Equal(1, New EnquiryDL().SaveKnowlarity_Temp_CDR(cdr, 105, 77, 5, ""))
         Assert.Equal("Call Missed", Db.Sent("SP_Knowlarity_Temp_CDR_Insert", "@type"))
         Assert.Equal("", Db.Sent("SP_Knowlarity_Temp_CDR_Insert", "@Recording_url"))

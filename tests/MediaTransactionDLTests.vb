@@ -148,10 +148,7 @@ Public Class MediaTransactionDLTests
             {"SP_Web_GetADVERTISEMENT_MEDIAList", Function() dl.GetADVERTISEMENT_MEDIAList(8)},
             {"SP_Web_GetADVERTISEMENT_MEDIADetails", Function() dl.GetADVERTISEMENT_MEDIADetails(9)},
             {"sp_Web_GetMediaChannelDetails_GroupWise", Function() dl.GetMediaChannelDetails_GroupWise(8)}}
-        For Each list In lists
-            Db.Answer(list.Key, "[[{'Label':'" & list.Key & "'}]]")
-            Assert.Equal({list.Key}, Values(list.Value.Invoke(), "Label"))
-        Next
+        Db.AnswersEach(lists)
         Db.Answer("SP_Web_GetAgencyList", "[[{'GUID':5,'Agency':'Ads Inc'}],[{'RecordCount':1}]]")
         Assert.Equal({"Ads Inc"}, Values(dl.GetAgencyList(0, 10, 5), "Agency"))
         Assert.Equal(1, dl.DeleteMedia(9, 1))
@@ -188,19 +185,13 @@ Public Class MediaTransactionDLTests
             {"SP_Web_GetBudgetHeader", Function() dl.GetBudgetHeads(1, 3)},
             {"SP_Web_GetCategory4List", Function() dl.GetTaxSchemeList(5, "I")},
             {"SP_WebGetGSTPercentByTaxSchemeID", Function() dl.GetGSTPercentByTaxSchemeID(2)}}
-        For Each table In tables
-            Db.Answer(table.Key, "[[{'Label':'" & table.Key & "'}]]")
-            Assert.Equal({table.Key}, Values(table.Value.Invoke(), "Label"))
-        Next
+        Db.AnswersEach(tables)
         Assert.Equal("SyroTec..SP_Web_GetBudgetHeader", Db.Journal().First(Function(p) p.EndsWith("GetBudgetHeader")))
         Dim sets As New Dictionary(Of String, Func(Of DataSet)) From {
             {"SP_WEB_GET_MediaGroup_AccountDetails", Function() dl.GetMediaGroupAccountList(0, 10, "8", 5)},
             {"SP_WEB_GET_Agency_AccountDetails", Function() dl.GetAgencyAccountList(0, 10, "12", 5)},
             {"SP_WEB_GETBroker_AccountDetails", Function() dl.GetAccountDetails(1, 5)},
             {"SP_Web_GetMediaTransaction_MasterDetails", Function() dl.GetMediaTransaction_MasterDetails(5)}}
-        For Each dataSet In sets
-            Db.Answer(dataSet.Key, "[[{'Label':'" & dataSet.Key & "'}],[{'Count':1}]]")
-            Assert.Equal(2, dataSet.Value.Invoke().Tables.Count)
-        Next
+        Db.AnswersEach(sets)
     End Sub
 End Class
