@@ -30,7 +30,7 @@ Public Class CommonService
     Public Function GetBudgetHeads(ByVal ProjectId As Integer, ByVal TaskId As Integer) As String
         Dim dtHeads As DataTable
         Dim strDate As String
-        Dim ob As New BusinessLogicLayer.MediaTransactionBL
+        Dim ob As New DataAccessLayer.MediaTransactionDL
         dtHeads = ob.GetBudgetHeads(ProjectId, TaskId)
         strDate = JsonConvert.SerializeObject(dtHeads)
         Return strDate
@@ -226,7 +226,7 @@ Public Class CommonService
     Public Function GetSOI(ByVal GUID As String) As String
         Dim DT As DataTable
         Dim strDate As String
-        Dim objDL As New BusinessLogicLayer.ControlPanelBL
+        Dim objDL As New DataAccessLayer.ControlPanelDL
         DT = objDL.GetSourceList(GUID)
         strDate = JsonConvert.SerializeObject(DT)
         Return strDate
@@ -250,8 +250,8 @@ Public Class CommonService
     Public Function GetEmployeeList(ByVal intParentID As String, ByVal intGUID As String) As String
         Dim str As String
         Dim dt As DataTable
-        Dim BL As New BusinessLogicLayer.EmployeeBL
-        dt = BL.GetEmployeeList(Val(intParentID), Val(intGUID))
+        Dim BL As New DataAccessLayer.EmployeeDL
+        dt = BL.GetAllEmployees(Val(intParentID), Val(intGUID)).Tables(0)
         str = JsonConvert.SerializeObject(dt)
         Return str
     End Function
@@ -259,8 +259,8 @@ Public Class CommonService
     Public Function GetBrokerList(ByVal intParentID As String, ByVal intGUID As String) As String
         Dim str As String
         Dim dt As DataTable
-        Dim BL As New BusinessLogicLayer.Broker
-        dt = BL.GetBrokerList(Val(intParentID), Val(intGUID))
+        Dim BL As New DataAccessLayer.BrokerDL
+        dt = BL.GetBrokerList(Val(intParentID), Val(intGUID)).Tables(0)
         str = JsonConvert.SerializeObject(dt)
         Return str
     End Function
@@ -282,7 +282,7 @@ Public Class CommonService
         Dim objClosed As CommonService.ClosedEnquiryDetails
         Dim jSON As New JavaScriptSerializer()
         sResponse = ""
-        Dim objenq As New BusinessLogicLayer.EnquiryBL
+        Dim objenq As New DataAccessLayer.EnquiryDL
         objClosed = jSON.ConvertToType(Of CommonService.ClosedEnquiryDetails)(obCloseEnquiry)
         For Each cls As CommonService.ClosedEnquiry In objClosed.ClosedEnquiry
             With cls
@@ -308,7 +308,7 @@ Public Class CommonService
         objClosed = jSON.ConvertToType(Of CommonService.AssignEmployeeDetails)(objAssignEmployee)
         For Each cls As CommonService.AssignEmployee In objClosed.AssignEmployee
             With cls
-                iresult = BusinessLogicLayer.clsPendingFollowup.AddFollowupSwitching(cls.OldEmployeeId, cls.NewEmployeeId, cls.FollowupID)
+                iresult = New DataAccessLayer.CustomerFollowupDL().AddFollowupSwitching(cls.OldEmployeeId, cls.NewEmployeeId, cls.FollowupID)
             End With
         Next
         If iresult > 0 Then
@@ -406,7 +406,7 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function LoadMenu() As String
         If (HttpContext.Current.Session("username") Is Nothing Or Trim(HttpContext.Current.Session("username")) = "") And (HttpContext.Current.Session("RoleId") Is Nothing Or Trim(HttpContext.Current.Session("RoleId")) = "") And (HttpContext.Current.Session("RoleName") Is Nothing Or Trim(HttpContext.Current.Session("RoleName")) = "") Then
-            Logout(False)
+            Services.Logout(False)
             Return String.Empty
         Else
             Dim dt As New DataTable
@@ -515,8 +515,8 @@ Public Class CommonService
     Public Function GetBrokerCategoryId(ByVal intBrokerID As String, ByVal intGUID As String) As String
         Dim str As String
         Dim dt As DataTable
-        Dim BL As New BusinessLogicLayer.Broker
-        dt = BL.GetBrokerCategoryId(Val(intBrokerID), Val(intGUID))
+        Dim BL As New DataAccessLayer.BrokerDL
+        dt = BL.GetBrokerCategoryId(Val(intBrokerID), Val(intGUID)).Tables(0)
         str = JsonConvert.SerializeObject(dt)
         Return str
     End Function
@@ -526,8 +526,8 @@ Public Class CommonService
     Public Function GetBrokerChildList(ByVal intParentID As String, ByVal intGUID As String, ByVal intBrokerCategoryid As String) As String
         Dim str As String
         Dim dt As DataTable
-        Dim BL As New BusinessLogicLayer.Broker
-        dt = BL.GetBrokerChildList(Val(intParentID), Val(intGUID), Val(intBrokerCategoryid))
+        Dim BL As New DataAccessLayer.BrokerDL
+        dt = BL.GetBrokerChildList(Val(intParentID), Val(intGUID), Val(intBrokerCategoryid)).Tables(0)
         str = JsonConvert.SerializeObject(dt)
         Return str
     End Function
@@ -535,7 +535,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function SavePositionCutPaste(ByVal empID As String, ByVal newParentID As String) As String
-        Dim BL1, BL2 As New BusinessLogicLayer.EmployeeBL
+        Dim BL1, BL2 As New DataAccessLayer.EmployeeDL
         BL1.CutPasteEmployee(Val(empID), Val(newParentID))
         Return "True"
     End Function
@@ -543,7 +543,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function SaveEmployee(ByVal Employee_id As Integer, ByVal Employee_Name As String, ByVal Employee_Ph As String, ByVal Employee_Address As String, ByVal Designation As String, ByVal Employee_Mobile As String, ByVal CTC As String, ByVal LoginWeb_Id As String, ByVal Tree_Id As String, ByVal Parent_Id As Integer, ByVal Group_Id As Integer, ByVal Status As Integer, ByVal Level_Id As Integer) As Boolean
-        Dim BL1 As New BusinessLogicLayer.EmployeeBL
+        Dim BL1 As New DataAccessLayer.EmployeeDL
         Employee_id = BL1.SaveEmployee(Employee_id, Employee_Name, Employee_Ph, Employee_Address, Designation, Employee_Mobile, Val(CTC), LoginWeb_Id, Tree_Id, Parent_Id, SessionManager.username, Group_Id, SessionManager.GUID, Status, Level_Id)
         If Employee_id > 0 Then
             Return True
@@ -554,7 +554,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function checkDuplicateLoginId(ByVal Employee_id As Integer, ByVal Login_Id As String, ByVal GUID As Integer) As Boolean
-        Dim DB As New BusinessLogicLayer.EmployeeBL
+        Dim DB As New DataAccessLayer.EmployeeDL
         Dim dt As DataTable
 
         dt = DB.checkDuplicateLoginId(Login_Id, Employee_id, GUID)
@@ -571,7 +571,7 @@ Public Class CommonService
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function CheckBrokerDetails(ByVal Broker_id As Integer, ByVal Name As String, ByVal BrokerCategoryId As Integer, ByVal IdCode As String, ByVal GUID As Integer) As Boolean
-        Dim DB As New BusinessLogicLayer.Broker
+        Dim DB As New DataAccessLayer.BrokerDL
         Dim ds As DataSet
 
         ds = DB.CheckBrokerDetails(Broker_id, Name, BrokerCategoryId, IdCode, GUID)
@@ -606,7 +606,7 @@ Public Class CommonService
     Public Function SaveBroker(ByVal BrokerId As String, ByVal ParentId As String, ByVal Name As String, ByVal FatherName As String, ByVal SpouseName As String, ByVal BrokerCategoryId As String, ByVal FileName As String _
                                , ByVal GUID As String, ByVal FilePath As String, ByVal Birthdate As String, ByVal SelfEmployeeId As String, ByVal PanNo As String, ByVal MaritalStatus As String, ByVal Address As String _
                                , ByVal LocationId As String, ByVal PhNo As String, ByVal Email As String, ByVal BrokerDate As String, ByVal SourceofInfoId As String, ByVal Agency As String, ByVal CityId As String, ByVal IdCode As String, ByVal Mobile As String, ByVal SOEnquiryId As String, ByVal LevelId As String, ByVal SMEmployeeId As String, ByVal ST_Applicable As Integer, Status As Integer, ByVal CSTNo As String, ByVal StateId As String, ByVal GSTNNo As String, ByVal RERARegNo As String, ByVal RERARegDate As String, ByVal Gender As String) As Boolean
-        Dim DB As New BusinessLogicLayer.Broker
+        Dim DB As New DataAccessLayer.BrokerDL
         BrokerId = DB.SaveBroker(BrokerId, ParentId, Name, FatherName, SpouseName, BrokerCategoryId, FileName, GUID, FilePath, Birthdate, SelfEmployeeId, PanNo, MaritalStatus, Address, LocationId, PhNo, Email, BrokerDate, SourceofInfoId, Agency, CityId, IdCode, Mobile, SOEnquiryId, LevelId, SMEmployeeId, ST_Applicable, Status, CSTNo, StateId, GSTNNo, RERARegNo, RERARegDate, Gender)
         If BrokerId > 0 Then
             Return True
@@ -629,7 +629,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function DeleteEmployee(ByVal Employee_id As String) As String
-        Dim BL1, BL2 As New BusinessLogicLayer.EmployeeBL
+        Dim BL1, BL2 As New DataAccessLayer.EmployeeDL
         Employee_id = BL1.DeleteEmployee(Employee_id)
 
         If Employee_id = "1" Then
@@ -642,9 +642,9 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function DeleteCampaign(ByVal CampaignId As String) As String
-        Dim BL1 As New BusinessLogicLayer.MediaTransactionBL
-        Dim BL2 As New BusinessLogicLayer.EmployeeBL
-        CampaignId = BL1.DeleteCampaign(CampaignId)
+        Dim BL1 As New DataAccessLayer.MediaTransactionDL
+        Dim BL2 As New DataAccessLayer.EmployeeDL
+        CampaignId = BL1.DeleteCampaign(New Dictionary(Of String, Object) From {{"@CampaignId", CampaignId}})
         If CampaignId = "1" Then
             Return CampaignId
         Else
@@ -653,9 +653,9 @@ Public Class CommonService
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function DeleteMediaGroup(ByVal CampaignId As String, ByVal MediaGroupId As String) As String
-        Dim BL1 As New BusinessLogicLayer.MediaTransactionBL
-        Dim BL2 As New BusinessLogicLayer.EmployeeBL
-        MediaGroupId = BL1.DeleteMediaGroup(CampaignId, MediaGroupId)
+        Dim BL1 As New DataAccessLayer.MediaTransactionDL
+        Dim BL2 As New DataAccessLayer.EmployeeDL
+        MediaGroupId = BL1.DeleteMediaGroup(New Dictionary(Of String, Object) From {{"@CampaignId", CampaignId}, {"@MediaGroupId", MediaGroupId}})
         If MediaGroupId = "1" Then
             Return MediaGroupId
         Else
@@ -665,9 +665,9 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function DeleteMedia(ByVal CampaignId As String, ByVal MediaGroupId As String, ByVal MediaId As String) As String
-        Dim BL1 As New BusinessLogicLayer.MediaTransactionBL
-        Dim BL2 As New BusinessLogicLayer.EmployeeBL
-        MediaId = BL1.DeleteMedia(CampaignId, MediaGroupId, MediaId)
+        Dim BL1 As New DataAccessLayer.MediaTransactionDL
+        Dim BL2 As New DataAccessLayer.EmployeeDL
+        MediaId = BL1.DeleteMedia(New Dictionary(Of String, Object) From {{"@CampaignId", CampaignId}, {"@MediaGroupId", MediaGroupId}, {"@MediaId", MediaId}})
         If MediaId = "1" Then
             Return MediaId
         Else
@@ -676,9 +676,9 @@ Public Class CommonService
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function DeleteSource(ByVal SourceId As String, ByVal MediaGroupId As String, ByVal MediaId As String) As String
-        Dim BL1 As New BusinessLogicLayer.MediaTransactionBL
-        Dim BL2 As New BusinessLogicLayer.EmployeeBL
-        SourceId = BL1.DeleteSource(SourceId, MediaGroupId, MediaId)
+        Dim BL1 As New DataAccessLayer.MediaTransactionDL
+        Dim BL2 As New DataAccessLayer.EmployeeDL
+        SourceId = BL1.DeleteSource(New Dictionary(Of String, Object) From {{"@SourceId", SourceId}, {"@MediaGroupId", MediaGroupId}, {"@MediaId", MediaId}})
         If SourceId = "1" Then
             Return SourceId
         Else
@@ -689,7 +689,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function GetUnitInformation(ByVal ProjectId As String, ByVal BldgId As String) As UnitModel()
-        Dim ObBLL As New BusinessLogicLayer.ProjectBL
+        Dim ObBLL As New DataAccessLayer.ProjectDL
         Dim dt As DataTable
         Dim arrUnit As New List(Of UnitModel)
         Dim objUnit As UnitModel
@@ -723,7 +723,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function GetMCube(intEnquiryID As String, agentNumber As String) As String
-        Dim BL As New BusinessLogicLayer.KnowlarityBL
+        Dim BL As New DataAccessLayer.KnowlarityDL
         Dim dt As New DataTable()
         Dim m_Text As String = String.Empty
 
@@ -770,7 +770,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function GetUnitInformationAvailability(ByVal ProjectId As String, ByVal BldgId As String) As UnitModel()
-        Dim ObBLL As New BusinessLogicLayer.ProjectBL
+        Dim ObBLL As New DataAccessLayer.ProjectDL
         Dim dt As DataTable
         Dim arrUnit As New List(Of UnitModel)
         Dim objUnit As UnitModel
@@ -803,7 +803,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function GetTowerList(ByVal ProjectId As String) As CompayModel()
-        Dim ObBLL As New BusinessLogicLayer.ProjectBL
+        Dim ObBLL As New DataAccessLayer.ProjectDL
         Dim dt As DataTable
         Dim arrTowerList As New List(Of CompayModel)
         dt = ObBLL.GetTowerList(ProjectId)
@@ -819,7 +819,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function GetTypeList(ByVal ProjectId As String) As CompayModel()
-        Dim ObBLL As New BusinessLogicLayer.ProjectBL
+        Dim ObBLL As New DataAccessLayer.ProjectDL
         Dim dt As DataTable
         Dim arrTypeList As New List(Of CompayModel)
         Dim objInfo As New CompayModel
@@ -836,7 +836,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function GetFloorList(ByVal ProjectId As String) As CompayModel()
-        Dim ObBLL As New BusinessLogicLayer.ProjectBL
+        Dim ObBLL As New DataAccessLayer.ProjectDL
         Dim dt As DataTable
         Dim arrFloorList As New List(Of CompayModel)
         Dim objInfo As New CompayModel
@@ -857,7 +857,7 @@ Public Class CommonService
     Public Function GetPreferredUnits(ByVal intUnitNo As Integer) As Object
         Dim str As String = String.Empty
         Try
-            Dim objMaster As New BusinessLogicLayer.ProjectBL
+            Dim objMaster As New DataAccessLayer.ProjectDL
             Dim DT As DataTable
             DT = objMaster.GetPreferredUnits(intUnitNo)
 
@@ -869,9 +869,9 @@ Public Class CommonService
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetProjectList() As CompayModel()
-        Dim objMaster As New ProjectBL
+        Dim objMaster As New DataAccessLayer.ProjectDL
         Dim arrProject As New List(Of CompayModel)
-        Dim obList As List(Of EntityFramework.Project) = objMaster.GetProjectListRolewise(HttpContext.Current.Session("UserId"), SessionManager.GUID)
+        Dim obList As List(Of EntityFramework.Project) = objMaster.GetProjectListRolewise(HttpContext.Current.Session("UserId"), SessionManager.GUID).Rows.Cast(Of DataRow)().Select(Function(r) New EntityFramework.Project With {.ProjectNumber = r("Projno"), .ProjectName = r("ProjNm")}).ToList()
         Dim ob As CompayModel
         For Each dr As EntityFramework.Project In obList
             ob = New CompayModel
@@ -890,7 +890,7 @@ Public Class CommonService
     Public Function GetBuildingByProjectID(ByVal projno As Integer) As Object
         Dim str As String = String.Empty
         Try
-            Dim objMaster As New BusinessLogicLayer.ProjectBL
+            Dim objMaster As New DataAccessLayer.ProjectDL
             Dim DT As DataTable
             DT = objMaster.GetBuildingByProject(projno, SessionManager.GUID)
             str = JsonConvert.SerializeObject(DT)
@@ -903,12 +903,12 @@ Public Class CommonService
     Public Function GetKnowlarityData(ByVal intEnquiryID As String, ByVal JSONData As String) As KnrowModel()
         Dim objList = New List(Of KnrowModel)
         Try
-            Dim objProjectBL As New BusinessLogicLayer.ProjectBL
+            Dim objProjectBL As New DataAccessLayer.ProjectDL
             Dim objDL As New DataAccessLayer.EnquiryDL
             Dim strResult As Object = New Object()
             Dim dt As New DataTable()
             Dim iModeId As Integer
-            Dim objBL As New BusinessLogicLayer.CustomerFollowupBL
+            Dim objBL As New DataAccessLayer.CustomerFollowupDL
             Dim objFollowup As New EntityFramework.Followup()
             Dim intResultID As Integer = 0
             Dim mFlag As Boolean
@@ -982,7 +982,7 @@ Public Class CommonService
                             HttpContext.Current.Session("Type_Number_Incoming") = "M"
                         End If
                         Dim dtVartualDetails As New DataTable()
-                        Dim blVartualVL As New BusinessLogicLayer.VirtualNumberBL
+                        Dim blVartualVL As New DataAccessLayer.VirtualNumberDL
                         dtVartualDetails = blVartualVL.GetVirtualNumberDetails(dt.Rows(0)("knowlarity_number").ToString.Remove(0, 3), SessionManager.GUID)
                         HttpContext.Current.Session("CallVartualNo") = dt.Rows(0)("knowlarity_number").ToString
                         If dtVartualDetails.Rows.Count > 0 Then
@@ -1085,7 +1085,7 @@ Public Class CommonService
                         Dim obj = New KnrowModel
                         Dim dt1 = New DataTable
 
-                        Dim obj1 As New BusinessLogicLayer.VirtualNumberBL
+                        Dim obj1 As New DataAccessLayer.VirtualNumberDL
                         dt1 = obj1.GetVirtualNumberDetails(dt.Rows(0)("dispnumber").ToString.Remove(0, 3), SessionManager.GUID)
                         If dt1.Rows.Count > 0 Then
                             HttpContext.Current.Session("SourcVirtualNo") = dt1.Rows(0)("SourceID").ToString
@@ -1144,7 +1144,7 @@ Public Class CommonService
                             End If
                             HttpContext.Current.Session("CallPlace") = "CallPlace"
                             If bllTable.Rows(0)("Booked") = "C" Then
-                                Dim objBLE As New BusinessLogicLayer.EnquiryBL
+                                Dim objBLE As New DataAccessLayer.EnquiryDL
                                 Dim snotes = "Enquiry Opened, Enquiry No - " & bllTable.Rows(0)("Enquiry_id")
                                 objBLE.Enquiry_Open(Val(bllTable.Rows(0)("Enquiry_id")))
 
@@ -1170,7 +1170,7 @@ Public Class CommonService
                         Dim Customer_Name As String = ""
                         Dim obj = New KnrowModel
                         Dim dt1 = New DataTable
-                        Dim obj1 As New BusinessLogicLayer.VirtualNumberBL
+                        Dim obj1 As New DataAccessLayer.VirtualNumberDL
                         dt1 = obj1.GetVirtualNumberDetails(dt.Rows(0)("dispnumber").ToString.Remove(0, 3), SessionManager.GUID)
                         If dt1.Rows.Count > 0 Then
                             HttpContext.Current.Session("SourcVirtualNo") = dt1.Rows(0)("SourceID").ToString
@@ -1333,7 +1333,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function GetAllData(ByVal intProject As Integer, ByVal intBuildig As Integer, ByVal intWing As Integer, ByVal intUnit As Integer, ByVal NodeType As String, ByVal strProject As String, ByVal strBuilding As String, ByVal strWing As String) As CompayModel()
-        Dim objMaster As New BusinessLogicLayer.ProjectBL
+        Dim objMaster As New DataAccessLayer.ProjectDL
         Dim arrTreeNode As New List(Of CompayModel)
         Dim lProjectId As Integer = 0
         Dim lBuildingId As Integer = 0
@@ -1362,7 +1362,7 @@ Public Class CommonService
                 Next
             Case "Project"
                 Threading.Thread.Sleep(1000)
-                Dim obList = New ProjectBL().GetBuildingList(lProjectId, SessionManager.GUID)
+                Dim obList = New DataAccessLayer.BuildingDL().GetBuildingList(lProjectId, SessionManager.GUID)
                 For Each building As EntityFramework.Building In obList
                     Dim ob As New CompayModel
                     ob.UniqId = building.BldgId
@@ -1376,7 +1376,7 @@ Public Class CommonService
                 Next
             Case "Building"
                 Threading.Thread.Sleep(1000)
-                Dim objMaster1 As New BusinessLogicLayer.BuildingBL
+                Dim objMaster1 As New DataAccessLayer.WingDL
                 Dim objList1 = objMaster1.GetWingList(lBuildingId)
                 For Each wing As EntityFramework.Wing1 In objList1
                     Dim objTree As New CompayModel
@@ -1391,7 +1391,7 @@ Public Class CommonService
                     arrTreeNode.Add(objTree)
                 Next
 
-                Dim objList = New BusinessLogicLayer.BuildingBL().GetUnitList(lBuildingId)
+                Dim objList = New DataAccessLayer.SaleUnitDefinationDL().GetBuildingUnitList(lBuildingId)
                 For Each unit As EntityFramework.Unit In objList
                     Dim objTree As New CompayModel
                     objTree.UniqId = unit.UnitID
@@ -1405,7 +1405,7 @@ Public Class CommonService
                 Next
             Case "Wings"
                 Threading.Thread.Sleep(1000)
-                Dim objMaster1 As New BusinessLogicLayer.WingBL
+                Dim objMaster1 As New DataAccessLayer.WingDL
                 Dim objList1 = objMaster1.GetUnitList(lWingId, lProjectId)
                 For Each unit As EntityFramework.Unit In objList1
                     Dim objTree As New CompayModel
@@ -1470,7 +1470,7 @@ Public Class CommonService
     Public Function GetFloorStatus(ByVal GUID As Integer, ByVal ProjectId As String, ByVal EmpId As String) As String
         Dim ds As DataSet
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.ControlPanelBL
+        Dim obj As New DataAccessLayer.ControlPanelDL
         ds = obj.GetFloorStatus(GUID, ProjectId, EmpId)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
@@ -1479,7 +1479,7 @@ Public Class CommonService
     Public Function GetCallLogs(ByVal GUID As Integer, ByVal ProjectId As String) As String
         Dim ds As DataSet
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.ControlPanelBL
+        Dim obj As New DataAccessLayer.ControlPanelDL
         ds = obj.GetCallLogs(GUID, ProjectId)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
@@ -1488,7 +1488,7 @@ Public Class CommonService
     Public Function GetPortalEnquiries(ByVal GUID As Integer, ByVal ProjectId As String, ByVal PortalId As String) As String
         Dim ds As DataSet
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.ControlPanelBL
+        Dim obj As New DataAccessLayer.ControlPanelDL
         ds = obj.GetPortalEnquiries(GUID, ProjectId, PortalId)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
@@ -1497,7 +1497,7 @@ Public Class CommonService
     Public Function GetHandedOverEmp(ByVal GUID As Integer, ByVal ProjectId As String, ByVal EmpId As String) As String
         Dim ds As DataSet
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.ControlPanelBL
+        Dim obj As New DataAccessLayer.ControlPanelDL
         ds = obj.GetHandedOverEmp(GUID, ProjectId, EmpId)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
@@ -1506,7 +1506,7 @@ Public Class CommonService
     Public Function GetFloorStatusDrilldown(ByVal GUID As Integer, ByVal ProjectId As String, ByVal Employee_id As String, ByVal Column_id As Integer) As String
         Dim ds As DataSet
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.ControlPanelBL
+        Dim obj As New DataAccessLayer.ControlPanelDL
         ds = obj.GetFloorStatusDrilldown(GUID, ProjectId, Employee_id, Column_id)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
@@ -1515,7 +1515,7 @@ Public Class CommonService
     Public Function GetCallLogDrilldown(ByVal GUID As Integer, ByVal ProjectId As String, ByVal VirtualNo As String, ByVal Column_id As Integer) As String
         Dim ds As DataSet
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.ControlPanelBL
+        Dim obj As New DataAccessLayer.ControlPanelDL
         ds = obj.GetCallLogDrilldown(GUID, ProjectId, VirtualNo, Column_id)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
@@ -1524,7 +1524,7 @@ Public Class CommonService
     Public Function GetPortalDrillDown(ByVal GUID As Integer, ByVal ProjectId As String, ByVal PortalId As String, ByVal Column_id As Integer) As String
         Dim ds As DataSet
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.ControlPanelBL
+        Dim obj As New DataAccessLayer.ControlPanelDL
         ds = obj.GetPortalDrillDown(GUID, ProjectId, PortalId, Column_id)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
@@ -1533,7 +1533,7 @@ Public Class CommonService
     Public Function GetHandoverDrillDown(ByVal GUID As Integer, ByVal ProjectId As String, ByVal From_Employee_Id As Integer, ByVal To_Employee_Id As Integer) As String
         Dim ds As DataSet
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.ControlPanelBL
+        Dim obj As New DataAccessLayer.ControlPanelDL
         ds = obj.GetHandoverDrillDown(GUID, ProjectId, From_Employee_Id, To_Employee_Id)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
@@ -1542,7 +1542,7 @@ Public Class CommonService
     Public Function GetAssignEmpDropdown(ByVal GUID As Integer) As String
         Dim ds As DataTable
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.ControlPanelBL
+        Dim obj As New DataAccessLayer.ControlPanelDL
         ds = obj.GetAssignEmpDropdown(GUID)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
@@ -1551,7 +1551,7 @@ Public Class CommonService
     Public Function GetVirtualNumberList(ByVal GUID As Integer) As String
         Dim ds As DataTable
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.VirtualNumberBL
+        Dim obj As New DataAccessLayer.VirtualNumberDL
         ds = obj.GetVirtualNumberList(GUID)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
@@ -1560,14 +1560,14 @@ Public Class CommonService
     Public Function GetDuplicateVirtualNo(ByVal Number As String, ByVal Type As String, ByVal Guid As Integer) As String
         Dim ds As DataTable
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.VirtualNumberBL
+        Dim obj As New DataAccessLayer.VirtualNumberDL
         ds = obj.ISExitsKNumber(Number, Type, Guid)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function SaveVirtualNumberHeader(ByVal Id As Integer, ByVal VirtualNumber As String, ByVal Acquired_Date As String, ByVal Surrender_Date As String, ByVal isActive As String, ByVal GUID As Integer) As Integer
-        Dim obj As New BusinessLogicLayer.VirtualNumberBL
+        Dim obj As New DataAccessLayer.VirtualNumberDL
         Id = obj.SaveVirtualNumberHeader(Id, VirtualNumber, Acquired_Date, Surrender_Date, isActive, GUID)
         If Id > 0 Then
             Return 1
@@ -1579,7 +1579,7 @@ Public Class CommonService
     Public Function GetSourceInfoVirtualNoDetails(ByVal VirtualNumber As String, ByVal GUID As Integer) As String
         Dim ds As DataTable
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.VirtualNumberBL
+        Dim obj As New DataAccessLayer.VirtualNumberDL
         ds = obj.GetSourceInfo_VirtualNumberDetails(VirtualNumber, GUID)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
@@ -1588,7 +1588,7 @@ Public Class CommonService
     Public Function GetVirtualNumberDetailsInformation(ByVal VirtualNumber As String, ByVal GUID As Integer) As String
         Dim ds As DataSet
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.VirtualNumberBL
+        Dim obj As New DataAccessLayer.VirtualNumberDL
         ds = obj.GetVirtualNumberDetailsInformation(VirtualNumber, GUID)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
@@ -1598,14 +1598,14 @@ Public Class CommonService
     Public Function GetCampaignList(ByVal GUID As Integer, ByVal ProjectId As Integer, ByVal Type As Integer, ByVal Parent_Id As Integer, ByVal PageIndex As Integer, ByVal PageSize As Integer) As String
         Dim ds As DataSet
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.EventBL
+        Dim obj As New DataAccessLayer.EventDL
         ds = obj.GetCampaignList(GUID, ProjectId, Type, Parent_Id, PageIndex, PageSize)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function checkDuplicateCampaign(ByVal CampaignName As String, ByVal GUID As Integer) As Boolean
-        Dim DB As New BusinessLogicLayer.EventBL
+        Dim DB As New DataAccessLayer.EventDL
         Dim dt As DataTable
 
         dt = DB.checkDuplicateCampaign(CampaignName, GUID)
@@ -1623,7 +1623,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function SaveCampaign(ByVal CampaignId As Integer, ByVal CampaignName As String, ByVal StartDate As String, ByVal EndDate As String, ByVal Budget As Integer, ByVal Remark As String, ByVal EmployeeId As Integer, ByVal Status As Integer, ByVal GUID As Integer, ByVal ProjectId As Integer, ByVal Type As Integer, ByVal ParentId As Integer, ByVal TreeId As String, ByVal MediaGroupId As Integer, ByVal MediaId As Integer) As Boolean
-        Dim obj As New BusinessLogicLayer.EventBL
+        Dim obj As New DataAccessLayer.EventDL
         CampaignId = obj.SaveCampaign(CampaignId, CampaignName, StartDate, EndDate, Budget, Remark, EmployeeId, Status, GUID, ProjectId, Type, ParentId, TreeId, MediaGroupId, MediaId)
         If CampaignId > 0 Then
             Return True
@@ -1633,7 +1633,7 @@ Public Class CommonService
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function SaveSource(ByVal SourceId As Integer, ByVal Source As String, ByVal Date1 As String, ByVal Day As Integer, ByVal Publication_Id As Integer, ByVal Position_Id As Integer, ByVal Page_No As Integer, ByVal Colour As String, ByVal Is_Active As String, ByVal MediaGroupId As Integer, ByVal MediaId As Integer, ByVal Event_Id As Integer, ByVal DateFrom As String, ByVal DateTo As String, ByVal Location As String, ByVal ExpectedCost As Integer, ByVal Remark As String, ByVal GUID As Integer) As Boolean
-        Dim obj As New BusinessLogicLayer.MediaTransactionBL
+        Dim obj As New DataAccessLayer.MediaTransactionDL
         ParamList.Add(SourceId)
         ParamList.Add(Source)
         ParamList.Add(Convert.ToDateTime(DateTime.Now).ToString("yyyy-MM-dd"))
@@ -1673,7 +1673,7 @@ Public Class CommonService
     Public Function GetMediaGroup(ByVal GUID As String) As String
         Dim dt As DataTable
         Dim str As String
-        Dim obj As New BusinessLogicLayer.MediaTransactionBL
+        Dim obj As New DataAccessLayer.MediaTransactionDL
         dt = obj.GetMediaGroup(GUID)
         str = JsonConvert.SerializeObject(dt)
         Return str
@@ -1682,7 +1682,7 @@ Public Class CommonService
     Public Function GetMedia(ByVal GUID As String, ByVal MediaGroupId As Integer) As String
         Dim dt As DataTable
         Dim str As String
-        Dim obj As New BusinessLogicLayer.MediaTransactionBL
+        Dim obj As New DataAccessLayer.MediaTransactionDL
         dt = obj.GetMedia(GUID, MediaGroupId)
         str = JsonConvert.SerializeObject(dt)
         Return str
@@ -1700,7 +1700,7 @@ Public Class CommonService
     Public Function GetPosition(ByVal GUID As String) As String
         Dim ds As DataSet
         Dim str As String
-        Dim obj As New BusinessLogicLayer.MediaTransactionBL
+        Dim obj As New DataAccessLayer.MediaTransactionDL
         ds = obj.GetMediaTransaction_MasterDetails(GUID)
         str = JsonConvert.SerializeObject(ds)
         Return str
@@ -1725,7 +1725,7 @@ Public Class CommonService
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function SaveNewRule(ByVal Rule_Id As Integer, ByVal RuleDesc As String, ByVal GUID As Integer, ByVal Status As Integer, ByVal UserName As String) As Integer
-        Dim objBL As New BusinessLogicLayer.EmployeeBL
+        Dim objBL As New DataAccessLayer.EmployeeDL
         Dim intResult As Integer
         intResult = objBL.SaveNewRule(Rule_Id, RuleDesc, GUID, Status, UserName)
         Dim sResult As Integer
@@ -1735,7 +1735,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function SaveRuleDetails(ByVal Rule_Id As Integer, ByVal Seq_Id As Integer, ByVal Item As Integer, ByVal Values As String, ByVal Employees As String, ByVal LastAssignEmp_Id As Integer) As Boolean
-        Dim objBL As New BusinessLogicLayer.EmployeeBL
+        Dim objBL As New DataAccessLayer.EmployeeDL
         Dim intResult As Integer
         intResult = objBL.SaveRuleDetails(Rule_Id, Seq_Id, Item, Values, Employees, LastAssignEmp_Id)
         If intResult > 0 Then
@@ -1746,7 +1746,7 @@ Public Class CommonService
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function DeleteRule(ByVal Rule_Id As Integer) As Integer
-        Dim objBL As New BusinessLogicLayer.EmployeeBL
+        Dim objBL As New DataAccessLayer.EmployeeDL
         Dim intResult As Integer
         intResult = objBL.DeleteRule(Rule_Id)
         Dim sResult As Integer
@@ -1764,7 +1764,7 @@ Public Class CommonService
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetSourceOfInformation() As Object
-        Dim objMaster As New BusinessLogicLayer.EnquiryBL
+        Dim objMaster As New DataAccessLayer.EnquiryDL
         Dim str As String
         Dim DT As New DataTable
         DT = objMaster.GetSourceofInfoList(SessionManager.GUID)
@@ -1776,7 +1776,7 @@ Public Class CommonService
     Public Function GetCRMEnquiryBrowse(ByVal Project As String, ByVal Source As String, ByVal EnquiryName As String, ByVal Mobile As String, ByVal Email As String, ByVal Method As String, ByVal FromDate As Date, ByVal ToDate As Date, ByVal EmployeeId As Integer, ByVal PageIndex As Integer, ByVal PageSize As Integer) As String
         Dim ds As DataSet
         Dim strData As String
-        Dim obj As New BusinessLogicLayer.EventBL
+        Dim obj As New DataAccessLayer.EventDL
         ds = obj.GetCRMEnquiryBrowse(Project, Source, EnquiryName, Mobile, Email, Method, FromDate, ToDate, EmployeeId, PageIndex, PageSize, SessionManager.GUID)
         strData = JsonConvert.SerializeObject(ds)
         Return strData
@@ -1786,14 +1786,14 @@ Public Class CommonService
     Public Function GetMediaTree(ByVal intGUID As String) As String
         Dim str As String
         Dim dt As DataTable
-        Dim BL As New BusinessLogicLayer.MediaTransactionBL
-        dt = BL.GetMediaTree(Val(intGUID))
+        Dim BL As New DataAccessLayer.MediaTransactionDL
+        dt = BL.GetMediaTree(Val(intGUID)).Tables(0)
         str = JsonConvert.SerializeObject(dt)
         Return str
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function checkDuplicateMediaId(ByVal Description As String, ByVal MediaGroupId As Integer, ByVal GUID As Integer) As Integer
-        Dim DB As New BusinessLogicLayer.MediaTransactionBL
+        Dim DB As New DataAccessLayer.MediaTransactionDL
         Dim intresult As Integer
         intresult = DB.ADV_MEDIA_Count(Description, 0, SessionManager.GUID)
         Return intresult
@@ -1801,7 +1801,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function CampaignAnalysis_GetMasters(ByVal GUID As Integer) As String
-        Dim ObBll As New BusinessLogicLayer.EventBL
+        Dim ObBll As New DataAccessLayer.EventDL
         Dim ds As DataSet
         Dim str As String
         ds = ObBll.CampaignAnalysis_GetMasters(GUID)
@@ -1810,7 +1810,7 @@ Public Class CommonService
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetCampaignAnalysis_Data(ByVal GUID As Integer, ByVal Event_Id As String, ByVal Media_Group_Id As String, ByVal Media_Id As String, ByVal Source_Id As String, ByVal User_Name As String, ByVal Project_Id As String, ByVal From_Date As String, ByVal To_Date As String) As String
-        Dim ObBll As New BusinessLogicLayer.EventBL
+        Dim ObBll As New DataAccessLayer.EventDL
         Dim ds As DataSet
         Dim str As String
         ds = ObBll.CampaignAnalysis_GetDetails(GUID, Event_Id, Media_Group_Id, Media_Id, Source_Id, User_Name, Project_Id, From_Date, To_Date)
@@ -1819,7 +1819,7 @@ Public Class CommonService
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function CampaignAnalysis_GetSourceMaster(ByVal GUID As Integer, ByVal Event_Id As String, ByVal Media_Group_Id As String, ByVal Media_Id As String) As String
-        Dim ObBll As New BusinessLogicLayer.EventBL
+        Dim ObBll As New DataAccessLayer.EventDL
         Dim ds As DataSet
         Dim str As String
         ds = ObBll.CampaignAnalysis_GetSourceMaster(GUID, Event_Id, Media_Group_Id, Media_Id)
@@ -1830,7 +1830,7 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function GetCRMBrowseData(ByVal GUID As Integer, ByVal Login_User As String, ByVal Ref_Types As String, ByVal Search_Name As String, ByVal Search_Mobile As String, ByVal Search_Email As String, ByVal Browse_As As String, ByVal From_Date As String, ByVal To_Date As String, ByVal Employee_Id As Integer, ByVal DND_YNA As String, ByVal PageIndex As Integer, ByVal PageSize As Integer) As String
         Try
-            Dim objBLL As New BusinessLogicLayer.EventBL
+            Dim objBLL As New DataAccessLayer.EventDL
             Dim ds As DataSet
             Dim str As String
             ds = objBLL.GetCRMBrowseData(GUID, Login_User, Ref_Types, Search_Name, Search_Mobile, Search_Email, Browse_As, From_Date, To_Date, Employee_Id, DND_YNA, PageIndex, PageSize)
@@ -1845,7 +1845,7 @@ Public Class CommonService
     Public Function SaveFollowup(ByVal followup_id As Integer, ByVal followup_date As String, ByVal employee_id As Integer, ByVal followup_mode_id As Integer, ByVal remark As String, ByVal guid As Integer, ByVal ref_type As Integer, ByVal ref_id As Integer, ByVal reminder_flag As Integer, ByVal reminder_date As String, ByVal reminder_remark As String, ByVal reminder_employee_id As Integer) As String
 
         Try
-            Dim objBLL As New BusinessLogicLayer.EventBL
+            Dim objBLL As New DataAccessLayer.EventDL
             Dim ref_id1 As Integer
             ref_id1 = objBLL.savefollowup(followup_id, followup_date, employee_id, followup_mode_id, remark, guid, ref_type, ref_id, reminder_flag, reminder_date, reminder_remark, reminder_employee_id)
             If (ref_id1 > 0) Then
@@ -1861,7 +1861,7 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function CRMBrowse_GetMasters(ByVal GUID As Integer, ByVal UserId As String) As String
         Try
-            Dim objBLL As New BusinessLogicLayer.EventBL
+            Dim objBLL As New DataAccessLayer.EventDL
             Dim ds As DataSet
             Dim str As String
             ds = objBLL.CRMBrowse_GetMasters(GUID, UserId)
@@ -1875,7 +1875,7 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function CRM_GetFollowupRemainders(ByVal Ref_ID As Integer, ByVal Ref_Type As Integer, ByVal GUID As Integer, ByVal Status As Integer, ByVal UserName As String) As String
         Try
-            Dim objDB As New BusinessLogicLayer.EventBL
+            Dim objDB As New DataAccessLayer.EventDL
             Dim ds As DataSet
             Dim str As String
             ds = objDB.CRM_GetFollowupRemainders(Ref_ID, Ref_Type, GUID, Status, UserName)
@@ -1888,7 +1888,7 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function CRM_SaveFollowupRemainder(ByVal FollowUp_Id As Integer, ByVal Followup_Date As String, ByVal Employee_Id As Integer, ByVal Followup_Mode_Id As Integer, ByVal Remark As String, ByVal GUID As Integer, ByVal Ref_Type As Integer, ByVal Ref_Id As Integer, ByVal Reminder_Flag As Integer, ByVal Reminder_Date As String, ByVal Reminder_Remark As String, ByVal Reminder_Employee_Id As Integer) As String
         Try
-            Dim objDB As New BusinessLogicLayer.EventBL
+            Dim objDB As New DataAccessLayer.EventDL
             Dim iResult As Integer
             iResult = objDB.SaveFollowupRemainder(FollowUp_Id, Followup_Date, Employee_Id, Followup_Mode_Id, Remark, GUID, Ref_Type, Ref_Id, Reminder_Flag, Reminder_Date, Reminder_Remark, Reminder_Employee_Id)
 

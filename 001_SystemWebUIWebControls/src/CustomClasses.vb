@@ -34,7 +34,7 @@ Public Class CustomClasses
                     SessionManager.AD_Modules = OBJMesg.Modules
 
 
-                    Dim dataaccess As New DataAccess
+                    Dim dataaccess As New DataAccessLayer.DataAccess
 
                     Return True
                 Catch ex As Exception
@@ -48,7 +48,7 @@ Public Class CustomClasses
         End Try
     End Function
     Public Shared Function License_Usage_Type1(ByVal License_Key As String, ByVal User_Name As String, ByVal IPAddress As String, Optional ByVal BrowserFingerPrintKey As String = "") As Boolean
-        Dim DasaccessObj As New DataAccess
+        Dim DasaccessObj As New DataAccessLayer.DataAccess
         License_Usage_Type1 = True
         Dim ds As DataSet = DasaccessObj.License_Usage_Type1(License_Key, User_Name, IPAddress, BrowserFingerPrintKey)
         If IsNothing(ds.Tables) = False AndAlso ds.Tables.Count > 0 Then
@@ -62,7 +62,7 @@ Public Class CustomClasses
         Return License_Usage_Type1
     End Function
     Public Shared Function License_Usage_Type2(ByVal License_Key As String, ByVal User_Name As String, ByVal IPAddress As String) As Integer
-        Dim DasaccessObj As New DataAccess
+        Dim DasaccessObj As New DataAccessLayer.DataAccess
         License_Usage_Type2 = 0
         Dim DT As DataTable = DasaccessObj.License_Usage_Type2(License_Key, User_Name, IPAddress)
         If DT.Rows.Count > 0 Then
@@ -75,7 +75,7 @@ Public Class CustomClasses
         Dim Logger As New Logger
         Logger.WriteToFile("Start : License_Read")
         Try
-            Dim DasaccessObj As New DataAccess
+            Dim DasaccessObj As New DataAccessLayer.DataAccess
             Dim DT As DataTable = DasaccessObj.GetLicense_ActivationDetails(LicenseKey)
             If DT.Rows.Count > 0 Then
                 Dim strActivation_Details() As String = EncryptionVB6.Decrypt(DT.Rows(0).Item("Activation_Details")).Split("#")
@@ -136,7 +136,7 @@ Public Class CustomClasses
     End Function
 
     Public Shared Function License_Linking(ByVal LicenseKey As String, ByVal GUID As String) As Boolean
-        Dim dataaccess As New DataAccess
+        Dim dataaccess As New DataAccessLayer.DataAccess
         Dim DtKeyCheck As DataTable = dataaccess.CheckDuplicateKey(LicenseKey.Trim(), GUID.Trim())
         License_Linking = True
         If DtKeyCheck.Rows.Count > 0 Then

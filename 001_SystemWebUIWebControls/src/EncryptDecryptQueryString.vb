@@ -60,7 +60,7 @@ Public Class EncryptDecryptQueryString
         result = result.Replace("_pp", "+")
         result = result.Replace("_ep", "=")
 
-        Return Decrypt(result, "")
+        Return Decrypt(result, "KEY_HERE")
     End Function
 
     Private Function Encrypt(ByVal stringToEncrypt As String, ByVal SEncryptionKey As String) As String

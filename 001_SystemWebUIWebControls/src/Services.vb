@@ -416,4 +416,12 @@ Public Class Services
         ' an empty id.
         Return (objUserRightService.GetProcessListByUserId(UserId, Right_Type, Ref_Id, Right_Id))
     End Function
+
+    ''' <summary>
+    ''' Modules that these helpers name beside Constants.MODULE_LIST. EDMS, the document management
+    ''' module, takes the id that MODULE_LIST leaves free between Logistic and MIS.
+    ''' </summary>
+    Public Enum Modules
+        EDMS = 118
+    End Enum
 End Class

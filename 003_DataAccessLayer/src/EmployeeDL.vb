@@ -63,6 +63,12 @@ Public Class EmployeeDL
         Return result
     End Function
 
+    Public Function DeleteEmployee(ByVal Employee_id As String) As String
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Employee_Id", Employee_id)
+        Return DeleteRecord(params)
+    End Function
+
     Public Function GetEmployeeGroupAndLogins(ByVal intGUID As Integer) As DataSet
         Dim dictParams As New Dictionary(Of String, Object)
         dictParams.Add("@GUID", intGUID)

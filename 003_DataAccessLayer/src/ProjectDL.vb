@@ -37,6 +37,21 @@ Public Class ProjectDL
     End Function
 #End Region
 
+#Region "Project List As Entities :"
+    ''' <summary>
+    ''' The unfiltered project list as entities, one per row of its first result set.
+    ''' </summary>
+    Public ReadOnly Property ProjectListEntity() As List(Of EntityFramework.Project)
+        Get
+            Dim lstProject As New List(Of EntityFramework.Project)
+            For Each dr As DataRow In GetProjectListNew().Tables(0).Rows
+                lstProject.Add(New EntityFramework.Project With {.ProjectNumber = dr("Projno"), .ProjectName = dr("ProjNm")})
+            Next
+            Return lstProject
+        End Get
+    End Property
+#End Region
+
 #Region "Get SMS Template :"
     Public Function GetSMSTemplate() As DataTable
         ' This builds its own helper instead of using the field, as do the floor, tower, role-wise

@@ -1385,6 +1385,17 @@ namespace DocumentManagementService {
             }
         }
     }
+    
+    /// <remarks>The service's address is the appSettings entry "DocumentManagementService".</remarks>
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.ComponentModel.DesignerCategoryAttribute("code")]
+    [System.Web.Services.WebServiceBindingAttribute(Name="DocumentManagementServiceSoap", Namespace="http://tempuri.org/")]
+    public partial class DocumentManagementService : System.Web.Services.Protocols.SoapHttpClientProtocol {
+        
+        public DocumentManagementService() {
+            this.Url = System.Configuration.ConfigurationManager.AppSettings["DocumentManagementService"];
+        }
+    }
 }
 
 #pragma warning restore 1591
