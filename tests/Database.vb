@@ -1,19 +1,10 @@
 Imports Newtonsoft.Json.Linq
 
 ''' <summary>
-''' Starts the SQL Server stand-in once for the tests of the "Database" collection, on a free port
-''' with a fresh data folder, and points SqlHelper at it as the program does.
+''' A fresh data folder of the SQL Server stand-in: what its procedures answer, and its journal.
 ''' </summary>
-Public Class Database
-    Implements IDisposable
+Public MustInherit Class DataFolder
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "standin-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly Server As SqlServer.Server
-
-    Public Sub New()
-        Server = New SqlServer.Server(0, Folder)
-        Server.Start()
-        DataAccessLayer.SqlHelper.strConnectionString = "Data Source=127.0.0.1," & Server.Port & ";Initial Catalog=highriseSales;User ID=sa;Password=standin"
-    End Sub
 
     ''' <summary>Writes a procedure's data file; JSON may use single quotes.</summary>
     Public Sub Answer(ByVal procedure As String, ByVal json As String)
@@ -42,6 +33,23 @@ Public Class Database
             Answer(procedureCall.Key.Split("."c).Last(), "[[{'Label':'" & procedureCall.Key & "'}]]")
             Assert.Equal({procedureCall.Key}, Values(procedureCall.Value.Invoke(), "Label"))
         Next
+    End Sub
+
+End Class
+
+''' <summary>
+''' Starts the SQL Server stand-in once for the tests of the "Database" collection, on a free port
+''' with a fresh data folder, and points SqlHelper at it as the program does.
+''' </summary>
+Public Class Database
+    Inherits DataFolder
+    Implements IDisposable
+    Private ReadOnly Server As SqlServer.Server
+
+    Public Sub New()
+        Server = New SqlServer.Server(0, Folder)
+        Server.Start()
+        DataAccessLayer.SqlHelper.strConnectionString = "Data Source=127.0.0.1," & Server.Port & ";Initial Catalog=highriseSales;User ID=sa;Password=standin"
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -1,0 +1,1 @@
+<%@ WebService CodeBehind="CommonService.asmx.vb" Class="System.Web.UI.WebControls.CommonService" %>

@@ -1,0 +1,1 @@
+<%@ WebService CodeBehind="Notifcationservice.vb" Class="System.Web.UI.WebControls.Notifcationservice" %>

@@ -1,0 +1,79 @@
+Imports System.Diagnostics
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Text
+Imports Newtonsoft.Json.Linq
+
+''' <summary>
+''' Starts the program the README's way, start/start.sh on a free port with its own data folder, for
+''' the tests of the "Program" collection, and stops it the way Ctrl-C does.
+''' </summary>
+Public Class Program
+    Inherits DataFolder
+    Implements IDisposable
+    Public ReadOnly Port As Integer = FreePorts()
+    Private ReadOnly Start As Process
+    Private ReadOnly Cookies As New CookieContainer()
+
+    Public Sub New()
+        Dim root = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until File.Exists(Path.Combine(root.FullName, "start", "start.sh"))
+            root = root.Parent
+        Loop
+        Start = Process.Start(New ProcessStartInfo("bash", """" & Path.Combine(root.FullName, "start", "start.sh") & """ " & Port & " """ & Folder & """") With {.UseShellExecute = False})
+        Dim started = DateTime.Now
+        Do
+            Try
+                If Post("Notifcationservice.asmx/HelloWorld", "{}") IsNot Nothing Then Exit Do
+            Catch ex As WebException When DateTime.Now - started < TimeSpan.FromMinutes(3)
+                Threading.Thread.Sleep(500)
+            End Try
+        Loop
+    End Sub
+
+    ''' <summary>A port that is free together with the two after it, which start.sh takes too.</summary>
+    Private Shared Function FreePorts() As Integer
+        Do
+            Dim listeners = New TcpListener() {New TcpListener(IPAddress.Loopback, 0)}
+            listeners(0).Start()
+            Dim port = CType(listeners(0).LocalEndpoint, IPEndPoint).Port
+            Try
+                listeners = {listeners(0), New TcpListener(IPAddress.Loopback, port + 1), New TcpListener(IPAddress.Loopback, port + 2)}
+                listeners(1).Start()
+                listeners(2).Start()
+                Return port
+            Catch ex As SocketException
+            Finally
+                For Each listener In listeners
+                    listener.Stop()
+                Next
+            End Try
+        Loop
+    End Function
+
+    ''' <summary>Posts JSON to an operation, keeping the session cookie between calls, and returns the answer's "d".</summary>
+    Public Function Post(ByVal operation As String, ByVal json As String) As JToken
+        Dim request = CType(WebRequest.Create("http://127.0.0.1:" & Port & "/" & operation), HttpWebRequest)
+        request.Method = "POST"
+        request.ContentType = "application/json; charset=utf-8"
+        request.CookieContainer = Cookies
+        Dim body = Encoding.UTF8.GetBytes(JToken.Parse(json).ToString())
+        Using stream = request.GetRequestStream()
+            stream.Write(body, 0, body.Length)
+        End Using
+        Using response = request.GetResponse(), reader As New StreamReader(response.GetResponseStream())
+            Return JObject.Parse(reader.ReadToEnd())("d")
+        End Using
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Process.Start("kill", "-INT " & Start.Id).WaitForExit()
+        Start.WaitForExit(30000)
+        Directory.Delete(Folder, True)
+    End Sub
+End Class
+
+<CollectionDefinition("Program")>
+Public Class ProgramCollection
+    Implements ICollectionFixture(Of Program)
+End Class
