@@ -11,10 +11,10 @@ Public MustInherit Class DataFolder
         File.WriteAllText(Path.Combine(Folder, procedure & ".json"), JToken.Parse(json).ToString())
     End Sub
 
-    ''' <summary>The parameters of the last call of a procedure (named without database or brackets), from the journal.</summary>
+    ''' <summary>The parameters of the last call of a procedure (its name after any database, schema or service), from the journal.</summary>
     Public Function LastCall(ByVal procedure As String) As JObject
         Return File.ReadAllLines(Path.Combine(Folder, "journal.jsonl")).Select(Function(line) JObject.Parse(line)).
-            Last(Function(entry) String.Equals(entry("proc").ToString().Split("."c).Last().Trim("["c, "]"c), procedure, StringComparison.OrdinalIgnoreCase))("params")
+            Last(Function(entry) String.Equals(entry("proc").ToString().Split("."c).Last().Trim("["c, "]"c), procedure.Split("."c).Last(), StringComparison.OrdinalIgnoreCase))("params")
     End Function
 
     ''' <summary>One parameter's value in the last call of a procedure.</summary>

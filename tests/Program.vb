@@ -12,6 +12,8 @@ Public Class Program
     Inherits DataFolder
     Implements IDisposable
     Public ReadOnly Port As Integer = FreePorts()
+    ''' <summary>The probe application (tests/web), served as /probe beside the program.</summary>
+    Public ReadOnly Web As String
     Private ReadOnly Start As Process
     Private ReadOnly Cookies As New CookieContainer()
 
@@ -20,7 +22,10 @@ Public Class Program
         Do Until File.Exists(Path.Combine(root.FullName, "start", "start.sh"))
             root = root.Parent
         Loop
-        Start = Process.Start(New ProcessStartInfo("bash", """" & Path.Combine(root.FullName, "start", "start.sh") & """ " & Port & " """ & Folder & """") With {.UseShellExecute = False})
+        Web = Path.Combine(root.FullName, "tests", "web")
+        Dim startInfo As New ProcessStartInfo("bash", """" & Path.Combine(root.FullName, "start", "start.sh") & """ " & Port & " """ & Folder & """") With {.UseShellExecute = False}
+        startInfo.EnvironmentVariables("START_APPLICATIONS") = "/probe:" & Web
+        Start = Process.Start(startInfo)
         Dim started = DateTime.Now
         Do
             Try
@@ -29,6 +34,7 @@ Public Class Program
                 Threading.Thread.Sleep(500)
             End Try
         Loop
+        File.Copy(Path.Combine(root.FullName, "001_SystemWebUIWebControls", "src", "start.config"), Path.Combine(Web, "start.config"), True)
     End Sub
 
     ''' <summary>A port that is free together with the two after it, which start.sh takes too.</summary>
@@ -64,6 +70,28 @@ Public Class Program
         Using response = request.GetResponse(), reader As New StreamReader(response.GetResponseStream())
             Return JObject.Parse(reader.ReadToEnd())("d")
         End Using
+    End Function
+
+    ''' <summary>What a page answered: its status, where it redirects to, and its text.</summary>
+    Public Class Reply
+        Public StatusCode As HttpStatusCode
+        Public Location As String
+        Public Text As String
+    End Class
+
+    ''' <summary>Requests a page of the probe application, keeping the given session, without following redirects.</summary>
+    Public Function Page(ByVal path As String, Optional ByVal session As CookieContainer = Nothing) As Reply
+        Dim request = CType(WebRequest.Create("http://127.0.0.1:" & Port & "/probe/" & path), HttpWebRequest)
+        request.AllowAutoRedirect = False
+        request.CookieContainer = If(session, New CookieContainer())
+        Using response = CType(request.GetResponse(), HttpWebResponse), reader As New StreamReader(response.GetResponseStream())
+            Return New Reply With {.StatusCode = response.StatusCode, .Location = response.Headers("Location"), .Text = reader.ReadToEnd()}
+        End Using
+    End Function
+
+    ''' <summary>Runs a job of the probe's handler and returns the JSON it answered.</summary>
+    Public Function Probe(ByVal job As String, Optional ByVal session As CookieContainer = Nothing) As JToken
+        Return JToken.Parse(Page("Probe.ashx?job=" & job, session).Text)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

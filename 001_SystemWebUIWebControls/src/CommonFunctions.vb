@@ -43,15 +43,30 @@ Public Class CommonFunctions
         Dim listString As New List(Of String)
         Dim ds As New DataSet()
         Dim dt As New DataTable()
-
+        DocumentService.SaveDocument(NewDocument(strDocType, intDocTypeId, intDocRefId, strFilePath, ""))
+        image.ImageUrl = strFilePath
     End Sub
 
+    ''' <summary>
+    ''' Shows the record's stored image, strFilePath being the folder it is served from, and offers
+    ''' upload when there is none and removal when there is one.
+    ''' </summary>
     Public Shared Sub ShowImage(ByVal strDocType As String, ByVal intDocRefId As Integer, ByVal strFilePath As String, ByVal image As Image, ByVal imguploadbtn As Button, ByVal imgRemoveBtn As Button)
         Dim dt As New DataTable
+        ShowImage(strDocType, intDocRefId, strFilePath, image, CType(imguploadbtn, WebControl), imgRemoveBtn)
     End Sub
 
     Public Shared Sub ShowImage(ByVal strDocType As String, ByVal intDocRefId As Integer, ByVal strFilePath As String, ByVal image As Image, ByVal imguploadbtn As ImageButton, ByVal imgRemoveBtn As ImageButton)
         Dim dt As New DataTable
+        ShowImage(strDocType, intDocRefId, strFilePath, image, CType(imguploadbtn, WebControl), imgRemoveBtn)
+    End Sub
+
+    Private Shared Sub ShowImage(ByVal strDocType As String, ByVal intDocRefId As Integer, ByVal strFilePath As String, ByVal image As Image, ByVal imguploadbtn As WebControl, ByVal imgRemoveBtn As WebControl)
+        Dim documents = New DocumentManagementService.DocumentManagementService().GetDocuments(Filter(strDocType, intDocRefId)).lstDocuments
+        Dim found As Boolean = documents IsNot Nothing AndAlso documents.Length > 0
+        image.ImageUrl = If(found, strFilePath & documents(0).Location, "")
+        imguploadbtn.Visible = Not found
+        imgRemoveBtn.Visible = found
     End Sub
 
     Public Shared Function UploadImageScript(ByVal intElementId As Integer, ByVal strDocType As String, ByVal intDocTypeId As Integer) As String
@@ -63,10 +78,36 @@ Public Class CommonFunctions
         Dim dt As New DataTable()
         Dim DocuService As New DocumentManagementService.DocumentManagementService()
         Dim intRemove As Integer = 0
-
+        Dim filterDocuments = Filter(strDocType, intDocRefId)
+        filterDocuments.DocType_Id = intDocTypeId
+        filterDocuments.DocType_IdSpecified = True
+        For Each document In If(DocuService.GetDocuments(filterDocuments).lstDocuments, {})
+            If DocuService.DeleteDocument(New DocumentManagementService.DocumentDelete With {.SrNo = document.Sr_No, .SrNoSpecified = True}).IsSuccess Then
+                intRemove += 1
+            End If
+        Next
+        If intRemove > 0 Then
+            image.ImageUrl = ""
+        End If
     End Sub
 
     Public Shared Sub SaveDocument(ByVal strDocType As String, ByVal intDocTypeId As Integer, ByVal intDocRefId As Integer, ByVal strFilePath As String, ByVal remark As String)
         Dim DocumentService As New DocumentManagementService.DocumentManagementService
+        DocumentService.SaveDocument(NewDocument(strDocType, intDocTypeId, intDocRefId, strFilePath, remark))
     End Sub
+
+    ''' <summary>
+    ''' A document of the record intDocRefId, stored under its file's name.
+    ''' </summary>
+    Private Shared Function NewDocument(ByVal strDocType As String, ByVal intDocTypeId As Integer, ByVal intDocRefId As Integer, ByVal strFilePath As String, ByVal remark As String) As DocumentManagementService.Document
+        Return New DocumentManagementService.Document With {.Doc_Type = strDocType, .DocType_Id = intDocTypeId, .DocType_IdSpecified = True, .Entity_Id = intDocRefId, .Entity_IdSpecified = True,
+            .Location = IO.Path.GetFileName(strFilePath), .Original_File_Name = IO.Path.GetFileName(strFilePath), .Remark = remark, .GUID = SessionManager.GUID, .GUIDSpecified = True}
+    End Function
+
+    ''' <summary>
+    ''' Selects the documents of one type of the record intDocRefId.
+    ''' </summary>
+    Private Shared Function Filter(ByVal strDocType As String, ByVal intDocRefId As Integer) As DocumentManagementService.DocumentFilter
+        Return New DocumentManagementService.DocumentFilter With {.strDoc_Type = strDocType, .Entity_Id = intDocRefId, .Entity_IdSpecified = True, .GUID = SessionManager.GUID, .GUIDSpecified = True}
+    End Function
 End Class

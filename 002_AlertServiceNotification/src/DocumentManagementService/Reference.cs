@@ -1395,6 +1395,30 @@ namespace DocumentManagementService {
         public DocumentManagementService() {
             this.Url = System.Configuration.ConfigurationManager.AppSettings["DocumentManagementService"];
         }
+        
+        /// <remarks/>
+        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/SaveDocument", RequestNamespace="http://tempuri.org/", ResponseNamespace="http://tempuri.org/", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
+        public DocumentResponse SaveDocument(Document document) {
+            object[] results = this.Invoke("SaveDocument", new object[] {
+                        document});
+            return ((DocumentResponse)(results[0]));
+        }
+        
+        /// <remarks/>
+        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/GetDocuments", RequestNamespace="http://tempuri.org/", ResponseNamespace="http://tempuri.org/", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
+        public DocumentResponse GetDocuments(DocumentFilter filter) {
+            object[] results = this.Invoke("GetDocuments", new object[] {
+                        filter});
+            return ((DocumentResponse)(results[0]));
+        }
+        
+        /// <remarks/>
+        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/DeleteDocument", RequestNamespace="http://tempuri.org/", ResponseNamespace="http://tempuri.org/", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
+        public DocumentDeleteResponse DeleteDocument(DocumentDelete document) {
+            object[] results = this.Invoke("DeleteDocument", new object[] {
+                        document});
+            return ((DocumentDeleteResponse)(results[0]));
+        }
     }
 }
 

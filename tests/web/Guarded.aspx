@@ -1,0 +1,1 @@
+<%@ Page Inherits="System.Web.UI.WebControls.PageBase" AutoEventWireup="true" %><%= Session["UserId"] %>|<%= Session["Modules"] %>|<%= Session["LogID"] %>|<%= Session["RoleName"] %>|<%= System.Web.UI.WebControls.SessionManager.GUID %>
