@@ -153,6 +153,27 @@ Public Class PageHelperTests
     End Sub
 
     <Fact>
+    Public Sub CommonFunctions_ShowTheUnsavedImageAndClearTheFormsTextBoxes()
+        Dim images As New DataTable("Image")
+        images.Columns.Add("Doc_Id", GetType(Integer))
+        images.Columns.Add("Location")
+        images.Rows.Add(31, "old.jpg")
+        images.Rows.Add(0, "new.jpg")
+        Dim xml As New StringWriter()
+        images.WriteXml(xml)
+        Assert.Equal("new.jpg", App.Probe("SetImageName&session.ImageXMLTable=" & Uri.EscapeDataString(xml.ToString())).ToString())
+        Assert.Equal({"", "", "Mr"}, App.Probe("ClearControl").Select(Function(t) t.ToString()).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub CheckBoxListWithClientValues_RendersEachItemsValue()
+        Dim html = App.Probe("CheckBoxList").ToString()
+        Assert.Contains("value=""1""", html)
+        Assert.Matches("value=""2""[^>]*checked|checked[^>]*value=""2""", html)
+        Assert.Contains(">Blue Bay</label>", html)
+    End Sub
+
+    <Fact>
     Public Sub Loggers_WriteToTheApplicationsLog()
         Dim logs = App.Probe("Log&session.username=ravi&text=saved%20enquiry").Select(Function(l) l.ToString()).ToArray()
         Assert.Contains(logs, Function(l) l.Contains(" FENDETORLog.log: ") AndAlso l.Contains(" __ ravi : saved enquiry"))

@@ -3,6 +3,7 @@ Imports System.Web
 Imports System.Web.Hosting
 Imports System.Web.Security
 Imports System.Web.SessionState
+Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports Newtonsoft.Json
 
@@ -106,6 +107,26 @@ Public Class Probe
                     Case "SaveDocument" : CommonFunctions.SaveDocument("Agreement", 4, 105, "/uploads/agreement.pdf", "signed")
                 End Select
                 Return New With {.ImageUrl = image.ImageUrl, .Upload = upload.Visible, .Remove = remove.Visible}
+            Case "SetImageName"
+                Dim label As New Label()
+                CommonFunctions.SetImageName(label)
+                Return label.Text
+            Case "ClearControl"
+                Dim page As New Page(), form As New Panel(), inner As New Panel()
+                page.Controls.Add(form)
+                form.Controls.Add(New TextBox With {.ID = "name", .Text = "Ravi"})
+                form.Controls.Add(inner)
+                inner.Controls.Add(New TextBox With {.ID = "mobile", .Text = "9800000001"})
+                inner.Controls.Add(New Label With {.ID = "title", .Text = "Mr"})
+                CommonFunctions.ClearControl(page.Controls)
+                Return {CType(form.Controls(0), TextBox).Text, CType(inner.Controls(0), TextBox).Text, CType(inner.Controls(1), Label).Text}
+            Case "CheckBoxList"
+                Dim list As New CheckBoxListWithClientValues With {.ID = "projects", .Page = New FormlessPage()}
+                list.Items.Add(New ListItem("Green Acres", "1"))
+                list.Items.Add(New ListItem("Blue Bay", "2") With {.Selected = True})
+                Dim html As New IO.StringWriter()
+                list.RenderControl(New UI.HtmlTextWriter(html))
+                Return html.ToString()
             Case "Log"
                 Logger.GetInstance.WriteToFile(q("text"))
                 FENDETORLogger.GetInstance.WriteToFile(q("text"))
@@ -113,6 +134,17 @@ Public Class Probe
         End Select
         Return "unknown job"
     End Function
+
+    ''' <summary>Renders controls alone, outside a server form and the page's own rendering.</summary>
+    Private Class FormlessPage
+        Inherits Page
+        Public Sub New()
+            EnableEventValidation = False
+        End Sub
+
+        Public Overrides Sub VerifyRenderingInServerForm(ByVal control As Control)
+        End Sub
+    End Class
 
     Private Shared Function Consumption(ByVal budgetId As Integer, ByVal amount As Decimal) As EntityFramework.BudgetConsumeRecovery
         Return New EntityFramework.BudgetConsumeRecovery With {.Ref_Type = EntityFramework.BudgetRefType.SourceBILL, .Ref_Id = 55, .Remark = "bill B-17", .UserName = "ravi", .CompName = "PC1", .WB_Id = budgetId, .Amount = amount}
