@@ -1,3 +1,4 @@
+// Stand-in of the product's BudgetServices web service, which cannot be had here (see Procedure.cs and README.md).
 using System;
 using System.Data;
 using System.Linq;

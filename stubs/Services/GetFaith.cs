@@ -1,3 +1,4 @@
+// Stand-in of the product's GetFaith web service, which cannot be had here (see Procedure.cs and README.md).
 using System.Web.Services;
 
 namespace Services
