@@ -11,7 +11,7 @@ Public Class InventoryDLTests
     End Sub
 
     ''' <summary>A unit row as the unit procedures answer it; sold units carry the sale columns.</summary>
-    Private Shared Function UnitRow(ByVal id As Integer, ByVal name As String, ByVal building As Integer, ByVal wing As Integer, ByVal customer As String) As String
+    Friend Shared Function UnitRow(ByVal id As Integer, ByVal name As String, ByVal building As Integer, ByVal wing As Integer, ByVal customer As String) As String
         Return "{'Iunitno':" & id & ",'Unitno':'" & name & "','projno':1,'Unittypeno':2,'Buildno':" & building & ",'Floor':1,'Area_1':650.5,'Area_2':0,'Area_3':0," &
             "'Rate_1':5500,'Rate_2':0,'Rate_3':0,'Area_4':0,'Area_5':0,'Area_6':0,'Area_7':0,'Rate_4':0,'Amenities':'Gym','Tag':'','Rooms_Id':2,'Carpet_Area':500," &
             "'wingno':" & wing & ",'DISPLAYSEQNO':1,'UnitCat_Id':null,'Unit_Status':1,'Sanction_Status':1," &

@@ -57,19 +57,9 @@ Public Class Program
         Loop
     End Function
 
-    ''' <summary>Posts JSON to an operation, keeping the session cookie between calls, and returns the answer's "d".</summary>
-    Public Function Post(ByVal operation As String, ByVal json As String) As JToken
-        Dim request = CType(WebRequest.Create("http://127.0.0.1:" & Port & "/" & operation), HttpWebRequest)
-        request.Method = "POST"
-        request.ContentType = "application/json; charset=utf-8"
-        request.CookieContainer = Cookies
-        Dim body = Encoding.UTF8.GetBytes(JToken.Parse(json).ToString())
-        Using stream = request.GetRequestStream()
-            stream.Write(body, 0, body.Length)
-        End Using
-        Using response = request.GetResponse(), reader As New StreamReader(response.GetResponseStream())
-            Return JObject.Parse(reader.ReadToEnd())("d")
-        End Using
+    ''' <summary>Posts JSON to an operation, keeping the session cookie between calls (or the given session), and returns the answer's "d".</summary>
+    Public Function Post(ByVal operation As String, ByVal json As String, Optional ByVal session As CookieContainer = Nothing) As JToken
+        Return JObject.Parse(Send(operation, json, If(session, Cookies)).Text)("d")
     End Function
 
     ''' <summary>What a page answered: its status, where it redirects to, and its text.</summary>
@@ -81,9 +71,22 @@ Public Class Program
 
     ''' <summary>Requests a page of the probe application, keeping the given session, without following redirects.</summary>
     Public Function Page(ByVal path As String, Optional ByVal session As CookieContainer = Nothing) As Reply
-        Dim request = CType(WebRequest.Create("http://127.0.0.1:" & Port & "/probe/" & path), HttpWebRequest)
+        Return Send("probe/" & path, Nothing, If(session, New CookieContainer()))
+    End Function
+
+    ''' <summary>Requests a path of the program, posting JSON when given, without following redirects.</summary>
+    Public Function Send(ByVal path As String, ByVal json As String, ByVal session As CookieContainer) As Reply
+        Dim request = CType(WebRequest.Create("http://127.0.0.1:" & Port & "/" & path), HttpWebRequest)
         request.AllowAutoRedirect = False
-        request.CookieContainer = If(session, New CookieContainer())
+        request.CookieContainer = session
+        If json IsNot Nothing Then
+            request.Method = "POST"
+            request.ContentType = "application/json; charset=utf-8"
+            Dim body = Encoding.UTF8.GetBytes(JToken.Parse(json).ToString())
+            Using stream = request.GetRequestStream()
+                stream.Write(body, 0, body.Length)
+            End Using
+        End If
         Using response = CType(request.GetResponse(), HttpWebResponse), reader As New StreamReader(response.GetResponseStream())
             Return New Reply With {.StatusCode = response.StatusCode, .Location = response.Headers("Location"), .Text = reader.ReadToEnd()}
         End Using

@@ -1,0 +1,1 @@
+<%@ WebService Class="System.Web.UI.WebControls.CommonService" %>
