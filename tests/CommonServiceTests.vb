@@ -56,7 +56,7 @@ Public Class CommonServiceTests
             ({"GetEnquirySummaryDashboard", "{" & Dates & "}", "SP_Web_GetEnquirySummaryDashboard"}), ({"GetStageWiseSummaryDashboard", "{" & Dates & "}", "SP_Web_GetStageWiseSummaryDashboard"}),
             ({"GetClosedEnquiriesDashboard", "{" & Dates & "}", "SP_Web_GetClosedEnquiriesDashboard"}), ({"GetProjectWiseSiteVisitDashboard", "{" & Dates & "}", "SP_Web_GetProjectWiseSiteVisitDashboard"}),
             ({"GetTotalEnquiriesDashboard", "{" & Dates & "}", "SP_Web_GetTotalEnquiriesDashboard"}), ({"GetEmployeeWiseEnquiriesDashboard", "{" & Dates & "}", "SP_Web_GetEmployeeWiseEnquiriesDashboard"})})
-        Assert.Equal("2026-12-31T00:00:00", App.LastCall("SP_Web_GetEmployeeWiseEnquiriesDashboard")("@To_Date").ToString(Newtonsoft.Json.Formatting.None).Trim(""""c))
+        Assert.Equal(New Date(2026, 12, 31), App.Sent("SP_Web_GetEmployeeWiseEnquiriesDashboard", "@To_Date"))
         Assert.Equal(7L, App.Sent("SP_Web_GetEmployeeWiseEnquiriesDashboard", "@Emp_id"))
     End Sub
 
