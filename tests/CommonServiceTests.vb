@@ -24,6 +24,11 @@ Public Class CommonServiceTests
         Return JToken.Parse(Post(operation, args, session).ToString())
     End Function
 
+    ''' <summary>The items of an answered list, each as its fields' values joined by spaces, joined by ";".</summary>
+    Private Shared Function Items(ByVal list As JToken, ByVal ParamArray fields As String()) As String
+        Return String.Join(";", list.Select(Function(item) String.Join(" ", fields.Select(Function(f) item(f).ToString()))))
+    End Function
+
     ''' <summary>A session signed in by a page of the probe application.</summary>
     Private Function SignedIn() As CookieContainer
         Dim session As New CookieContainer()
@@ -204,20 +209,19 @@ Public Class CommonServiceTests
         App.Answer("SP_Web_GetTowerList", "[[{'Bldg':'Tower A','Bldg_Id':2}]]")
         App.Answer("SP_Web_Get_UnitTypeList", "[[{'UnitCat_Name':'2 BHK','UnitCat_No':3}]]")
         App.Answer("SP_Web_Get_FloorList", "[[{'FLOOR':'1st','Floor_Id':1},{'FLOOR':'none','Floor_Id':null}]]")
-        Assert.Equal("2 Tower A", String.Join(";", Post("GetTowerList", "{'ProjectId':'1'}").Select(Function(t) t("Id").ToString() & " " & t("Bldg").ToString())))
-        Assert.Equal("3 2 BHK", String.Join(";", Post("GetTypeList", "{'ProjectId':'1'}").Select(Function(t) t("Id").ToString() & " " & t("Type").ToString())))
-        Assert.Equal("1 1st", String.Join(";", Post("GetFloorList", "{'ProjectId':'1'}").Select(Function(t) t("Id").ToString() & " " & t("Floor").ToString())))
+        Assert.Equal("2 Tower A", Items(Post("GetTowerList", "{'ProjectId':'1'}"), "Id", "Bldg"))
+        Assert.Equal("3 2 BHK", Items(Post("GetTypeList", "{'ProjectId':'1'}"), "Id", "Type"))
+        Assert.Equal("1 1st", Items(Post("GetFloorList", "{'ProjectId':'1'}"), "Id", "Floor"))
         AnswersEach({({"GetPreferredUnits", "{'intUnitNo':11}", "SP_Web_GetPreferredUnits"}), ({"GetBuildingByProjectID", "{'projno':1}", "SP_Web_GetBuildingsForProject"})})
         App.Answer("SP_Web_GetProjectListforSales", "[[{'Projno':1,'ProjNm':'Green Park','UserId':'u1'},{'Projno':2,'ProjNm':'Lake View','UserId':'u2'}]]")
-        Assert.Equal("1 Green Park", String.Join(";", Post("GetProjectList", "{}", SignedIn()).Select(Function(p) p("Id").ToString() & " " & p("Name").ToString())))
+        Assert.Equal("1 Green Park", Items(Post("GetProjectList", "{}", SignedIn()), "Id", "Name"))
 
         App.Answer("SP_Web_GetProjectList", "[[{'Projno':1,'ProjNm':'Green Park'}]]")
         App.Answer("SP_Web_GetBuildingListProjectwise", "[[{'Bldg_Id':2,'Bldg':'Tower A','ProjNo':1,'Land_Area':1200.5,'Builtup_Area':null,'Govt_Rate':3000,'Building_Type':1}]]")
         App.Answer("SP_Web_GetWingBuidingwise", "[[{'Wing_no':3,'Wing':'North','Proj_no':1,'Bldg_No':2,'Status':1}]]")
         App.Answer("Sp_Web_GetUnitWingWise", "[[" & InventoryDLTests.UnitRow(11, "A-101", 2, 3, "Ravi") & "]]")
         App.Answer("Sp_Web_GetUnitBuildingWise", "[[" & InventoryDLTests.UnitRow(12, "A-102", 2, 3, Nothing) & "]]")
-        Dim tree = Function(node As String) String.Join(";", Post("GetAllData", "{'intProject':1,'intBuildig':2,'intWing':3,'intUnit':0,'NodeType':'" & node & "','strProject':'','strBuilding':'','strWing':''}").
-            Select(Function(n) n("Id").ToString() & " " & n("Name").ToString() & " " & n("ParentId").ToString()))
+        Dim tree = Function(node As String) Items(Post("GetAllData", "{'intProject':1,'intBuildig':2,'intWing':3,'intUnit':0,'NodeType':'" & node & "','strProject':'','strBuilding':'','strWing':''}"), "Id", "Name", "ParentId")
         Assert.Equal("Proj_1 Green Park 0", tree("0"))
         Assert.Equal("Bldg_2 Tower A Proj_1", tree("Project"))
         Assert.Equal("Wing_3 North Bldg_2;Unit_12 A-102 Bldg_2", tree("Building"))
@@ -239,7 +243,8 @@ Public Class CommonServiceTests
         Assert.Equal("NO CALL", Post("GetMCube", "{'intEnquiryID':'1','agentNumber':'9800000002'}").ToString())
         App.Answer("SP_Web_CallCenter_CheckCall", "[[{'Physical_No':'9800000001','Call_Id':'c2','Customer_No':'9876543210'}]]")
         Dim check = Function(callId As String, physical As String) PostJson("GetCallDetails", "{'Physical_No':'" & physical & "','Current_Call_Id':'" & callId & "'}")
-        Assert.Equal({"true", "9876543210", "c2"}, {"IsSucess", "Customer_No", "Call_Id"}.Select(Function(k) check("c1", "9800000001")(k).ToString()))
+        Dim newCall = check("c1", "9800000001")
+        Assert.Equal({"true", "9876543210", "c2"}, {"IsSucess", "Customer_No", "Call_Id"}.Select(Function(k) newCall(k).ToString()))
         Assert.Equal("Same  CALL", check("c2", "9800000001")("ClientMessage").ToString())
         Assert.Equal("NO CALL", check("c1", "9800000002")("ClientMessage").ToString())
     End Sub
