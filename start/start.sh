@@ -21,11 +21,11 @@ if [ ! -f "$app/bin/SystemWebUIWebControls.dll" ] || [ ! -f "$services/bin/Servi
 fi
 
 run=$(mktemp -d)
-mkdir -p "$data"
+mkdir -p "$data/recordings"
 sqlserver="<add key=\"SqlServer\" value=\"Data Source=127.0.0.1,$sqlport;Initial Catalog=highriseSales;User ID=sa;Password=standin\" />"
 echo "<appSettings>$sqlserver</appSettings>" > "$services/start.config"
 {
-    echo "<appSettings>$sqlserver"
+    echo "<appSettings>$sqlserver<add key=\"AudiofilePath\" value=\"$data/recordings/\" />"
     for service in AdminConfigService UserRightService ErrorLogService BudgetServices DocumentManagementService GetFaith; do
         echo "<add key=\"$service\" value=\"http://127.0.0.1:$port/services/$service.asmx\" />"
     done

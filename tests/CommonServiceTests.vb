@@ -264,18 +264,30 @@ Public Class CommonServiceTests
     End Sub
 
     <Fact>
-    Public Sub AnIncomingCallRecordFromAKnownCallerSavesAPhoneFollowupAndReopensTheClosedEnquiry()
+    Public Sub AnIncomingCallRecordFromAKnownCallerSavesAPhoneFollowupAndReopensTheClosedEnquiryAndKeepsTheRecording()
+        Dim recording As New HttpListener()
+        Dim url = "http://127.0.0.1:" & Program.FreePorts() & "/"
+        recording.Prefixes.Add(url)
+        recording.Start()
+        recording.BeginGetContext(Sub(result)
+                                      Dim context = recording.EndGetContext(result)
+                                      context.Response.OutputStream.Write({1, 2, 3}, 0, 3)
+                                      context.Response.Close()
+                                  End Sub, Nothing)
         App.Answer("SP_Web_GetVirtualNumberDetails", "[[{'Virtual_Number':'2240000000','SourceID':6,'Source_ProjectId':1}]]")
         App.Answer("SP_Web_GetEnquiryContactNoWise", "[[{'No':'02212345678','Enquiry_id':12,'Name':'Ravi','Booked':'C'}]]")
         App.Answer("SP_Web_get_Knowlarity_Temp_CDR", "[[{'uuid':'u-1'}]]")
         App.Answer("SP_GetFollowupMode", "[[{'FollowUp_Mode':'Visit','Followup_Mode_Id':5},{'FollowUp_Mode':'Phone call','Followup_Mode_Id':4}]]")
         App.Answer("SP_Enquiryfollowup_Insert", "[[{'NewID':30}]]")
         Dim record = Post("GetKnowlarityData", "{'intEnquiryID':'0','JSONData':'{""Call_Type"":""Incoming"",""dispnumber"":""+912240000000"",""caller_id"":""+912212345678"",""uuid"":""u-2""," &
-            """resource_url"":""http://127.0.0.1/1.mp3"",""start_time"":""2026-12-01 10:00:00"",""end_time"":""2026-12-01 10:05:00"",""call_duration"":300,""destination"":""9800000001"",""timezone_offset"":""+05:30""}'}")(0)
-        Assert.Equal({"12", "Incoming", "http://127.0.0.1/1.mp3"}, {record("endId"), record("EventType"), record("resource_url")}.Select(Function(v) v.ToString()))
+            """resource_url"":""" & url & "1.mp3"",""start_time"":""2026-12-01 10:00:00"",""end_time"":""2026-12-01 10:05:00"",""call_duration"":300,""destination"":""9800000001"",""timezone_offset"":""+05:30""}'}")(0)
+        recording.Close()
+        Assert.Equal({"12", "Incoming", url & "1.mp3"}, {record("endId"), record("EventType"), record("resource_url")}.Select(Function(v) v.ToString()))
         Assert.Equal(4L, App.Sent("SP_Enquiryfollowup_Insert", "@Followup_Mode_Id"))
         Assert.Equal(12L, App.Sent("SP_Enquiry_Open", "@Enquiry_id"))
         Assert.Equal({"30", "12", "u-2"}, {"@Followup_id", "@Enquiry_id", "@uuid"}.Select(Function(p) App.Sent("SP_Knowlarity_Temp_CDR_Insert", p).ToString()))
+        Dim saved = Path.Combine(App.Folder, "recordings", CStr(App.Sent("SP_Knowlarity_Temp_CDR_Insert", "@Recording_url")))
+        Assert.Equal({CByte(1), CByte(2), CByte(3)}, File.ReadAllBytes(saved))
     End Sub
 
     <Fact>

@@ -61,7 +61,8 @@ Public Class InventoryDLTests
         Assert.Equal("Y", Db.Sent("SP_updateSoldAndUnsoldUnit", "@flagReallocateRec"))
         Assert.Equal(1, dl.DeleteUnit(11))
         Assert.Equal(1, dl.DeleteUnitCategory(3))
-        Assert.Equal(1, dl.DeleteRemark())
+        Assert.Equal(1, dl.DeleteRemark(New SaleUnitDefination With {.RefrenceID = 11}))
+        Assert.Equal(11L, Db.Sent("SP_Remark_Details_Delete", "@REF_ID"))
     End Sub
 
     <Fact>

@@ -147,8 +147,8 @@ Public Class ListDLTests
     <Fact>
     Public Sub AdvertismentDL_KeepsTheSourcesOfInformation()
         Dim dl As New AdvertismentDL()
-        Db.Answer("SP_Source_InsertUpdate", "[[{'sourceId':21}]]")
-        Assert.Equal(21, dl.InsertUpdateRecord(New Dictionary(Of String, Object) From {{"@Source", "Daily News"}, {"@sourceId", 0}}, New List(Of String) From {"@sourceId"}))
+        Db.Answer("SP_Source_InsertUpdate", "[[{'Source_id':21}]]")
+        Assert.Equal(21, dl.InsertUpdateRecord(New Dictionary(Of String, Object) From {{"@Source", "Daily News"}, {"@Source_id", 0}}, New List(Of String) From {"@Source_id"}))
         Db.Answer("Sp_GetAllSource", "[[{'Source':'Daily News','GUID':5}]]")
         Assert.Equal({"Daily News"}, Values(dl.GetAllSource(New Dictionary(Of String, Object) From {{"@GUID", 5}}), "Source"))
         Db.Answer("SP_GetMasterForAdvertisment", "[[{'Publication':'Daily News'}],[{'Media':'Print'}]]")

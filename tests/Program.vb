@@ -38,7 +38,7 @@ Public Class Program
     End Sub
 
     ''' <summary>A port that is free together with the two after it, which start.sh takes too.</summary>
-    Private Shared Function FreePorts() As Integer
+    Friend Shared Function FreePorts() As Integer
         Do
             Dim listeners = New TcpListener() {New TcpListener(IPAddress.Loopback, 0)}
             listeners(0).Start()

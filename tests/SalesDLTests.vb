@@ -61,6 +61,8 @@ Public Class SalesDLTests
         Assert.Equal({"Ravi"}, Values(pending, "Enquiry"))
         Assert.Equal("0", Db.Sent("SP_Web_Get_Pending_FollowupsNew", "@AssignedEmployeeID"))
         Assert.Equal("2,3", Db.Sent("SP_Web_Get_Pending_FollowupsNew", "@EnquiryStageID"))
+        Assert.Equal({"Ravi"}, Values(dl.GetPendingFollowupDetails(Date.MinValue, Date.MinValue, 1, 5), "Enquiry"))
+        Assert.Null(Db.Sent("SP_Web_Get_Pending_FollowupsNew", "@FromFollowUpDate"))
         Assert.Equal(1, dl.AddFollowupSwitching(7, 8, 77))
         Assert.Equal(1, dl.UpdateFollowupSwitching(1, 77, 8))
         Assert.Equal(8L, Db.Sent("SP_Web_FollowupSwitching_Update", "@empid"))

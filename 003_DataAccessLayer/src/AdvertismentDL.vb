@@ -6,7 +6,7 @@ Public Class AdvertismentDL
 
     Public Function InsertUpdateRecord(ByVal params As System.Collections.Generic.Dictionary(Of String, Object), ByVal outparams As System.Collections.Generic.List(Of String)) As Integer
         Dim intReturn As Integer = mobjSQLHelper.ExecuteStoredProcedure("SP_Source_InsertUpdate", params, outparams)
-        Return CInt(params("@sourceId"))
+        Return CInt(params("@Source_id"))
     End Function
 
     Public Function DeleteRecord(ByVal params As System.Collections.Generic.Dictionary(Of String, Object)) As Integer

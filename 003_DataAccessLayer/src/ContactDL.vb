@@ -310,10 +310,10 @@ Public Class ContactDL
         Dim sqlHelper As SqlHelper
         Dim result As DataSet
         parameters = New Dictionary(Of String, Object)
-        parameters.Add("@", contactTypeId)
+        parameters.Add("@id", contactTypeId)
         Dim check As Boolean = False
         result = New DataSet
-        storedProcedureName = ""
+        storedProcedureName = "TELDAREXAdmin..SP_Web_ContactTypeIsUsed"
         sqlHelper = New SqlHelper
         result = sqlHelper.GetMultipleResultSets(storedProcedureName, parameters)
         If IsNothing(result) = False Then

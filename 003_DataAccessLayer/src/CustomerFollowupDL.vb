@@ -136,16 +136,16 @@ Public Class CustomerFollowupDL
         objParamArray.Add("@EnquiryAge", strEnquiryAge)
         objParamArray.Add("@FollowupAge", strFollowupAge)
         objParamArray.Add("@FollowupType", strFollowupType)
-        ' Date.MinValue skips the text round trip and is sent as it is. Other dates are turned
+        ' Date.MinValue means no date and is sent as NULL. Other dates are turned
         ' into text and parsed back using the current culture, so only what that culture's date
         ' and time format shows survives the trip.
         If fromDate = Date.MinValue Then
-            objParamArray.Add("@FromFollowUpDate", fromDate)
+            objParamArray.Add("@FromFollowUpDate", DBNull.Value)
         Else
             objParamArray.Add("@FromFollowUpDate", Convert.ToDateTime(Trim(CStr(fromDate))))
         End If
         If toDate = Date.MinValue Then
-            objParamArray.Add("@ToFollowUpDate", toDate)
+            objParamArray.Add("@ToFollowUpDate", DBNull.Value)
         Else
             objParamArray.Add("@ToFollowUpDate", Convert.ToDateTime(Trim(CStr(toDate))))
         End If

@@ -204,9 +204,9 @@ Public Class SaleUnitDefinationDL
         Return dtTable.Tables(0)
     End Function
 
-    Public Function DeleteRemark() As Integer
+    Public Function DeleteRemark(ByVal objSalesUnit As SaleUnitDefination) As Integer
         Dim parameters As New Dictionary(Of String, Object)
-        parameters.Add("@REF_ID", SaleUnitDefinationEntity.RefrenceID)
+        parameters.Add("@REF_ID", objSalesUnit.RefrenceID)
 
         Dim strCommand As String = "SP_Remark_Details_Delete"
         Return objDataAccessLayer.ExecuteStoredProcedure(strCommand, parameters, Nothing)
