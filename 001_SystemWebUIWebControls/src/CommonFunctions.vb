@@ -64,7 +64,11 @@ Public Class CommonFunctions
     Private Shared Sub ShowImage(ByVal strDocType As String, ByVal intDocRefId As Integer, ByVal strFilePath As String, ByVal image As Image, ByVal imguploadbtn As WebControl, ByVal imgRemoveBtn As WebControl)
         Dim documents = New DocumentManagementService.DocumentManagementService().GetDocuments(Filter(strDocType, intDocRefId)).lstDocuments
         Dim found As Boolean = documents IsNot Nothing AndAlso documents.Length > 0
-        image.ImageUrl = If(found, strFilePath & documents(0).Location, "")
+        If found Then
+            image.ImageUrl = strFilePath & documents(0).Location
+        Else
+            image.ImageUrl = ""
+        End If
         imguploadbtn.Visible = Not found
         imgRemoveBtn.Visible = found
     End Sub
@@ -81,11 +85,17 @@ Public Class CommonFunctions
         Dim filterDocuments = Filter(strDocType, intDocRefId)
         filterDocuments.DocType_Id = intDocTypeId
         filterDocuments.DocType_IdSpecified = True
-        For Each document In If(DocuService.GetDocuments(filterDocuments).lstDocuments, {})
-            If DocuService.DeleteDocument(New DocumentManagementService.DocumentDelete With {.SrNo = document.Sr_No, .SrNoSpecified = True}).IsSuccess Then
-                intRemove += 1
-            End If
-        Next
+        Dim documents = DocuService.GetDocuments(filterDocuments).lstDocuments
+        If documents IsNot Nothing Then
+            For Each document In documents
+                Dim objDelete As New DocumentManagementService.DocumentDelete
+                objDelete.SrNo = document.Sr_No
+                objDelete.SrNoSpecified = True
+                If DocuService.DeleteDocument(objDelete).IsSuccess Then
+                    intRemove += 1
+                End If
+            Next
+        End If
         If intRemove > 0 Then
             image.ImageUrl = ""
         End If
@@ -100,14 +110,30 @@ Public Class CommonFunctions
     ''' A document of the record intDocRefId, stored under its file's name.
     ''' </summary>
     Private Shared Function NewDocument(ByVal strDocType As String, ByVal intDocTypeId As Integer, ByVal intDocRefId As Integer, ByVal strFilePath As String, ByVal remark As String) As DocumentManagementService.Document
-        Return New DocumentManagementService.Document With {.Doc_Type = strDocType, .DocType_Id = intDocTypeId, .DocType_IdSpecified = True, .Entity_Id = intDocRefId, .Entity_IdSpecified = True,
-            .Location = IO.Path.GetFileName(strFilePath), .Original_File_Name = IO.Path.GetFileName(strFilePath), .Remark = remark, .GUID = SessionManager.GUID, .GUIDSpecified = True}
+        Dim objDocument As New DocumentManagementService.Document
+        objDocument.Doc_Type = strDocType
+        objDocument.DocType_Id = intDocTypeId
+        objDocument.DocType_IdSpecified = True
+        objDocument.Entity_Id = intDocRefId
+        objDocument.Entity_IdSpecified = True
+        objDocument.Location = IO.Path.GetFileName(strFilePath)
+        objDocument.Original_File_Name = IO.Path.GetFileName(strFilePath)
+        objDocument.Remark = remark
+        objDocument.GUID = SessionManager.GUID
+        objDocument.GUIDSpecified = True
+        Return objDocument
     End Function
 
     ''' <summary>
     ''' Selects the documents of one type of the record intDocRefId.
     ''' </summary>
     Private Shared Function Filter(ByVal strDocType As String, ByVal intDocRefId As Integer) As DocumentManagementService.DocumentFilter
-        Return New DocumentManagementService.DocumentFilter With {.strDoc_Type = strDocType, .Entity_Id = intDocRefId, .Entity_IdSpecified = True, .GUID = SessionManager.GUID, .GUIDSpecified = True}
+        Dim objFilter As New DocumentManagementService.DocumentFilter
+        objFilter.strDoc_Type = strDocType
+        objFilter.Entity_Id = intDocRefId
+        objFilter.Entity_IdSpecified = True
+        objFilter.GUID = SessionManager.GUID
+        objFilter.GUIDSpecified = True
+        Return objFilter
     End Function
 End Class

@@ -644,7 +644,9 @@ Public Class CommonService
     Public Function DeleteCampaign(ByVal CampaignId As String) As String
         Dim BL1 As New DataAccessLayer.MediaTransactionDL
         Dim BL2 As New DataAccessLayer.EmployeeDL
-        CampaignId = BL1.DeleteCampaign(New Dictionary(Of String, Object) From {{"@CampaignId", CampaignId}})
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@CampaignId", CampaignId)
+        CampaignId = BL1.DeleteCampaign(params)
         If CampaignId = "1" Then
             Return CampaignId
         Else
@@ -655,7 +657,10 @@ Public Class CommonService
     Public Function DeleteMediaGroup(ByVal CampaignId As String, ByVal MediaGroupId As String) As String
         Dim BL1 As New DataAccessLayer.MediaTransactionDL
         Dim BL2 As New DataAccessLayer.EmployeeDL
-        MediaGroupId = BL1.DeleteMediaGroup(New Dictionary(Of String, Object) From {{"@CampaignId", CampaignId}, {"@MediaGroupId", MediaGroupId}})
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@CampaignId", CampaignId)
+        params.Add("@MediaGroupId", MediaGroupId)
+        MediaGroupId = BL1.DeleteMediaGroup(params)
         If MediaGroupId = "1" Then
             Return MediaGroupId
         Else
@@ -667,7 +672,11 @@ Public Class CommonService
     Public Function DeleteMedia(ByVal CampaignId As String, ByVal MediaGroupId As String, ByVal MediaId As String) As String
         Dim BL1 As New DataAccessLayer.MediaTransactionDL
         Dim BL2 As New DataAccessLayer.EmployeeDL
-        MediaId = BL1.DeleteMedia(New Dictionary(Of String, Object) From {{"@CampaignId", CampaignId}, {"@MediaGroupId", MediaGroupId}, {"@MediaId", MediaId}})
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@CampaignId", CampaignId)
+        params.Add("@MediaGroupId", MediaGroupId)
+        params.Add("@MediaId", MediaId)
+        MediaId = BL1.DeleteMedia(params)
         If MediaId = "1" Then
             Return MediaId
         Else
@@ -678,7 +687,11 @@ Public Class CommonService
     Public Function DeleteSource(ByVal SourceId As String, ByVal MediaGroupId As String, ByVal MediaId As String) As String
         Dim BL1 As New DataAccessLayer.MediaTransactionDL
         Dim BL2 As New DataAccessLayer.EmployeeDL
-        SourceId = BL1.DeleteSource(New Dictionary(Of String, Object) From {{"@SourceId", SourceId}, {"@MediaGroupId", MediaGroupId}, {"@MediaId", MediaId}})
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@SourceId", SourceId)
+        params.Add("@MediaGroupId", MediaGroupId)
+        params.Add("@MediaId", MediaId)
+        SourceId = BL1.DeleteSource(params)
         If SourceId = "1" Then
             Return SourceId
         Else
@@ -871,7 +884,7 @@ Public Class CommonService
     Public Function GetProjectList() As CompayModel()
         Dim objMaster As New DataAccessLayer.ProjectDL
         Dim arrProject As New List(Of CompayModel)
-        Dim obList As List(Of EntityFramework.Project) = objMaster.GetProjectListRolewise(HttpContext.Current.Session("UserId"), SessionManager.GUID).Rows.Cast(Of DataRow)().Select(Function(r) New EntityFramework.Project With {.ProjectNumber = r("Projno"), .ProjectName = r("ProjNm")}).ToList()
+        Dim obList As List(Of EntityFramework.Project) = objMaster.ProjectEntities(objMaster.GetProjectListRolewise(HttpContext.Current.Session("UserId"), SessionManager.GUID))
         Dim ob As CompayModel
         For Each dr As EntityFramework.Project In obList
             ob = New CompayModel

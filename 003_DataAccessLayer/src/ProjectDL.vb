@@ -43,13 +43,23 @@ Public Class ProjectDL
     ''' </summary>
     Public ReadOnly Property ProjectListEntity() As List(Of EntityFramework.Project)
         Get
-            Dim lstProject As New List(Of EntityFramework.Project)
-            For Each dr As DataRow In GetProjectListNew().Tables(0).Rows
-                lstProject.Add(New EntityFramework.Project With {.ProjectNumber = dr("Projno"), .ProjectName = dr("ProjNm")})
-            Next
-            Return lstProject
+            Return ProjectEntities(GetProjectListNew().Tables(0))
         End Get
     End Property
+
+    ''' <summary>
+    ''' The projects of a project list, one per row (Projno, ProjNm).
+    ''' </summary>
+    Public Function ProjectEntities(ByVal dtProject As DataTable) As List(Of EntityFramework.Project)
+        Dim lstProject As New List(Of EntityFramework.Project)
+        For Each dr As DataRow In dtProject.Rows
+            Dim objProject As New EntityFramework.Project
+            objProject.ProjectNumber = dr("Projno")
+            objProject.ProjectName = dr("ProjNm")
+            lstProject.Add(objProject)
+        Next
+        Return lstProject
+    End Function
 #End Region
 
 #Region "Get SMS Template :"
