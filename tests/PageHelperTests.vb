@@ -87,18 +87,18 @@ Public Class PageHelperTests
     End Sub
 
     <Fact>
-    Public Sub Licence_IsRefusedByTheLicenceServiceAndReadFromTheDatabase()
+    Public Sub Licence_IsRefusedByTheLicenceServiceAndNotReadForAKeyWithNoActivation()
         App.Answer("SP_Web_License_Usage_Type1", "[[{'License_Key':'KEY-2'}],[{'License_Key':'KEY-2'}]]")
         App.Answer("SP_Web_License_Usage_Type2", "[[{'License_Key':'KEY-1','License_Usage_Type2_Count':3}]]")
-        App.Answer("SP_Web_GetLicense_ActivationDetails", "[[{'License_Key':'KEY-1','Activation_Details':'" & EncryptionVB6.Encrypt("KEY-1#109,110#2027-03-31#True#ok#15/12/2026 10:00#1#5#") & "'}]]")
+        App.Answer("SP_Web_GetLicense_ActivationDetails", "[[{'License_Key':'KEY-2'}]]")
         App.Answer("SP_Web_CheckDuplicateKeys", "[[{'LicenseKey':'KEY-1','KeyCount':2}]]")
         Dim licence = App.Probe("Licence")
         Assert.False(CBool(licence("Faith")))
         Assert.True(CBool(licence("Internet")))
         Assert.True(CBool(licence("Usage1")))
         Assert.Equal(3, CInt(licence("Usage2")))
-        Assert.True(CBool(licence("Read")))
-        Assert.Equal("109,110", licence("Modules").ToString())
+        Assert.False(CBool(licence("Read")))
+        Assert.Equal("0", licence("Modules").ToString())
         Assert.False(CBool(licence("Linking")))
     End Sub
 
@@ -116,6 +116,8 @@ Public Class PageHelperTests
         Assert.Equal("SourceBILL", App.Sent("BudgetServices.ConsumeBudgetSingle", "@Ref_Type"))
         Assert.True(CBool(App.Probe("ConsumeBudgets")))
         Assert.Equal(2, App.Journal().Count(Function(p) p = "BudgetServices.ConsumeBudgetMultiple"))
+        App.Answer("ConsumeBudgetSingle", "[[{'IsSuccess':false,'ClientMessage':'Budget is locked'}]]")
+        Assert.Equal("BudgetException: Budget is locked", App.Probe("ConsumeBudget").ToString())
         App.Answer("GetBudgetConfig", "[[{'ProjNo':1,'IsSuccess':true,'Use_BudgetLock':2},{'ProjNo':2,'IsSuccess':false,'ClientMessage':'No budget configured'}]]")
         Assert.True(CBool(App.Probe("ProjectConfig&project=1")))
         Assert.Equal("Exception: No budget configured", App.Probe("ProjectConfig&project=2").ToString())

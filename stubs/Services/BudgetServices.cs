@@ -9,7 +9,7 @@ namespace Services
 {
     /// <summary>
     /// Stand-in of the budget service (see Procedure.cs): each response is built from the first row
-    /// of its procedure's answer, and a consumption is journaled and answers success.
+    /// of its procedure's answer, and so is a consumption's, which answers success when there is none.
     /// </summary>
     [WebService(Namespace = "http://tempuri.org/")]
     public class BudgetServices : WebService
@@ -32,15 +32,14 @@ namespace Services
         [WebMethod]
         public BaseResponse ConsumeBudgetSingle(BudgetConsumeRecovery consumeBudget)
         {
-            Consume(consumeBudget);
-            return new BaseResponse { IsSuccess = true, ClientMessage = "Success" };
+            return Answer(Consume(consumeBudget).Rows.Cast<DataRow>().FirstOrDefault());
         }
 
         [WebMethod]
         public BaseResponse ConsumeBudgetMultiple(BudgetConsumeRecovery[] consumeBudgets)
         {
-            foreach (var consumeBudget in consumeBudgets) Consume(consumeBudget, "ConsumeBudgetMultiple");
-            return new BaseResponse { IsSuccess = true, ClientMessage = "Success" };
+            var rows = consumeBudgets.SelectMany(c => Consume(c, "ConsumeBudgetMultiple").Rows.Cast<DataRow>()).ToList();
+            return Answer(rows.FirstOrDefault());
         }
 
         [WebMethod]
@@ -49,9 +48,14 @@ namespace Services
             return Procedure.From<BudgetLockResponse>(this.Table(new { ProjNo, IsActive }).Rows.Cast<DataRow>().FirstOrDefault());
         }
 
-        void Consume(BudgetConsumeRecovery c, string operation = "ConsumeBudgetSingle")
+        DataTable Consume(BudgetConsumeRecovery c, string operation = "ConsumeBudgetSingle")
         {
-            this.Run(new { c.TaskNo, Ref_Type = c.Ref_Type.ToString(), c.Ref_Id, c.Remark, c.UserName, c.CompName, c.WB_Id, c.Amount }, operation);
+            return this.Table(new { c.TaskNo, Ref_Type = c.Ref_Type.ToString(), c.Ref_Id, c.Remark, c.UserName, c.CompName, c.WB_Id, c.Amount }, operation);
+        }
+
+        static BaseResponse Answer(DataRow row)
+        {
+            return row == null ? new BaseResponse { IsSuccess = true, ClientMessage = "Success" } : Procedure.From<BaseResponse>(row);
         }
     }
 

@@ -7,8 +7,9 @@ using Docs = DocumentManagementService;
 namespace Services
 {
     /// <summary>
-    /// Stand-in of the document management service (see Procedure.cs): a save or delete is
-    /// journaled and answers success; GetDocuments answers the documents of its procedure's rows.
+    /// Stand-in of the document management service (see Procedure.cs): a save is journaled and
+    /// answers success; a delete answers from the first row of its procedure's answer, success when
+    /// there is none; GetDocuments answers the documents of its procedure's rows.
     /// </summary>
     [WebService(Namespace = "http://tempuri.org/")]
     public class DocumentManagementService : WebService
@@ -30,8 +31,8 @@ namespace Services
         [WebMethod]
         public Docs.DocumentDeleteResponse DeleteDocument(Docs.DocumentDelete document)
         {
-            this.Run(new { document.SrNo, document.Status });
-            return new Docs.DocumentDeleteResponse { IsSuccess = true, IsSuccessSpecified = true, ClientMessage = "Success" };
+            var row = this.Table(new { document.SrNo, document.Status }).Rows.Cast<DataRow>().FirstOrDefault();
+            return row == null ? new Docs.DocumentDeleteResponse { IsSuccess = true, IsSuccessSpecified = true, ClientMessage = "Success" } : Procedure.From<Docs.DocumentDeleteResponse>(row);
         }
     }
 }
