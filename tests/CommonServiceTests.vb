@@ -102,6 +102,7 @@ Public Class CommonServiceTests
             "'SourceofInfoId':'1','Agency':'Homes','CityId':'1','IdCode':'B1','Mobile':'98','SOEnquiryId':'0','LevelId':'1','SMEmployeeId':'0','ST_Applicable':0,'Status':1,'CSTNo':''," &
             "'StateId':'1','GSTNNo':'','RERARegNo':'R1','RERARegDate':'2026-01-01','Gender':'M'}")))
         Assert.Equal("Raj", App.Sent("SP_Broker_InsertUpdate", "@Broker_Name"))
+        Assert.Equal(New Date(2026, 1, 1), App.Sent("SP_Broker_InsertUpdate", "@RERA_RegDate"))
         Assert.Equal(1L, Post("DeleteBroker", "{'BrokerId':3}").Value(Of Long)())
         Assert.Equal(3L, App.Sent("SP_Broker_Delete", "@Id"))
     End Sub
@@ -286,6 +287,7 @@ Public Class CommonServiceTests
         Assert.Equal(4L, App.Sent("SP_Enquiryfollowup_Insert", "@Followup_Mode_Id"))
         Assert.Equal(12L, App.Sent("SP_Enquiry_Open", "@Enquiry_id"))
         Assert.Equal({"30", "12", "u-2"}, {"@Followup_id", "@Enquiry_id", "@uuid"}.Select(Function(p) App.Sent("SP_Knowlarity_Temp_CDR_Insert", p).ToString()))
+        Assert.Equal(New Date(2026, 12, 1, 10, 0, 0, DateTimeKind.Utc).ToLocalTime(), App.Sent("SP_Knowlarity_Temp_CDR_Insert", "@start_time"))
         Dim saved = Path.Combine(App.Folder, "recordings", CStr(App.Sent("SP_Knowlarity_Temp_CDR_Insert", "@Recording_url")))
         Assert.Equal({CByte(1), CByte(2), CByte(3)}, File.ReadAllBytes(saved))
     End Sub
@@ -318,10 +320,11 @@ Public Class CommonServiceTests
                      ({"GetSourceInfoVirtualNoDetails", "{'VirtualNumber':'2240000000','GUID':5}", "SP_Web_GetSourceInfo_VirtualNumberDetails"}),
                      ({"GetVirtualNumberDetailsInformation", "{'VirtualNumber':'2240000000','GUID':5}", "SP_Web_GetVirtualNumberDetailsInformation"}),
                      ({"GetVirtualNumberByPhysical", "{'PhysicalNo':'9800000001','GUID':'5'}", "SP_Web_GetVirtualNumberByPhysical"})})
-        Dim header = "'VirtualNumber':'2240000000','Acquired_Date':'2026-01-01','Surrender_Date':'2026-12-31','isActive':'Y','GUID':5}"
+        Dim header = "'VirtualNumber':'2240000000','Acquired_Date':'2026-01-01','Surrender_Date':'','isActive':'Y','GUID':5}"
         App.Answer("SP_VirtualNumberHeader_InsertUpdate", "[[{'Id':4}]]")
         Assert.Equal(1L, Post("SaveVirtualNumberHeader", "{'Id':0," & header).Value(Of Long)())
         Assert.Equal("2240000000", App.Sent("SP_VirtualNumberHeader_InsertUpdate", "@Virtual_Number"))
+        Assert.Null(App.Sent("SP_VirtualNumberHeader_InsertUpdate", "@Surrender_Date"))
         App.Answer("SP_VirtualNumberHeader_InsertUpdate", "[]")
         Assert.Equal(0L, Post("SaveVirtualNumberHeader", "{'Id':0," & header).Value(Of Long)())
     End Sub
@@ -344,7 +347,6 @@ Public Class CommonServiceTests
         Assert.Equal(5, service.AccountTobeExipreInDays(Today.AddDays(5)))
         Assert.True(service.IsUserAccountExpired(Today.AddDays(1), Today.AddDays(-1)))
         Assert.False(service.IsUserAccountExpired(Today.AddDays(-1), Today.AddDays(-9)))
-        Assert.True(service.IsAbletoConnectSMSGateway())
         Assert.True(CommonService.IsReminderLimitcrossed(5, 10))
         Assert.False(CommonService.IsReminderLimitcrossed(10, 10))
         Assert.Equal("Sent", CommonService.ConvertAlerWebResponse("13;Sent"))

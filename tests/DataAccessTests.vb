@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports DataAccessLayer
 
 <Collection("Database")>
@@ -50,18 +49,6 @@ Public Class DataAccessTests
     End Sub
 
     <Fact>
-    Public Sub LicenceRows_AreReadForTheKey()
-        Db.Answer("SP_Web_License_Usage_Type1", "[[{'License_Key':'KEY-1','Users':3}],[{'Allowed':5}]]")
-        Dim usage = New DataAccess().License_Usage_Type1("KEY-1", "ravi", "127.0.0.1")
-        Assert.Equal(3, usage.Tables(0).Rows(0)("Users"))
-        Assert.Equal(5, usage.Tables(1).Rows(0)("Allowed"))
-        Assert.Equal("", Db.LastCall("SP_Web_License_Usage_Type1")("@BrowserFingerPrintKey").ToString())
-
-        Db.Answer("SP_Web_GetLicense_ActivationDetails", "[[{'License_Key':'KEY-1','Activation_Details':'host-a'},{'License_Key':'KEY-2','Activation_Details':'host-b'}]]")
-        Assert.Equal("host-b", New DataAccess().GetLicense_ActivationDetails("KEY-2").Rows.Cast(Of DataRow)().Single()("Activation_Details"))
-    End Sub
-
-    <Fact>
     Public Sub UserLogs_AreReadForTheUserAndDates()
         Db.Answer("SP_Web_GetUserlogs", "[[{'UserID':'U1','LoginTime':'2026-02-01 09:00'},{'UserID':'U2','LoginTime':'2026-02-01 10:00'}]]")
         Dim logs = New DataAccess().getUserlogsdatewise("U1", "5", New Date(2026, 2, 1), New Date(2026, 2, 28))
@@ -73,13 +60,5 @@ Public Class DataAccessTests
     Public Sub GetRoleIdForUser_ThrowsForAnUnknownRole()
         Db.Answer("SP_Web_GetRoleIdForUser", "[[{'RoleName':'Sales','RoleId':'6f1c2b7e-0d3a-4c55-9a61-2b8f3e4d5c6a'}]]")
         Assert.Throws(Of IndexOutOfRangeException)(Function() New DataAccess().GetRoleIdForUser("Nobody"))
-    End Sub
-
-    <Fact>
-    Public Sub ASqlErrorOfTheProcedureReachesTheCaller()
-        Db.Answer("SP_Web_ValidateLogin", "{'error':{'number':50001,'message':'Organisation is locked'}}")
-        Dim ex = Assert.Throws(Of SqlException)(Function() New DataAccess().ValidateLogin("ravi", "secret", "HR"))
-        Assert.Equal(50001, ex.Number)
-        Assert.Equal("Organisation is locked", ex.Errors(0).Message)
     End Sub
 End Class

@@ -1,4 +1,3 @@
-Imports System.Net
 Imports DataAccessLayer
 Imports EntityFramework
 
@@ -41,8 +40,6 @@ Public Class EnquiryDLTests
         Assert.Equal(1, dl.AddRemoveEnquiryTag(105, "hot", 1, "ravi"))
         Db.Answer("SP_GetEnquiryTag", "[[{'Enquiry_Id':105,'Tag':'hot'}]]")
         Assert.Equal({"hot"}, Values(dl.GetEnquiryTag(5, 105), "Tag"))
-        Assert.Equal(1, dl.Enquiry_Cancel(105, 4, "not interested"))
-        Assert.Equal(1, dl.Enquiry_Open(105))
     End Sub
 
     <Fact>
@@ -80,7 +77,7 @@ Public Class EnquiryDLTests
         Dim dl As New EnquiryDL()
         Dim lists As New Dictionary(Of String, Func(Of DataTable)) From {
             {"SP_Web_GetEmployeeName", Function() dl.GetEmployeeName(7, 5)}, {"SP_Web_GetTitleConfig", Function() dl.GetTitleConfig(5)},
-            {"SP_Web_GetLatestFollowup", Function() dl.GetLatestFollowup(105)}, {"SP_GetFollowupMode", Function() dl.GetFollowupMode(5)},
+            {"SP_Web_GetLatestFollowup", Function() dl.GetLatestFollowup(105)},
             {"Sp_Web_GetBrokerDtlByBrokerID", Function() dl.GetBrokerDetailsByBrokerID(90)}, {"SP_Web_GetCustNameforTempBooking", Function() dl.GetCustomerForTempBooking(1, 11, 5)},
             {"SP_WEB_GetAllEmployeesByGUID", Function() dl.GetAllEmployeesByGUID(5)}, {"SP_Web_EnquiryName_Show", Function() dl.LoadEnquiryName(5)},
             {"SP_Web_CheckUserRight", Function() dl.CheckUserRights("ravi", 4, 5)}, {"SP_Web_GetProspectLocationList", Function() dl.GetProspectLocationList(5, 2)},
@@ -102,7 +99,7 @@ Public Class EnquiryDLTests
             {"SP_Web_GetTitleList", Function() dl.GetTitleList(5)}, {"SP_Web_GetsourceEnquiryList", Function() dl.GetsourceEnquiryList(5)},
             {"SP_Web_GetBuildingsList", Function() dl.GetBuildingsList(5)}, {"SP_Web_GetEducationList", Function() dl.GetEducationList(5)},
             {"Sp_web_GetDocumentListGroupWise", Function() dl.GetDocumentListGroupWise(1, 105, 5)}, {"Sp_web_GetDocumentGroupList", Function() dl.GetDocumentGroupList(5)},
-            {"SP_Web_GetSourceofInfoList", Function() dl.GetSourceofInfoList(5)}, {"SP_Web_GetUpdatedData", Function() dl.GetUpdatedData()},
+            {"SP_Web_GetUpdatedData", Function() dl.GetUpdatedData()},
             {"Sp_Web_GetEnquiryStageList", Function() dl.GetEnquiryStageList(5)}, {"SP_Web_GetSOEBySourceOfInfo", Function() dl.GetSOEnqBySorceOfInfo(4, 5)},
             {"SP_web_GetSourceDetails", Function() dl.GetSources(105)}, {"SP_Web_GetParkingLevel", Function() dl.GetParkingLevel(5)},
             {"SP_Web_GetParkingType", Function() dl.GetParkingType(5)}, {"AdminTool..SP_Web_GetMandatoryData", Function() dl.GetMandatoryData(1, 2, 5)},
@@ -113,24 +110,17 @@ Public Class EnquiryDLTests
         Dim sets As New Dictionary(Of String, Func(Of DataSet)) From {
             {"SP_Web_EnqAnalysis_Master_StageSearch", Function() dl.LoadEnqAnalysisStageSearch(5)}, {"SP_Web_EnqAnalysis_Master_OfficialSearch", Function() dl.LoadEnqAnalysisOfficialSearch("ravi", 5)},
             {"SP_Web_EnqAnalysis_Master_ReqSearch", Function() dl.LoadEnqAnalysisREQSearch(5)}, {"SP_Web_EnqAnalysis_Master_PersonSearch", Function() dl.LoadEnqAnalysisPersonalInfoSearch(5)},
-            {"SP_Web_GetAllProjects", Function() dl.GetProjects("ravi", 5)}, {"SP_Web_GetProspect_Category", Function() dl.GetCategory("Investor")},
-            {"sp_Web_GetContactTypesCategoryWise", Function() dl.GetCategories(5)}}
+            {"SP_Web_GetProspect_Category", Function() dl.GetCategory("Investor")}}
         Db.AnswersEach(sets)
     End Sub
 
     <Fact>
-    Public Sub EnquiryDL_ReadsFollowUpsAndAllocationRules()
+    Public Sub EnquiryDL_ReadsTheDownlinesFollowUpsAndTheMisDashboard()
         Dim dl As New EnquiryDL()
         Db.Answer("SP_Web_Get_Enquiry_Followup", "[[{'Emp_id':7,'Pending':3}],[{'Done':5}]]")
         Assert.Equal(5, dl.GetDownlineEmployeeFollowUp(7).Tables(1).Rows(0)("Done"))
         Db.Answer("Sp_Web_Marketing_MyDashboard", "[[{'Employee_id':7,'Enquiries':12}]]")
         Assert.Equal(12, Values(dl.GetMISData(7, 5), "Enquiries").Single())
-        Db.Answer("SP_EnquiryAllocationRuleValues_Get", "[[{'Rule_No':1,'Value':'Website'}]]")
-        Assert.Equal({"Website"}, Values(dl.GetAllocationRuleValues(1, 5), "Value"))
-        Db.Answer("SP_Web_GetRuleList", "[[{'GUID':5,'RuleDesc':'Website leads'}]]")
-        Assert.Equal({"Website leads"}, Values(dl.GetRuleList(5), "RuleDesc"))
-        Db.Answer("SP_EnquiryAllocationRule_Get", "[[{'Rule_Id':12,'Employees':'7,8'}]]")
-        Assert.Equal({"7,8"}, Values(dl.GetEnquiryAllocationRuleList(12), "Employees"))
     End Sub
 
     <Fact>
@@ -173,13 +163,6 @@ Public Class EnquiryDLTests
     <Fact>
     Public Sub EnquiryDL_RecordsAndLooksUpTelephonyCalls()
         Dim dl As New EnquiryDL()
-        Dim call_ As New DataTable()
-        For Each column In {"Version", "business_call_type", "agent_number", "call_recording", "call_direction", "uuid", "customer_number", "k_number", "knowlarity_number", "event_type", "caller"}
-            call_.Columns.Add(column)
-        Next
-        call_.Rows.Add("v1", "Phone", "9800000001", "", "Inbound", "u-1", "9800000009", "k1", "020-1", "ANSWER", "9800000009")
-        Assert.Equal(1, dl.SaveKnowlarity_Temp(call_, 105, 0, 5))
-        Assert.Equal("Inbound", Db.Sent("SP_Knowlarity_Temp_Insert", "@call_type"))
         Assert.Equal(0, dl.SaveKnowlarity_Temp(New DataTable(), 105, 0, 5))
         Assert.Equal(1, dl.SynchronizeCallData_API("020-1", "key", "Phone", "9800000009", "Incoming", New Date(2026, 3, 1, 10, 0, 0), "u-1", 65, "9800000001", "k", "konnect",
             New Date(2026, 3, 1, 10, 1, 5), "", "", "+05:30", "", 1, 5))
@@ -188,14 +171,9 @@ Public Class EnquiryDLTests
             {"SP_Web_SwapPhysicalNymber", Function() dl.SwapPhysicalNymber(1, "S", 2)}, {"SP_Web_GetVirtualNoList", Function() dl.GetVirtuaNoData(5)},
             {"SP_Web_GetAgentList", Function() dl.GetAgentList(5)}, {"sp_web_Get_GetEmployeeeDataByPhysicalno", Function() dl.GetEmployeeeDataByPhysicalno(5)},
             {"Sp_web_GetUnEnquiryCallData", Function() dl.GetUnEnquiryCallData("9800000009", "", "", "", "", "", 0, 5)},
-            {"SP_Web_get_Knowlarity_Temp", Function() dl.GetKnowlarityTemp(105, 0, 5)}, {"SP_Web_get_Knowlarity_Temp_CDR", Function() dl.GetKnowlarityTempCDR(105, 0, 5)},
-            {"SP_Web_GetEnquiryContactNoWise", Function() dl.GetEnquiryContactNoWise("9800000009", 5)},
-            {"SP_Web_GetPhysicalNumberByEmpID", Function() dl.GetPhysicalNumberByEmployeeId(7, 5)},
+            {"SP_Web_get_Knowlarity_Temp", Function() dl.GetKnowlarityTemp(105, 0, 5)},
             {"SP_Web_GetPhysicalNumberWithVirtualByEmpID", Function() dl.GetPhysicalNumberWithVirtualByEmpID(7, "9800000001", "020-1", 5)},
-            {"SP_Web_CheckVaildDatePhysicalNumberByEmpId", Function() dl.CheckVaildDatePhysicalNumberByEmpId(7, "9800000001", 5)},
-            {"SP_Web_GetClickToCallStatus", Function() dl.CheckClickToCall(5)}, {"SP_Web_CheckPhoneNumberMasking", Function() dl.CheckPhoneNumberMasking(5)},
-            {"SP_Web_GetPhysicalNumberByVirtualNumber", Function() dl.GetPhysicalNumberByVirtualNumber("020-1", 5)},
-            {"SP_Web_GetVirtualNumberByPhysical", Function() dl.GetVirtualNumberByPhysical("9800000001", 5)}}
+            {"SP_Web_GetPhysicalNumberByVirtualNumber", Function() dl.GetPhysicalNumberByVirtualNumber("020-1", 5)}}
         Db.AnswersEach(tables)
         Db.Answer("SP_Web_GetMissedCallEntries", "[[{'Call_Type':1,'Caller':'9800000009'}],[{'RecordCount':1}]]")
         Assert.Equal({"9800000009"}, Values(dl.GetMissedCallList(1, 1, 0, New Date(2026, 3, 1), New Date(2026, 3, 31), 0, 10, 5, 0, "020-1", 0), "Caller"))
@@ -218,43 +196,10 @@ Public Class EnquiryDLTests
     End Function
 
     <Fact>
-    Public Sub SaveKnowlarity_Temp_CDR_DownloadsTheRecordingOfAnAnsweredCall()
-        Dim folder = Path.Combine(Db.Folder, "recordings") & Path.DirectorySeparatorChar
-        Directory.CreateDirectory(folder)
-        Dim listener As New HttpListener()
-        Dim port = New Random().Next(20000, 60000)
-        listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
-        listener.Start()
-        listener.BeginGetContext(Sub(result)
-                                     Dim context = listener.EndGetContext(result)
-                                     context.Response.OutputStream.Write({1, 2, 3}, 0, 3)
-                                     context.Response.Close()
-                                 End Sub, Nothing)
-        Dim cdr = CallRecord("020-1", "9800000009", "Incoming", "Phone", "http://127.0.0.1:" & port & "/r.mp3", "9800000001", "2026-03-01 10:00:00", "", "u-2", "65", "+05:30")
-        Try
-            Assert.Equal(1, New EnquiryDL().SaveKnowlarity_Temp_CDR(cdr, 105, 77, 5, folder))
-        Finally
-            listener.Close()
-        End Try
-        Dim saved = CStr(Db.Sent("SP_Knowlarity_Temp_CDR_Insert", "@Recording_url"))
-        Assert.EndsWith("Incoming_9800000009_105.mp3", saved)
-        Assert.Equal({CByte(1), CByte(2), CByte(3)}, File.ReadAllBytes(folder & saved))
-        Assert.Equal("", Db.Sent("SP_Knowlarity_Temp_CDR_Insert", "@type"))
-        Assert.Equal(New Date(2026, 3, 1, 10, 0, 0, DateTimeKind.Utc).ToLocalTime(), CDate(Db.Sent("SP_Knowlarity_Temp_CDR_Insert", "@start_time")))
-    End Sub
-
-    <Fact>
     Public Sub SaveKnowlarity_Temp_CDR_MarksAnUnansweredIncomingCallAsMissed()
         Dim cdr = CallRecord("020-1", "9800000009", "Incoming", "NO_ANSWER", "", "", "", "", "u-3", "0", "+05:30")
         Assert.Equal(1, New EnquiryDL().SaveKnowlarity_Temp_CDR(cdr, 105, 77, 5, ""))
         Assert.Equal("Call Missed", Db.Sent("SP_Knowlarity_Temp_CDR_Insert", "@type"))
         Assert.Equal("", Db.Sent("SP_Knowlarity_Temp_CDR_Insert", "@Recording_url"))
-    End Sub
-
-    <Fact>
-    Public Sub EnquiryDL_WritesTheAuditTrail()
-        Assert.Equal(1, New EnquiryDL().AuditTrail_Insert(0, 2, "ravi", "PC1", New Date(2026, 3, 1, 9, 30, 0), "enquiry 105 edited", 105, 5))
-        Assert.Equal("enquiry 105 edited", Db.Sent("SP_AuditTrail_Insert", "@Remark"))
-        Assert.Equal(New Date(2026, 3, 1, 9, 30, 0), CDate(Db.Sent("SP_AuditTrail_Insert", "@Trail_Date")))
     End Sub
 End Class

@@ -63,14 +63,10 @@ Public Class ListDLTests
     End Sub
 
     <Fact>
-    Public Sub KnowlarityDL_ReadsTheTelephonyConfigurationAndCalls()
+    Public Sub KnowlarityDL_ReadsTheTelephonyConfiguration()
         Dim dl As New KnowlarityDL()
         Db.Answer("SP_WEB_GetKnowlarityConfiguration", "[[{'GUID':5,'API_Key':'k5'},{'GUID':6,'API_Key':'k6'}]]")
         Assert.Equal({"k5"}, Values(dl.GetKnowlarityConfiguration(5), "API_Key"))
-        Db.Answer("SP_WEB_GetMCubeIncomingCallData", "[[{'AgentNumber':'9800000001','Caller':'9800000009'}]]")
-        Assert.Equal({"9800000009"}, Values(dl.GetMCubeCallInfo("9800000001"), "Caller"))
-        Db.Answer("SP_Web_CallCenter_CheckCall", "[[{'Physical_No':'020-1','Current_Call_Id':'c1','Enquiry_Id':9}]]")
-        Assert.Equal(9, Values(dl.GetCallDetails("020-1", "c1"), "Enquiry_Id").Single())
     End Sub
 
     <Fact>

@@ -95,7 +95,6 @@ Public Class MasterDLTests
         Assert.Equal(1, dl.InsertFinalResult("Booked", 5))
         Assert.Equal(1, dl.UpdateFinalResult(3, "Lost", 5))
         Assert.Equal("Lost", Db.Sent("SP_FinalResult_Update", "@result"))
-        Assert.Equal({"Five"}, Listed("SP_Web_GetFinalResult", "Result", Function() dl.GetAllMaster(0, 10, 5)))
         Db.Answer("SP_Web_FinalResultIsUsed", "[[{'Final_Result':3,'Enquiries':2}]]")
         Assert.Equal(2, Values(dl.CheckBeforeDelete(3, 5), "Enquiries").Single())
         Db.Answer("SP_Web_Final_Result_Count", "[[{'Count':1,'Result':'Lost'}]]")

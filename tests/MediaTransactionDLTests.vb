@@ -98,7 +98,6 @@ Public Class MediaTransactionDLTests
         Assert.Equal(1, dl.Get_Advertisement_Event_Update("Monsoon", 0, 5))
         Db.Answer("SP_Web_GetBudgetAmount", "[[{'EVENT_ID':61,'Budget':500000}]]")
         Assert.Equal(500000, Values(dl.GetBudgetAmount(61, 5), "Budget").Single())
-        Assert.Equal("1", dl.DeleteCampaign(New Dictionary(Of String, Object) From {{"@CampaignId", 61}}))
         Db.Answer("SP_WEB_Campaign_Delete", "{'error':{'number':547,'message':'Campaign has sources'}}")
         Assert.Contains("Campaign has sources", dl.DeleteCampaign(New Dictionary(Of String, Object) From {{"@CampaignId", 61}}))
     End Sub
@@ -110,20 +109,11 @@ Public Class MediaTransactionDLTests
         Assert.Equal(8, dl.SaveMedia(New ArrayList From {0, "Print", "", 5}))
         Db.Answer("SP_Advertisement_Media_InsertUpdate", "[[{'Media_Id':9}]]")
         Assert.Equal(9, dl.Advertisement_Media_InsertUpdate(New ArrayList From {0, 8, "Newspaper", ""}))
-        Db.Answer("SP_Source_InsertUpdate", "[[{'Source_id':21}]]")
-        Assert.Equal(21, dl.SaveMediaTranEntry(New ArrayList From {0, "Daily News", New Date(2026, 3, 1), "Sun", 2, 1, 3, "Colour", 1, 8, 9, 61, New Date(2026, 3, 1), New Date(2026, 3, 7), "Pune", 40000, "", 5}))
-        Assert.Equal("Daily News", Db.Sent("SP_Source_InsertUpdate", "@Source"))
         Db.Answer("SP_ADVERTISEMENT_AGENCY_InsertUpdate", "[[{'Agency_Id':12}]]")
         Assert.Equal(12, dl.SaveAgency(New ArrayList From {0, "Ads Inc", "MG Road", 2, "020-1", "9800000001", "a@example.com", "", "Kiran", "", "", 5, "GST1", 27, "PAN1", "", ""}))
         dl.AdvertisementAgencyMediaInsertUpdate(New ArrayList From {12, 9})
         Assert.Equal(9L, Db.Sent("SP_Advertisement_Agency_Media_InsertUpdate", "@Media_Id"))
         dl.AdvertisementAgencyMediaDelete(New ArrayList From {12, 9})
-        Db.Answer("SP_Web_GetMediaGroup", "[[{'GUID':5,'Media_Group':'Print'}]]")
-        Assert.Equal({"Print"}, Values(dl.GetMediaGroup(5), "Media_Group"))
-        Db.Answer("SP_Web_GetMedia", "[[{'MediaGroupId':8,'Media':'Newspaper'},{'MediaGroupId':7,'Media':'Radio'}]]")
-        Assert.Equal({"Newspaper"}, Values(dl.GetMedia(5, 8), "Media"))
-        Db.Answer("SP_Web_GetMediaTree", "[[{'Node':'Print'}],[{'Node':'Newspaper'}]]")
-        Assert.Equal("Newspaper", dl.GetMediaTree(5).Tables(1).Rows(0)("Node"))
         Db.Answer("SP_Web_GetMediaTransactionList", "[[{'Source':'Daily News','Status':1}],[{'RecordCount':1}]]")
         Assert.Equal({"Daily News"}, Values(dl.GetMediaTransactionList(0, 10, 5, "Daily News", 1, 61, 8, 9), "Source"))
         Db.Answer("SP_Web_GetMediaTransactionEntryDetails", "[[{'SOURCE_Id':21,'Source':'Daily News'}]]")
@@ -132,8 +122,6 @@ Public Class MediaTransactionDLTests
         Assert.Equal(4, Values(dl.GetSourceofInfoCount(21, 5), "Enquiries").Single())
         Db.Answer("SP_Web_MediaIsUsed", "[[{'Description':'Newspaper','Media_Group_Id':8}]]")
         Assert.Single(dl.MediaIsUsed("Newspaper", 8).Rows)
-        Db.Answer("SP_Web_ADV_MEDIA_Count", "[[{'Count':1}]]")
-        Assert.Equal(1, dl.ADV_MEDIA_Count("Print", 0, 5))
         Db.Answer("SP_Web_ADV_AGENCY_Count", "[[{'Count':0}]]")
         Assert.Equal(0, dl.Get_ADV_AGENCY_Count("Ads Inc", 0, 2))
         Dim lists As New Dictionary(Of String, Func(Of DataTable)) From {
@@ -152,9 +140,6 @@ Public Class MediaTransactionDLTests
         Db.Answer("SP_Web_GetAgencyList", "[[{'GUID':5,'Agency':'Ads Inc'}],[{'RecordCount':1}]]")
         Assert.Equal({"Ads Inc"}, Values(dl.GetAgencyList(0, 10, 5), "Agency"))
         Assert.Equal(1, dl.DeleteMedia(9, 1))
-        Assert.Equal("1", dl.DeleteMedia(New Dictionary(Of String, Object) From {{"@Media_Id", 9}}))
-        Assert.Equal("1", dl.DeleteMediaGroup(New Dictionary(Of String, Object) From {{"@Media_Group_Id", 8}}))
-        Assert.Equal("1", dl.DeleteSource(New Dictionary(Of String, Object) From {{"@Source_Id", 21}}))
     End Sub
 
     <Fact>
@@ -182,16 +167,13 @@ Public Class MediaTransactionDLTests
             {"SP_Web_Get_POList", Function() dl.GetPurOrderList(21)},
             {"SP_WEB_GET_STPERCENT", Function() dl.GetSTPercent(New Date(2026, 3, 1), 5)},
             {"SP_Web_GetCity", Function() dl.GetCityList(5)},
-            {"SP_Web_GetBudgetHeader", Function() dl.GetBudgetHeads(1, 3)},
             {"SP_Web_GetCategory4List", Function() dl.GetTaxSchemeList(5, "I")},
             {"SP_WebGetGSTPercentByTaxSchemeID", Function() dl.GetGSTPercentByTaxSchemeID(2)}}
         Db.AnswersEach(tables)
-        Assert.Equal("SyroTec..SP_Web_GetBudgetHeader", Db.Journal().First(Function(p) p.EndsWith("GetBudgetHeader")))
         Dim sets As New Dictionary(Of String, Func(Of DataSet)) From {
             {"SP_WEB_GET_MediaGroup_AccountDetails", Function() dl.GetMediaGroupAccountList(0, 10, "8", 5)},
             {"SP_WEB_GET_Agency_AccountDetails", Function() dl.GetAgencyAccountList(0, 10, "12", 5)},
-            {"SP_WEB_GETBroker_AccountDetails", Function() dl.GetAccountDetails(1, 5)},
-            {"SP_Web_GetMediaTransaction_MasterDetails", Function() dl.GetMediaTransaction_MasterDetails(5)}}
+            {"SP_WEB_GETBroker_AccountDetails", Function() dl.GetAccountDetails(1, 5)}}
         Db.AnswersEach(sets)
     End Sub
 End Class

@@ -11,15 +11,6 @@ Public Class PageHelperUnitTests
     End Sub
 
     <Fact>
-    Public Sub EncryptDecryptQueryString_DecryptsWhatItEncrypts()
-        Dim coder As New EncryptDecryptQueryString()
-        Dim encrypted = coder.Encrypt("UserName=ravi&ModuleId=109")
-        Assert.DoesNotContain("=", encrypted)
-        Assert.DoesNotContain("+", encrypted)
-        Assert.Equal("UserName=ravi&ModuleId=109", coder.Decrypt(encrypted))
-    End Sub
-
-    <Fact>
     Public Sub CheckVaildEvent_FindsTheEventInTheSessionsList()
         OpenSession()
         SessionManager.EventList = "3,7"

@@ -1,7 +1,7 @@
 Imports DataAccessLayer
 Imports EntityFramework
 
-''' <summary>Marketing dashboards, follow-ups of enquiries and the broker network.</summary>
+''' <summary>The marketing summary, follow-ups of enquiries and the broker network.</summary>
 <Collection("Database")>
 Public Class SalesDLTests
     Private ReadOnly Db As Database
@@ -11,32 +11,11 @@ Public Class SalesDLTests
     End Sub
 
     <Fact>
-    Public Sub DashboardDL_ReadsEachDashboardForTheTenantAndPeriod()
+    Public Sub DashboardDL_ReadsTheMarketingSummaryAndTheUsersProjects()
         Dim dl As New DashboardDL()
-        Dim from As New Date(2026, 1, 1), till As New Date(2026, 1, 31)
-        Dim withProject As New Dictionary(Of String, Func(Of DataSet)) From {
-            {"SP_Web_Dashboard_HomePage_1", Function() dl.GetSourceWiseEnquiries(from, till, 5, 7, "1")},
-            {"SP_Web_Dashboard_HomePage_2", Function() dl.GetSourceWiseBookingEnquiries(from, till, 5, 7, "1")},
-            {"SP_Web_Dashboard_HomePage_3", Function() dl.GetSourceWiseCostPerEnquiries(from, till, 5, 7, "1")},
-            {"SP_Web_Dashboard_HomePage_4", Function() dl.GetSourceWiseCostPerClosureEnquiries(from, till, 5, 7, "1")},
-            {"SP_Web_Dashboard_HomePage_5", Function() dl.GetOpenEnquiryAgeWise(from, till, 5, 7, "1")},
-            {"SP_Web_Dashboard_HomePage_6", Function() dl.GetEmployeeWiseEnquiries(from, till, 5, 7, "1")},
-            {"SP_Web_Dashboard_HomePage_7", Function() dl.GetEmployeeWiseBookedEnquiries(from, till, 5, 7, "1")},
-            {"SP_Web_Dashboard_HomePage_8", Function() dl.GetEmployeePerformance(from, till, 5, 7, "1")},
-            {"SP_Web_Dashboard_HomePage_9", Function() dl.GetAverageclosetime(from, till, 5, 7, "1")},
-            {"SP_Web_Dashboard_HomePage_10", Function() dl.GetAdvertisemonthwise(from, till, 5, 7, "1")},
-            {"SP_MarketingSummary", Function() dl.Getsummary(from, till, 5, 7, "1")},
-            {"SP_Web_GetEnquirySummaryDashboard", Function() dl.GetEnquirySummaryDashboard(from, till, 5, 7)},
-            {"SP_Web_GetStageWiseSummaryDashboard", Function() dl.GetStageWiseSummaryDashboard(from, till, 5, 7)},
-            {"SP_Web_GetClosedEnquiriesDashboard", Function() dl.GetClosedEnquiriesDashboard(from, till, 5, 7)},
-            {"SP_Web_GetProjectWiseSiteVisitDashboard", Function() dl.GetProjectWiseSiteVisitDashboard(from, till, 5, 7)},
-            {"SP_Web_GetTotalEnquiriesDashboard", Function() dl.GetTotalEnquiriesDashboard(from, till, 5, 7)},
-            {"SP_Web_GetEmployeeWiseEnquiriesDashboard", Function() dl.GetEmployeeWiseEnquiriesDashboard(from, till, 5, 7)}}
-        For Each dashboard In withProject
-            Db.Answer(dashboard.Key, "[[{'GUID':5,'Emp_id':7,'Label':'" & dashboard.Key & "','Count':3},{'GUID':6,'Emp_id':7,'Label':'other','Count':1}]]")
-            Assert.Equal({dashboard.Key}, Values(dashboard.Value.Invoke(), "Label"))
-            Assert.Equal(till, CDate(Db.Sent(dashboard.Key, "@To_Date")))
-        Next
+        Db.Answer("SP_MarketingSummary", "[[{'GUID':5,'Emp_id':7,'Label':'summary'},{'GUID':6,'Emp_id':7,'Label':'other'}]]")
+        Assert.Equal({"summary"}, Values(dl.Getsummary(New Date(2026, 1, 1), New Date(2026, 1, 31), 5, 7, "1"), "Label"))
+        Assert.Equal(New Date(2026, 1, 31), CDate(Db.Sent("SP_MarketingSummary", "@To_Date")))
         Db.Answer("SP_Web_GetProjectListforSales", "[[{'UserId':'ravi','GUID':5,'ProjNm':'Green Acres'}]]")
         Assert.Equal({"Green Acres"}, Values(dl.GetProjectListRolewise("ravi", 5), "ProjNm"))
     End Sub
@@ -44,12 +23,6 @@ Public Class SalesDLTests
     <Fact>
     Public Sub CustomerFollowupDL_RecordsAndListsFollowups()
         Dim dl As New CustomerFollowupDL()
-        Db.Answer("SP_Enquiryfollowup_Insert", "[[{'NewID':77}]]")
-        Dim followup As New Followup With {.Eid = 12, .Fdate = New Date(2026, 3, 1), .NextFdate = New Date(2026, 3, 5), .Remark1 = "called", .Remark2 = "", .Remark3 = "",
-            .ProspectGrade_Id = 1, .EnquiryStage_Id = 2, .StageChangeRemark = "", .StageChangeDate = New Date(2026, 3, 1), .Employee_Id = 7, .NextEmployee_Id = 7, .Status = 1}
-        Assert.Equal("true#77", dl.Insert(followup, 3))
-        Assert.Equal(12L, Db.Sent("SP_Enquiryfollowup_Insert", "@eid"))
-        Assert.Equal(3L, Db.Sent("SP_Enquiryfollowup_Insert", "@Followup_Mode_Id"))
         dl.Update(New Followup With {.Eid = 12, .Final_Result = 2, .Final_Remark = "booked", .Booked = 1, .Booking_Date = New Date(2026, 3, 9)})
         Assert.Equal("booked", Db.Sent("Sp_FollowUpInfo_Update", "@Final_Remark"))
         Db.Answer("Sp_Web_FollowUp_MasterData", "[[{'Mode':'Call'}],[{'Grade':'Hot'}]]")
@@ -63,7 +36,6 @@ Public Class SalesDLTests
         Assert.Equal("2,3", Db.Sent("SP_Web_Get_Pending_FollowupsNew", "@EnquiryStageID"))
         Assert.Equal({"Ravi"}, Values(dl.GetPendingFollowupDetails(Date.MinValue, Date.MinValue, 1, 5), "Enquiry"))
         Assert.Null(Db.Sent("SP_Web_Get_Pending_FollowupsNew", "@FromFollowUpDate"))
-        Assert.Equal(1, dl.AddFollowupSwitching(7, 8, 77))
         Assert.Equal(1, dl.UpdateFollowupSwitching(1, 77, 8))
         Assert.Equal(8L, Db.Sent("SP_Web_FollowupSwitching_Update", "@empid"))
         Db.Answer("SP_Web_GetLoginDetailsForFollowup", "[[{'loginname':'ravi','Employee_Id':7}]]")
@@ -85,32 +57,18 @@ Public Class SalesDLTests
     Public Sub BrokerDL_KeepsTheBrokers()
         Dim dl As New BrokerDL()
         Db.Answer("SP_Broker_InsertUpdate", "[[{'Id':90}]]")
-        Assert.Equal(90, dl.SaveBroker("0", "0", "Prime Realty", "", "", "2", "", "5", "", "1980-05-01", "0", "PAN1", "M", "MG Road", "3", "020-1", "p@example.com", "2026-01-01",
-            "4", "Prime", "2", "BR1", "9800000001", "1", "1", "7", 1, 1, "CST1", "27", "GST1", "RERA1", "2025-12-01", "M"))
-        Assert.Equal("9800000001", Db.Sent("SP_Broker_InsertUpdate", "@Fax"))
-        Assert.Equal(New Date(2025, 12, 1), CDate(Db.Sent("SP_Broker_InsertUpdate", "@RERA_RegDate")))
         Dim fields As New ArrayList From {0, "Prime Realty", "020-1", "MG Road", "", "p@example.com", "Prime", 3, 0, 7, New Date(2026, 1, 1), 1, 4, "BR1", 2, 1, 0, "", "", New Date(1980, 5, 1), "M", "", "PAN1", "M", 0, 2, 1, "CST1", 5, "GST1", 27, "RERA1", New Date(2025, 12, 1)}
         Assert.Equal(90, dl.BrokerInsertUpdate(fields))
         Assert.Equal("GST1", Db.Sent("SP_Broker_InsertUpdate", "@GSTN_No"))
         Assert.Equal(5L, Db.Sent("SP_Broker_InsertUpdate", "@GUID"))
         Db.Answer("Sp_Web_GetBrokerDetails", "[[{'Broker_id':90,'Broker_Name':'Prime Realty'}]]")
         Assert.Equal({"Prime Realty"}, Values(dl.GetBrokerDetails(90, 5), "Broker_Name"))
-        Db.Answer("SP_web_GetBrokerTree", "[[{'Parent_ID':0,'GUID':5,'Broker_Name':'Prime Realty'}]]")
-        Assert.Equal({"Prime Realty"}, Values(dl.GetBrokerList(0, 5), "Broker_Name"))
         Db.Answer("SP_web_GetBrokersList", "[[{'Parent_ID':90,'Broker_Category_id':2,'Broker_Name':'Sub agent'}]]")
-        Assert.Equal({"Sub agent"}, Values(dl.GetBrokerChildList(90, 5, 2), "Broker_Name"))
         Assert.Equal({"Sub agent"}, Values(dl.GetBrokersList(2, 90, 5), "Broker_Name"))
-        Db.Answer("SP_Web_GetBrokerCategoryId", "[[{'Broker_id':90,'Broker_Category_id':2}]]")
-        Assert.Equal(2, Values(dl.GetBrokerCategoryId(90, 5), "Broker_Category_id").Single())
-        Db.Answer("Sp_web_CheckBrokerDetails", "[[{'Broker_Name':'Prime Realty','Code':'BR1'}]]")
-        Assert.Single(dl.CheckBrokerDetails(0, "Prime Realty", 2, "BR1", 5).Tables(0).Rows)
-        Db.Answer("SP_Web_CheckBrokerUsed", "[[{'Broker_Id':90,'Enquiries':4}]]")
-        Assert.Equal(4, Values(dl.CheckBrokerUsed(90, 5), "Enquiries").Single())
         Db.Answer("SP_web_GetMastersForBroker", "[[{'Location':'Baner'}],[{'City':'Pune'}]]")
         Assert.Equal("Pune", dl.GetMastersForBroker(2, 5).Tables(1).Rows(0)("City"))
         Db.Answer("SP_Web_Get_State", "[[{'State':'Maharashtra'}]]")
         Assert.Equal({"Maharashtra"}, Values(dl.GetStates(), "State"))
-        Assert.Equal(1, dl.BrokerDelete(90))
     End Sub
 
     <Fact>

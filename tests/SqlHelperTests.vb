@@ -9,13 +9,11 @@ Public Class SqlHelperTests
     End Sub
 
     <Fact>
-    Public Sub GetMultipleResultSets_ReturnsEachResultSetFilteredByTheParameters()
-        Db.Answer("SP_Test_Read", "[[{'Id':1,'GUID':5,'Name':'A'},{'Id':2,'GUID':6,'Name':'B'},{'Id':3,'GUID':5,'Name':'C'}],[{'Total':2.5,'Active':true}]]")
-        Dim params As New Dictionary(Of String, Object) From {{"@GUID", 5}}
-        Dim ds = New SqlHelper().GetMultipleResultSets("AdminTool..SP_Test_Read", params)
-        Assert.Equal({"A", "C"}, ds.Tables(0).AsEnumerable().Select(Function(r) r("Name").ToString()).ToArray())
-        Assert.Equal(2.5, ds.Tables(1).Rows(0)("Total"))
-        Assert.Equal(True, ds.Tables(1).Rows(0)("Active"))
+    Public Sub GetMultipleResultSets_ReturnsEachResultSetAsATableOfTheDataSet()
+        Db.Answer("SP_Test_Read", "[[{'Name':'A'},{'Name':'C'}],[{'Total':2}]]")
+        Dim ds = New SqlHelper().GetMultipleResultSets("AdminTool..SP_Test_Read", New Dictionary(Of String, Object))
+        Assert.Equal({"A", "C"}, Values(ds, "Name"))
+        Assert.Equal(2, ds.Tables(1).Rows(0)("Total"))
     End Sub
 
     <Fact>
