@@ -100,7 +100,7 @@ Public Class ContactAndMasterInformationDLTests
         Next
         lists.Tables("City").Rows.Add("Pune & Co", "3", "U")
         lists.Tables("Rooms").Rows.Add("2 BHK", "0", "I", "2")
-        Call New MasterInformationDL().UpdateData(lists)
+        Assert.Equal(1, New MasterInformationDL().UpdateData(lists))
         Assert.Equal("<Masters><City Name=""Pune &amp; Co"" ID=""3"" Flag=""U"" /></Masters>", Db.Sent("Sp_City_InsertUpdateDelete", "@vXML"))
         Assert.Equal("<Masters><Rooms Name=""2 BHK"" ID=""0"" Flag=""I"" ExtraCol=""2"" /></Masters>", Db.Sent("Sp_Rooms_InsertUpdateDelete", "@vXML"))
     End Sub

@@ -163,10 +163,14 @@ Public Class EnquiryDLTests
     <Fact>
     Public Sub EnquiryDL_RecordsAndLooksUpTelephonyCalls()
         Dim dl As New EnquiryDL()
-        Assert.Equal(0, dl.SaveKnowlarity_Temp(New DataTable(), 105, 0, 5))
-        Assert.Equal(1, dl.SynchronizeCallData_API("020-1", "key", "Phone", "9800000009", "Incoming", New Date(2026, 3, 1, 10, 0, 0), "u-1", 65, "9800000001", "k", "konnect",
-            New Date(2026, 3, 1, 10, 1, 5), "", "", "+05:30", "", 1, 5))
+        Assert.ThrowsAny(Of Exception)(Function() dl.SaveKnowlarity_Temp(New DataTable(), 105, 0, 5))
+        Dim synchronize = Function() dl.SynchronizeCallData_API("020-1", "key", "Phone", "9800000009", "Incoming", New Date(2026, 3, 1, 10, 0, 0), "u-1", 65, "9800000001", "k", "konnect",
+            New Date(2026, 3, 1, 10, 1, 5), "", "", "+05:30", "", 1, 5)
+        Assert.Equal(1, synchronize())
         Assert.Equal(65L, Db.Sent("SP_Web_SynchronizeCallData_API", "@call_duration"))
+        Db.Answer("SP_Web_SynchronizeCallData_API", "{'error':{'number':2627,'message':'Duplicate call'}}")
+        Assert.Throws(Of SqlClient.SqlException)(synchronize)
+        File.Delete(Path.Combine(Db.Folder, "SP_Web_SynchronizeCallData_API.json"))
         Dim tables As New Dictionary(Of String, Func(Of DataTable)) From {
             {"SP_Web_SwapPhysicalNymber", Function() dl.SwapPhysicalNymber(1, "S", 2)}, {"SP_Web_GetVirtualNoList", Function() dl.GetVirtuaNoData(5)},
             {"SP_Web_GetAgentList", Function() dl.GetAgentList(5)}, {"sp_web_Get_GetEmployeeeDataByPhysicalno", Function() dl.GetEmployeeeDataByPhysicalno(5)},
@@ -201,5 +205,17 @@ Public Class EnquiryDLTests
         Assert.Equal(1, New EnquiryDL().SaveKnowlarity_Temp_CDR(cdr, 105, 77, 5, ""))
         Assert.Equal("Call Missed", Db.Sent("SP_Knowlarity_Temp_CDR_Insert", "@type"))
         Assert.Equal("", Db.Sent("SP_Knowlarity_Temp_CDR_Insert", "@Recording_url"))
+    End Sub
+
+    <Fact>
+    Public Sub SaveKnowlarity_Temp_CDR_SavesAnAnsweredCallWhoseRecordingCannotBeHadWithoutOne()
+        For Each recording In {"", "http://127.0.0.1:" & Program.FreePorts() & "/r.mp3"}
+            Dim cdr = CallRecord("020-1", "9800000009", "Outgoing", "Phone", recording, "9800000001", "", "", "u-4", "65", "+05:30")
+            Assert.Equal(1, New EnquiryDL().SaveKnowlarity_Temp_CDR(cdr, 105, 77, 5, Db.Folder & "/"))
+            Assert.Equal("", Db.Sent("SP_Knowlarity_Temp_CDR_Insert", "@Recording_url"))
+        Next
+        Db.Answer("SP_Knowlarity_Temp_CDR_Insert", "{'error':{'number':2627,'message':'Duplicate call'}}")
+        Assert.Throws(Of SqlClient.SqlException)(Function() New EnquiryDL().SaveKnowlarity_Temp_CDR(CallRecord("020-1", "9800000009", "Incoming", "NO_ANSWER", "", "", "", "", "u-3", "0", "+05:30"), 105, 77, 5, ""))
+        File.Delete(Path.Combine(Db.Folder, "SP_Knowlarity_Temp_CDR_Insert.json"))
     End Sub
 End Class

@@ -180,9 +180,12 @@ Public Class ListDLTests
         table.Columns.Add("Name")
         table.Columns.Add("Age", GetType(Integer))
         table.Rows.Add("Asha", 31)
+        table.Rows.Add(DBNull.Value, DBNull.Value)
         Dim people = New RowMapper(Of Person)().MapRows(table)
-        Assert.Equal("Asha", people.Single().Name)
-        Assert.Equal(31, people.Single().Age)
+        Assert.Equal("Asha", people(0).Name)
+        Assert.Equal(31, people(0).Age)
+        Assert.Null(people(1).Name)
+        Assert.Equal(0, people(1).Age)
     End Sub
 
     <Fact>

@@ -31,6 +31,17 @@ Public Class SqlHelperTests
         params.Add("@Message", "")
         Call New SqlHelper().ExecuteStoredProcedure("SP_Test_Write", params, New List(Of String) From {"@Message"}, New List(Of Integer) From {20})
         Assert.Equal("Saved", params("@Message"))
+        params("@Message") = "x"
+        Call New SqlHelper().ExecuteStoredProcedure("SP_Test_Write", params, New List(Of String) From {"@Message"})
+        Assert.Equal("Saved", params("@Message"))
+        Using connection As New SqlClient.SqlConnection(SqlHelper.strConnectionString)
+            connection.Open()
+            Dim transaction = connection.BeginTransaction()
+            params("@Message") = ""
+            Call New SqlHelper().ExecuteStoredProcedure(connection, transaction, "SP_Test_Write", params, New List(Of String) From {"@Message"})
+            transaction.Commit()
+        End Using
+        Assert.Equal("Saved", params("@Message"))
     End Sub
 
     <Fact>

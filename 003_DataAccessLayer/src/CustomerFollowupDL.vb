@@ -103,7 +103,7 @@ Public Class CustomerFollowupDL
         lstParams.Add("@Booked", objFollowup.Booked)
         lstParams.Add("@Booking_Date", objFollowup.Booking_Date)
 
-        objDataAccessLayer.ExecuteStoredProcedure(strStoredProcedure, lstParams, Nothing)
+        Return objDataAccessLayer.ExecuteStoredProcedure(strStoredProcedure, lstParams, Nothing)
 
     End Function
 

@@ -1146,7 +1146,7 @@ Public Class EnquiryDL
 
     ''' <summary>
     ''' Stores the first row of a telephony call event against an enquiry and follow-up. The table
-    ''' needs at least one row. On any exception the function returns 0, the default Integer.
+    ''' needs at least one row. An exception goes to the caller.
     ''' </summary>
     Public Function SaveKnowlarity_Temp(ByVal KnowlarityData As DataTable, ByVal intEnquiryId As Integer, ByVal intFollowupId As Integer, ByVal GUID As Integer) As Integer
         Try
@@ -1177,12 +1177,12 @@ Public Class EnquiryDL
 
             Return objDataAccessLayer.ExecuteStoredProcedure(sp_name, arParameters)
         Catch ex As Exception
-
+            Throw ex
         End Try
     End Function
     ''' <summary>
-    ''' Sends an already parsed call record to the procedure unchanged. On any exception the
-    ''' function returns 0, the default Integer.
+    ''' Sends an already parsed call record to the procedure unchanged. An exception goes to the
+    ''' caller.
     ''' </summary>
     Public Function SynchronizeCallData_API(ByVal dispnumber As String, ByVal k_api_key As String, ByVal business_call_type As String, ByVal caller_id As String, ByVal call_type As String, ByVal start_time As DateTime, ByVal uuid As String, ByVal call_duration As Integer, ByVal destination As String, ByVal konnect_id As String, ByVal application As String, ByVal end_time As DateTime, ByVal resource_url As String, ByVal type As String, ByVal timezone_offset As String, ByVal Recording_url As String, ByVal APISourceId As Integer, ByVal GUID As Integer) As Integer
         Try
@@ -1212,15 +1212,15 @@ Public Class EnquiryDL
             Return objDataAccessLayer.ExecuteStoredProcedure(sp_name, arParameters)
 
         Catch ex As Exception
-
+            Throw ex
         End Try
     End Function
 
     ''' <summary>
     ''' Saves one call detail record built from the first row of KnowlarityData, downloading its
     ''' recording first when the call was answered. The table must hold at least one row with every
-    ''' column read below. Any exception, including one from SaveAudioFile, is caught here, and the
-    ''' function then returns 0, the default Integer.
+    ''' column read below. A recording that cannot be fetched or saved is sent as an empty
+    ''' @Recording_url; any other exception goes to the caller.
     ''' </summary>
     Public Function SaveKnowlarity_Temp_CDR(ByVal KnowlarityData As DataTable, ByVal intEnquiryId As Integer, ByVal intFollowupId As Integer, ByVal GUID As Integer, ByVal Filepath As String) As Integer
         Try
@@ -1257,7 +1257,7 @@ Public Class EnquiryDL
             ' The recording is fetched only when the call reached a destination. Otherwise
             ' @resource_url and @Recording_url are both sent as empty strings.
             If KnowlarityData.Rows(0)("destination").ToString() <> "" Then
-                strMP3File = SaveAudioFile(KnowlarityData.Rows(0)("resource_url"), KnowlarityData.Rows(0)("caller_id"), KnowlarityData.Rows(0)("call_type"), intEnquiryId.ToString(), GUID, Filepath)
+                strMP3File = SaveAudioFile(KnowlarityData.Rows(0)("resource_url").ToString(), KnowlarityData.Rows(0)("caller_id"), KnowlarityData.Rows(0)("call_type"), intEnquiryId.ToString(), GUID, Filepath)
                 strresurl = KnowlarityData.Rows(0)("resource_url").ToString()
             End If
             arParameters.Add("@type", strTypeOfCall)
@@ -1305,7 +1305,7 @@ Public Class EnquiryDL
             arParameters.Add("@GUID", GUID)
             Return objDataAccessLayer.ExecuteStoredProcedure(sp_name, arParameters)
         Catch ex As Exception
-
+            Throw ex
         End Try
     End Function
 
@@ -1320,10 +1320,8 @@ Public Class EnquiryDL
         ' "638400000000000000Incoming_a_b_42.mp3". Each part goes through ToFileNamePart, so a
         ' character not allowed in file names cannot break the path.
         Dim mp3FileName As String = System.DateTime.Now.Ticks.ToString() + ToFileNamePart(CallType) + "_" + ToFileNamePart(callerId) + "_" + ToFileNamePart(EnquiryID) + ".mp3"
-        ' WebRequest.Create runs before the Try, so an empty or malformed Url throws to the caller
-        ' instead of being caught below.
-        Dim request As HttpWebRequest = CType(WebRequest.Create(Url), HttpWebRequest)
         Try
+            Dim request As HttpWebRequest = CType(WebRequest.Create(Url), HttpWebRequest)
 
             Using response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse), reader As New BinaryReader(response.GetResponseStream())
                 ' ReadBytes stops at 10485760 bytes (10 × 1024 × 1024, i.e. 10 MiB) or at the end
@@ -1337,10 +1335,9 @@ Public Class EnquiryDL
                 End Using
             End Using
         Catch ex As Exception
-
+            mp3FileName = ""
         End Try
-        ' The generated name is returned even when the download or the write failed inside the
-        ' Try. A returned name does not prove the file exists.
+        ' An empty Url, or a download or write that failed, gives an empty name: no file was saved.
         Return mp3FileName
     End Function
 

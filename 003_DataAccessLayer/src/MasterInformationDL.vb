@@ -323,6 +323,7 @@ Public Class MasterInformationDL
                     End If
             End Select
         Next
+        Return intRowsAffected
     End Function
     ''' <summary>
     ''' Builds the batch payload for one list. For a table named City with one row where ID is 3 and

@@ -775,7 +775,7 @@ Public Class MediaTransactionDL
         Dim htParam As New Dictionary(Of String, Object)
         htParam.Add("@Agency_Id", ParamList(0))
         htParam.Add("@Media_Id", ParamList(1))
-        objSQlHelper.ExecuteStoredProcedure(strSP, htParam)
+        Return objSQlHelper.ExecuteStoredProcedure(strSP, htParam)
     End Function
 
     Public Function BillApprove(ByVal intBillID As Integer, ByVal strUsername As String) As Integer
@@ -784,7 +784,7 @@ Public Class MediaTransactionDL
         Dim htParam As New Dictionary(Of String, Object)
         htParam.Add("@Bill_Id", intBillID)
         htParam.Add("@UsrName", strUsername)
-        objSQlHelper.ExecuteStoredProcedure(strSP, htParam)
+        Return objSQlHelper.ExecuteStoredProcedure(strSP, htParam)
     End Function
 
 
@@ -794,7 +794,7 @@ Public Class MediaTransactionDL
         Dim htParam As New Dictionary(Of String, Object)
         htParam.Add("@Agency_Id", ParamList(0))
         htParam.Add("@Media_Id", ParamList(1))
-        objSQlHelper.ExecuteStoredProcedure(strSP, htParam)
+        Return objSQlHelper.ExecuteStoredProcedure(strSP, htParam)
     End Function
 
     Public Function GetADVERTISEMENT_AGENCY_MEDIA(ByVal intAgencyId As Integer) As DataTable

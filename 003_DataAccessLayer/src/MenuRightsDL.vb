@@ -63,7 +63,7 @@ Public Class MenuRightsDL
         Dim SPName As String = "Sp_Login_InsertUpdate"
         ' params goes through as given, so its keys must already match the procedure's parameter
         ' names, including the @.
-        objSqlHelper.ExecuteStoredProcedure(SPName, params, Nothing)
+        Return objSqlHelper.ExecuteStoredProcedure(SPName, params, Nothing)
     End Function
 
     Dim dt As DataTable

@@ -10,7 +10,9 @@ Public Class RowMapper(Of T)
             Dim Obj As T = Activator.CreateInstance(objT)
 
             For Each field As FieldInfo In objT.GetFields()
-                field.SetValue(Obj, dr(field.Name))
+                If Not IsDBNull(dr(field.Name)) Then
+                    field.SetValue(Obj, dr(field.Name))
+                End If
             Next
 
             ReturnList.Add(Obj)

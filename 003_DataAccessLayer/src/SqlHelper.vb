@@ -98,6 +98,9 @@ Public Class SqlHelper
                     For Each param As SqlParameter In objCmd.Parameters
                         If outParams.Contains(param.ParameterName) Then
                             param.Direction = ParameterDirection.InputOutput
+                            If param.DbType = DbType.String Then
+                                param.Size = -1
+                            End If
                         Else
                         End If
                     Next
@@ -135,6 +138,9 @@ Public Class SqlHelper
                     For Each param As SqlParameter In objCmd.Parameters
                         If outParams.Contains(param.ParameterName) Then
                             param.Direction = ParameterDirection.InputOutput
+                            If param.DbType = DbType.String Then
+                                param.Size = -1
+                            End If
                         Else
                         End If
                     Next

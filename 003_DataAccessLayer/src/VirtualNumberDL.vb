@@ -194,7 +194,7 @@ Public Class VirtualNumberDL
             dictParams.Add("@Type", Type)
             Result = objSqlHelper.ExecuteStoredProcedure(strStoredProcedure, dictParams)
         Catch ex As Exception
-
+            Throw ex
         End Try
         Return Result
     End Function
