@@ -149,7 +149,8 @@ Public Class CommonServiceTests
         Dim followup = "'Employee_Id':7,'Followup_Mode_Id':2,'Remark':'call back','GUID':5,'Ref_Type':1,'Ref_Id':11,'Reminder_Flag':1,'Reminder_Date':'2026-03-02','Reminder_Remark':'again','Reminder_Employee_Id':8"
         App.Answer("SP_Followup_InsertUpdate", "[[{'Saved':1}]]")
         ' SaveFollowup names its parameters in lower case.
-        Assert.Equal("Data Saved Successfully", PostJson("SaveFollowup", ("{'followup_id':0,'followup_date':'2026-03-01'," & followup & "}").ToLowerInvariant())("ClientMessage").ToString())
+        Dim saved = PostJson("SaveFollowup", ("{'followup_id':0,'followup_date':'2026-03-01'," & followup & "}").ToLowerInvariant())
+        Assert.Equal({"True", "Data Saved Successfully"}, {saved("IsSucess").ToString(), saved("ClientMessage").ToString()})
         Assert.Equal(8L, App.Sent("SP_Followup_InsertUpdate", "@Reminder_Employee_Id"))
         App.Answer("SP_Followup_InsertUpdate", "[[{'FollowUp_Id':9}]]")
         Assert.Equal(9, PostJson("CRM_SaveFollowupRemainder", "{'FollowUp_Id':0,'Followup_Date':'2026-03-01'," & followup & "}")("Result").Value(Of Integer)())
@@ -207,6 +208,10 @@ Public Class CommonServiceTests
         App.Answer("SP_Web_GetUnitInfoForAvailability", "[[{'Floor':null,'Floor_Id':0,'FloorCount':4,'Iunitno':12,'Area1':700,'Unitno':'A-102','Projno':1,'UnitCat_No':2,'UnitCat_Name':'2 BHK','Remark':'Available'}]]")
         unit = Post("GetUnitInformationAvailability", "{'ProjectId':'1','BldgId':'2'}")(0)
         Assert.Equal({"A-102", "700.00", "Available", ""}, {unit("Unitno"), unit("Area"), unit("Sale_Status_Desc"), unit("Floor")}.Select(Function(v) v.ToString()))
+        App.Answer("SP_Web_GetUnitInformation", "[[{'Floor':'1st','Floor_Id':1,'FloorCount':4,'Iunitno':11,'Area1':650.5,'Unitno':'A-101','Projno':1,'UnitCat_No':2,'UnitCat_Name':'2 BHK'},{'Floor':'1st','Floor_Id':null,'FloorCount':4,'Iunitno':12,'Area1':700,'Unitno':'A-102','Projno':1,'UnitCat_No':2,'UnitCat_Name':'2 BHK'}]]")
+        Assert.Throws(Of WebException)(Function() Post("GetUnitInformation", "{'ProjectId':'1','BldgId':'2'}"))
+        App.Answer("SP_Web_GetUnitInfoForAvailability", "[[{'Floor':null,'Floor_Id':0,'FloorCount':4,'Iunitno':12,'Area1':700,'Unitno':'A-102','Projno':1,'UnitCat_No':2,'UnitCat_Name':'2 BHK','Remark':'Available'},{'Floor':null,'Floor_Id':0,'FloorCount':4,'Iunitno':13,'Area1':700,'Unitno':'A-103','Projno':1,'UnitCat_No':2,'UnitCat_Name':'2 BHK','Remark':null}]]")
+        Assert.Throws(Of WebException)(Function() Post("GetUnitInformationAvailability", "{'ProjectId':'1','BldgId':'2'}"))
         App.Answer("SP_Web_GetTowerList", "[[{'Bldg':'Tower A','Bldg_Id':2}]]")
         App.Answer("SP_Web_Get_UnitTypeList", "[[{'UnitCat_Name':'2 BHK','UnitCat_No':3}]]")
         App.Answer("SP_Web_Get_FloorList", "[[{'FLOOR':'1st','Floor_Id':1},{'FLOOR':'none','Floor_Id':null}]]")
@@ -262,6 +267,9 @@ Public Class CommonServiceTests
         Dim call2 = Post("GetKnowlarityData", payload("Outbound", "AGENT_CALL"))(0)
         Assert.Equal({"11", "AGENT_CALL", "Outbound"}, {call2("endId"), call2("CallType"), call2("EventType")}.Select(Function(v) v.ToString()))
         Assert.Equal({"Outbound", "+919876543210", "11"}, {"@call_type", "@customer_number", "@Enquiry_id"}.Select(Function(p) App.Sent("SP_Knowlarity_Temp_Insert", p).ToString()))
+        App.Answer("SP_Knowlarity_Temp_Insert", "{'error':{'number':2627,'message':'Duplicate call'}}")
+        Assert.Throws(Of WebException)(Function() Post("GetKnowlarityData", payload("Outbound", "HANGUP")))
+        File.Delete(Path.Combine(App.Folder, "SP_Knowlarity_Temp_Insert.json"))
     End Sub
 
     <Fact>

@@ -35,7 +35,7 @@ Public Class PageHelperTests
         Assert.StartsWith(page, expired)
         Dim query = New URLMessage(expired.Substring(page.Length))
         Assert.Equal({"G1", "ravi", "109", "Marketing"}, {"Group_Code", "UserName", "ModuleId", "ModuleName"}.Select(Function(n) query.GetParam(n, "").ToString()).ToArray())
-        Dim other = App.Page("Probe.ashx?job=Logout&session.username=ravi")
+        Dim other = App.Page("Probe.ashx?job=Logout&session.username=asha")
         Assert.Equal("http://127.0.0.1:" & App.Port & "/AdminTool/Login.aspx", other.Location)
         Assert.EndsWith("0", other.Text)
     End Sub
@@ -50,6 +50,9 @@ Public Class PageHelperTests
         Assert.Equal("http://127.0.0.1:" & App.Port & "/AdminTool/DordezoSupportDesk.aspx", other.Location)
         Assert.Contains("""[MSG:boom];  [DEBUG_INFO:saving]", other.Text)
         Assert.Equal("Marketing", App.Sent("ErrorLogService.WriteErrorLog", "@ModuleName"))
+        App.Answer("WriteErrorLog", "{'error':{'number':50001,'message':'Log is full'}}")
+        Assert.Equal(other.Location, App.Page("Probe.ashx?job=Error").Location)
+        File.Delete(Path.Combine(App.Folder, "WriteErrorLog.json"))
         App.Probe("ErrorMessage&message=disk%20full")
         Assert.Equal("disk full", App.Sent("ErrorLogService.WriteErrorLog", "@ErrorMessageDescription"))
     End Sub
@@ -84,6 +87,8 @@ Public Class PageHelperTests
         Assert.Equal({1, 1, 1, 3}, {"Masking", "Popup", "PopupRight", "Transfer"}.Select(Function(f) CInt(flags(f))).ToArray())
         Dim none = App.Probe("Flags&session.GUID=7&session.UserId=u2")
         Assert.Equal({0, 0, 0, 0}, {"Masking", "Popup", "PopupRight", "Transfer"}.Select(Function(f) CInt(none(f))).ToArray())
+        Dim expired = App.Probe("Flags&session.GUID=5&session.UserId=")
+        Assert.Equal({0, 0}, {"PopupRight", "Transfer"}.Select(Function(f) CInt(expired(f))).ToArray())
     End Sub
 
     <Fact>
@@ -125,7 +130,7 @@ Public Class PageHelperTests
 
     <Fact>
     Public Sub ResourceFactory_ListsTheSharedResourcesAndThoseOfTheDocumentPage()
-        App.Answer("GetModuleVirtualDirectory", "[[{'Directory':'EDMS','ModuleId':118}]]")
+        App.Answer("GetModuleVirtualDirectory", "[[{'Directory':'EDMS','ModuleId':121}]]")
         Dim resources = App.Probe("Resources")
         Dim root = "http://127.0.0.1:" & App.Port & "/EDMS/Resources/Style/"
         Assert.Equal(root & "Plugins/Header/jqueryUI/jquery-ui.css", resources("Common")(0).ToString())
@@ -180,5 +185,11 @@ Public Class PageHelperTests
         Dim logs = App.Probe("Log&session.username=ravi&text=saved%20enquiry").Select(Function(l) l.ToString()).ToArray()
         Assert.Contains(logs, Function(l) l.Contains(" FENDETORLog.log: ") AndAlso l.Contains(" __ ravi : saved enquiry"))
         Assert.Contains(logs, Function(l) l.Contains(" LogHighriseLogin.log: ") AndAlso l.Contains(" __ ravi : saved enquiry"))
+        ServicePointManager.FindServicePoint(New Uri("http://127.0.0.1:" & App.Port)).ConnectionLimit = 20
+        Dim answers(99) As String
+        Dim requests = Enumerable.Range(0, 20).Select(Function(t) New Threading.Thread(Sub() Array.ForEach({0, 1, 2, 3, 4}, Sub(n) answers(t * 5 + n) = App.Page("Probe.ashx?job=Write&text=at%20once").Text))).ToList()
+        requests.ForEach(Sub(request) request.Start())
+        requests.ForEach(Sub(request) request.Join())
+        Assert.All(answers, Sub(answer) Assert.Equal("""written""", answer))
     End Sub
 End Class

@@ -21,6 +21,15 @@ Public Class PageHelperUnitTests
     End Sub
 
     <Fact>
+    Public Sub ResetUnusedSessionKeysInPage_RemovesThePagesEntriesFromTheSession()
+        OpenSession()
+        HttpContext.Current.Session(SessionKeys.dtEmployee) = "employees"
+        SessionKeys.ResetUnusedSessionKeysInPage("Employee.aspx")
+        Assert.Null(HttpContext.Current.Session("dtEmployee"))
+        Assert.Equal("dtEmployee", SessionKeys.dtEmployee)
+    End Sub
+
+    <Fact>
     Public Sub UploadImageScript_OpensTheUploadDialogForTheRecord()
         Assert.Contains("UploadImage.aspx?DocRefID=105&DocType=Photo &DocTypeId=3 ", CommonFunctions.UploadImageScript(105, " Photo ", 3))
     End Sub

@@ -42,7 +42,7 @@ Public Class Probe
                 context.Response.Cookies.Add(New HttpCookie(FormsAuthentication.FormsCookieName, FormsAuthentication.Encrypt(ticket)))
                 Return ticket.Name
             Case "Logout"
-                Services.IsSessionExpire = q("expired") = "1"
+                If q("expired") IsNot Nothing Then Services.IsSessionExpire = q("expired") = "1"
                 Services.Logout(False)
                 Return context.Session.Count
             Case "SqlError"
@@ -74,7 +74,7 @@ Public Class Probe
                     .ProcessOfUser = Services.GetSubscribedModulesByUserId("u1", 2, 0, 150), .LoginStatus = Services.CheckLoginStatus("u1"),
                     .Modules = Services.GetModuleList(), .Subscription = Services.GetModuleSubscriptionByGUID(5, 109)}
             Case "UpdateLogin"
-                Return Services.UpdateLogin("u1", True, 5, "127.0.0.1", "PC1", "Firefox", "Linux", "signed in", "12", 0)
+                Return Services.UpdateLogin("u1", True, 5, "127.0.0.1", "PC1", "Firefox", "Linux", "signed in", "12", Constants.MODULE_ID)
             Case "Flags"
                 Return New With {.Masking = Services.CheckPhoneNumberMasking(), .Popup = Services.Marketing_ShowPopup_Pending_Followup(),
                     .PopupRight = Services.Marketing_ShowPopup_Pending_Followup_Right(), .Transfer = Services.checkIsTransfer_Enquiry_FollowupprocessRight()}
@@ -127,9 +127,10 @@ Public Class Probe
                 Dim html As New IO.StringWriter()
                 list.RenderControl(New UI.HtmlTextWriter(html))
                 Return html.ToString()
-            Case "Log"
+            Case "Log", "Write"
                 Logger.GetInstance.WriteToFile(q("text"))
                 FENDETORLogger.GetInstance.WriteToFile(q("text"))
+                If job = "Write" Then Return "written"
                 Return IO.Directory.GetFiles(HostingEnvironment.ApplicationPhysicalPath & "AppLog").Select(Function(f) IO.Path.GetFileName(f) & ": " & IO.File.ReadAllText(f)).OrderBy(Function(f) f)
         End Select
         Return "unknown job"

@@ -729,6 +729,7 @@ Public Class CommonService
                 arrUnit.Add(objUnit)
             Next
         Catch ex As Exception
+            Throw ex
         End Try
 
         Return arrUnit.ToArray()
@@ -809,6 +810,7 @@ Public Class CommonService
                 arrUnit.Add(objUnit)
             Next
         Catch ex As Exception
+            Throw ex
         End Try
 
         Return arrUnit.ToArray()
@@ -1248,7 +1250,7 @@ Public Class CommonService
             End If
             Return (objList.ToArray())
         Catch ex As Exception
-            Return Nothing
+            Throw ex
 
         End Try
     End Function
@@ -1862,7 +1864,7 @@ Public Class CommonService
             Dim ref_id1 As Integer
             ref_id1 = objBLL.savefollowup(followup_id, followup_date, employee_id, followup_mode_id, remark, guid, ref_type, ref_id, reminder_flag, reminder_date, reminder_remark, reminder_employee_id)
             If (ref_id1 > 0) Then
-                Return "{""IsSucess"":""" & "False" & """,""Data"":""" & ref_id1 & """,""ClientMessage"":""" & "Data Saved Successfully" & """}"
+                Return "{""IsSucess"":""" & "True" & """,""Data"":""" & ref_id1 & """,""ClientMessage"":""" & "Data Saved Successfully" & """}"
             Else
                 Return "{""IsSucess"":""" & "False" & """,""ClientMessage"":""" & "Issue while save data" & """}"
             End If

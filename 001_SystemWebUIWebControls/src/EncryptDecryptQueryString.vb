@@ -23,7 +23,7 @@ Public Class EncryptDecryptQueryString
             Dim textEncoding As System.Text.Encoding = System.Text.Encoding.UTF8
             Return textEncoding.GetString(ms.ToArray())
         Catch e As Exception
-            Return e.Message
+            Return String.Empty
         End Try
     End Function
 

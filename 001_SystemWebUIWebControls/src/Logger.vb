@@ -34,18 +34,20 @@ Public Class Logger
             strContent = HttpContext.Current.Session("username") & " : " & strContent
         End If
 
-        Dim allInput As String = [String].Format("{0:yyyy-MM-dd hh:mm:ss} __ {1}", DateTime.Now, strContent)
+        Dim allInput As String = [String].Format("{0:yyyy-MM-dd HH:mm:ss} __ {1}", DateTime.Now, strContent)
 
-        If Not File.Exists(logPath) Then
-            ' Create a file to write to. 
-            Using newFile As StreamWriter = File.CreateText(logPath)
-                newFile.WriteLine(allInput)
-            End Using
-        Else
-            Using newFile As StreamWriter = File.AppendText(logPath)
-                newFile.WriteLine(allInput)
-            End Using
-        End If
+        SyncLock padlock
+            If Not File.Exists(logPath) Then
+                ' Create a file to write to. 
+                Using newFile As StreamWriter = File.CreateText(logPath)
+                    newFile.WriteLine(allInput)
+                End Using
+            Else
+                Using newFile As StreamWriter = File.AppendText(logPath)
+                    newFile.WriteLine(allInput)
+                End Using
+            End If
+        End SyncLock
     End Sub
 
 End Class

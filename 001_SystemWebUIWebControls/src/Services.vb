@@ -16,10 +16,17 @@ Imports DataAccessLayer
 
 Public Class Services
     ''' <summary>
-    ''' This is Shared, so one value serves every user and request in the application. Logout reads
-    ''' it to choose between the timeout page and the login page.
+    ''' Kept in the user's session, so one user's expiry does not reach another's logout. Logout
+    ''' reads it to choose between the timeout page and the login page.
     ''' </summary>
-    Public Shared IsSessionExpire As Boolean
+    Public Shared Property IsSessionExpire As Boolean
+        Get
+            Return CBool(HttpContext.Current.Session("IsSessionExpire"))
+        End Get
+        Set(ByVal value As Boolean)
+            HttpContext.Current.Session("IsSessionExpire") = value
+        End Set
+    End Property
 
     Public Shared Function CheckLoginStatus(ByVal UserID As String) As DataTable
 
@@ -123,7 +130,8 @@ Public Class Services
                     If errSqlException.Number >= 50000 Then
                         'log the error to the file using the error handling service..
                         If Not (objErrorLogService.WriteErrorLog(struct, False)) Then
-                            HttpContext.Current.Response.Write("Error in Error Handling Service<br />" + ex.ToString)
+                            HttpContext.Current.Response.Write(Constants.errmsg_ErrorInErrorHandlingService)
+                            Logger.GetInstance.WriteToFile(ex.ToString)
                         End If
                         Return errSqlException.Message
                     End If
@@ -145,7 +153,8 @@ Public Class Services
                 'redirecting to custom page..
                 HttpContext.Current.Response.Redirect(strRedirectPage, False)
             Else
-                HttpContext.Current.Response.Write("Error in Error Handling Service<br />" + ex.ToString)
+                HttpContext.Current.Response.Write(Constants.errmsg_ErrorInErrorHandlingService)
+                Logger.GetInstance.WriteToFile(ex.ToString)
             End If
             Return String.Empty
 
@@ -155,6 +164,7 @@ Public Class Services
             Dim strRedirectPage As String
 
             strRedirectPage = GetBaseURL() & "/" & ModuleVirtualDirectory.Trim() & "/DordezoSupportDesk.aspx"
+            HttpContext.Current.Response.Redirect(strRedirectPage, False)
             Return String.Empty
         End Try
     End Function
@@ -282,7 +292,7 @@ Public Class Services
     Public Shared Function UpdateLogin(ByVal UserId As String, ByVal LoginStatus As Boolean, ByVal GUID As Integer, ByVal IpAddress As String, ByVal MachineName As String, ByVal Browser As String, ByVal OperatingSystem As String, ByVal Remarks As String, ByVal LogID As String, ByVal MODULE_ID As Integer) As String
 
         Dim objAdminConfigService As New AdminConfigService
-        Return (objAdminConfigService.UpdateLoginStatus(UserId, LoginStatus, GUID, IpAddress, MachineName, Browser, OperatingSystem, Remarks, LogID, Constants.MODULE_ID))
+        Return (objAdminConfigService.UpdateLoginStatus(UserId, LoginStatus, GUID, IpAddress, MachineName, Browser, OperatingSystem, Remarks, LogID, MODULE_ID))
 
     End Function
 
@@ -333,7 +343,7 @@ Public Class Services
         Dim objTable As New DataTable
         ' 2 is UserRightType.PROCESS and 150 is PROCESS_LIST.Marketing_ShowPopup_Pending_Followup.
         objTable = GetProcessListByUserId(SessionManager.UserId, 2, 0, 150)
-        If objTable.Rows.Count > 0 Then
+        If objTable IsNot Nothing AndAlso objTable.Rows.Count > 0 Then
             If Not (IsDBNull(objTable.Rows(0).Item("Right"))) Then
                 ' Val never throws. Val("1") is 1 and Val("abc") is 0. Val("2.6") is 2.6, which
                 ' CInt rounds to 3.
@@ -356,7 +366,7 @@ Public Class Services
         ' 2 is UserRightType.PROCESS and 254 is PROCESS_LIST.Transfer_Enquiry_Followup. The value
         ' is read as in the method above.
         objTable = GetProcessListByUserId(SessionManager.UserId, 2, 0, 254)
-        If objTable.Rows.Count > 0 Then
+        If objTable IsNot Nothing AndAlso objTable.Rows.Count > 0 Then
             If Not (IsDBNull(objTable.Rows(0).Item("Right"))) Then
                 IsTransfer_Enquiry_Followup = CInt(Val(objTable.Rows(0).Item("Right")))
             Else
@@ -419,9 +429,9 @@ Public Class Services
 
     ''' <summary>
     ''' Modules that these helpers name beside Constants.MODULE_LIST. EDMS, the document management
-    ''' module, takes the id that MODULE_LIST leaves free between Logistic and MIS.
+    ''' module, takes the first id after those of MODULE_LIST.
     ''' </summary>
     Public Enum Modules
-        EDMS = 118
+        EDMS = 121
     End Enum
 End Class
