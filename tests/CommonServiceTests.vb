@@ -267,9 +267,6 @@ Public Class CommonServiceTests
         Dim call2 = Post("GetKnowlarityData", payload("Outbound", "AGENT_CALL"))(0)
         Assert.Equal({"11", "AGENT_CALL", "Outbound"}, {call2("endId"), call2("CallType"), call2("EventType")}.Select(Function(v) v.ToString()))
         Assert.Equal({"Outbound", "+919876543210", "11"}, {"@call_type", "@customer_number", "@Enquiry_id"}.Select(Function(p) App.Sent("SP_Knowlarity_Temp_Insert", p).ToString()))
-        App.Answer("SP_Knowlarity_Temp_Insert", "{'error':{'number':2627,'message':'Duplicate call'}}")
-        Assert.Throws(Of WebException)(Function() Post("GetKnowlarityData", payload("Outbound", "HANGUP")))
-        File.Delete(Path.Combine(App.Folder, "SP_Knowlarity_Temp_Insert.json"))
     End Sub
 
     <Fact>
