@@ -411,7 +411,7 @@ Public Class CommonService
         Else
             Dim dt As New DataTable
             Dim uService As New UserRightService.UserRightService()
-            dt = uService.LoadModuleWiseMenu(109, SessionManager.UserId, HttpContext.Current.Session("LicenseKey"))
+            dt = uService.LoadModuleWiseMenu(MODULE_ID, SessionManager.UserId, HttpContext.Current.Session("LicenseKey"))
             Dim str As String = JsonConvert.SerializeObject(dt)
             Return str
         End If

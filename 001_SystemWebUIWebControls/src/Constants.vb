@@ -150,8 +150,7 @@ Public Class Constants
     End Sub
 
     ''' <summary>
-    ''' Services passes 2 (PROCESS) as a plain integer when it reads process rights. No member uses
-    ''' 9.
+    ''' No member uses 9.
     ''' </summary>
     Public Enum UserRightType
         PROJECT = 1
@@ -291,10 +290,6 @@ Public Class Constants
     ''' <remarks></remarks>
 
     Public Enum PROCESS_LIST
-        ''' <summary>
-        ''' Services passes 150 and 254 as literals rather than through this enum, so changing these
-        ''' values here does not change those calls.
-        ''' </summary>
         EnquiryBrowse = 28
         Enquiry_Add_Edit_Enquiry = 29
         Enquiry_Add_BackDated_Enquiry = 138

@@ -341,8 +341,7 @@ Public Class Services
     Public Shared Function Marketing_ShowPopup_Pending_Followup_Right() As Integer
         Dim ShowPopup_Pending_Followup As Integer = 0
         Dim objTable As New DataTable
-        ' 2 is UserRightType.PROCESS and 150 is PROCESS_LIST.Marketing_ShowPopup_Pending_Followup.
-        objTable = GetProcessListByUserId(SessionManager.UserId, 2, 0, 150)
+        objTable = GetProcessListByUserId(SessionManager.UserId, UserRightType.PROCESS, 0, PROCESS_LIST.Marketing_ShowPopup_Pending_Followup)
         If objTable IsNot Nothing AndAlso objTable.Rows.Count > 0 Then
             If Not (IsDBNull(objTable.Rows(0).Item("Right"))) Then
                 ' Val never throws. Val("1") is 1 and Val("abc") is 0. Val("2.6") is 2.6, which
@@ -363,9 +362,8 @@ Public Class Services
     Public Shared Function checkIsTransfer_Enquiry_FollowupprocessRight() As Integer
         Dim IsTransfer_Enquiry_Followup As Integer = 0
         Dim objTable As New DataTable
-        ' 2 is UserRightType.PROCESS and 254 is PROCESS_LIST.Transfer_Enquiry_Followup. The value
-        ' is read as in the method above.
-        objTable = GetProcessListByUserId(SessionManager.UserId, 2, 0, 254)
+        ' The value is read as in the method above.
+        objTable = GetProcessListByUserId(SessionManager.UserId, UserRightType.PROCESS, 0, PROCESS_LIST.Transfer_Enquiry_Followup)
         If objTable IsNot Nothing AndAlso objTable.Rows.Count > 0 Then
             If Not (IsDBNull(objTable.Rows(0).Item("Right"))) Then
                 IsTransfer_Enquiry_Followup = CInt(Val(objTable.Rows(0).Item("Right")))
