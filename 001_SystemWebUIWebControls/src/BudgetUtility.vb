@@ -45,7 +45,6 @@ Public Class BudgetUtility
         End If
 
         Dim arr = SelectedAmounts.Split(",")
-        Dim budID = budgetIds.Split(",")
         Dim i As Integer = 0
 
         For Each budget As BalanceBudgetEntity In response.lstBalanceBudget

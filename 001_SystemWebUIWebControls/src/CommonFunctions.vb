@@ -40,9 +40,6 @@ Public Class CommonFunctions
     Public Shared Sub SaveImage(ByVal strDocType As String, ByVal intDocTypeId As Integer, ByVal intDocRefId As Integer, ByVal strFilePath As String, ByVal image As Image)
 
         Dim DocumentService As New DocumentManagementService.DocumentManagementService
-        Dim listString As New List(Of String)
-        Dim ds As New DataSet()
-        Dim dt As New DataTable()
         DocumentService.SaveDocument(NewDocument(strDocType, intDocTypeId, intDocRefId, strFilePath, ""))
         image.ImageUrl = strFilePath
     End Sub
@@ -52,12 +49,10 @@ Public Class CommonFunctions
     ''' upload when there is none and removal when there is one.
     ''' </summary>
     Public Shared Sub ShowImage(ByVal strDocType As String, ByVal intDocRefId As Integer, ByVal strFilePath As String, ByVal image As Image, ByVal imguploadbtn As Button, ByVal imgRemoveBtn As Button)
-        Dim dt As New DataTable
         ShowImage(strDocType, intDocRefId, strFilePath, image, CType(imguploadbtn, WebControl), imgRemoveBtn)
     End Sub
 
     Public Shared Sub ShowImage(ByVal strDocType As String, ByVal intDocRefId As Integer, ByVal strFilePath As String, ByVal image As Image, ByVal imguploadbtn As ImageButton, ByVal imgRemoveBtn As ImageButton)
-        Dim dt As New DataTable
         ShowImage(strDocType, intDocRefId, strFilePath, image, CType(imguploadbtn, WebControl), imgRemoveBtn)
     End Sub
 
@@ -79,7 +74,6 @@ Public Class CommonFunctions
     End Function
 
     Public Shared Sub RemoveImage(ByVal strDocType As String, ByVal intDocRefId As Integer, ByVal intDocTypeId As Integer, ByVal image As Image)
-        Dim dt As New DataTable()
         Dim DocuService As New DocumentManagementService.DocumentManagementService()
         Dim intRemove As Integer = 0
         Dim filterDocuments = Filter(strDocType, intDocRefId)

@@ -468,7 +468,6 @@ Public Class CommonService
 
 
     Public Shared Function MakeWebRequest(ByVal strURL As String) As String
-        Dim retData As String = ""
 
         '...Create the parameters/data that you want to pass to 
         '...the Requested page.
@@ -535,7 +534,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function SavePositionCutPaste(ByVal empID As String, ByVal newParentID As String) As String
-        Dim BL1, BL2 As New DataAccessLayer.EmployeeDL
+        Dim BL1 As New DataAccessLayer.EmployeeDL
         BL1.CutPasteEmployee(Val(empID), Val(newParentID))
         Return "True"
     End Function
@@ -629,7 +628,7 @@ Public Class CommonService
 
     <WebMethod(EnableSession:=True)>
     Public Function DeleteEmployee(ByVal Employee_id As String) As String
-        Dim BL1, BL2 As New DataAccessLayer.EmployeeDL
+        Dim BL1 As New DataAccessLayer.EmployeeDL
         Employee_id = BL1.DeleteEmployee(Employee_id)
 
         If Employee_id = "1" Then
@@ -643,7 +642,6 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function DeleteCampaign(ByVal CampaignId As String) As String
         Dim BL1 As New DataAccessLayer.MediaTransactionDL
-        Dim BL2 As New DataAccessLayer.EmployeeDL
         Dim params As New Dictionary(Of String, Object)
         params.Add("@CampaignId", CampaignId)
         CampaignId = BL1.DeleteCampaign(params)
@@ -656,7 +654,6 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function DeleteMediaGroup(ByVal CampaignId As String, ByVal MediaGroupId As String) As String
         Dim BL1 As New DataAccessLayer.MediaTransactionDL
-        Dim BL2 As New DataAccessLayer.EmployeeDL
         Dim params As New Dictionary(Of String, Object)
         params.Add("@CampaignId", CampaignId)
         params.Add("@MediaGroupId", MediaGroupId)
@@ -671,7 +668,6 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function DeleteMedia(ByVal CampaignId As String, ByVal MediaGroupId As String, ByVal MediaId As String) As String
         Dim BL1 As New DataAccessLayer.MediaTransactionDL
-        Dim BL2 As New DataAccessLayer.EmployeeDL
         Dim params As New Dictionary(Of String, Object)
         params.Add("@CampaignId", CampaignId)
         params.Add("@MediaGroupId", MediaGroupId)
@@ -686,7 +682,6 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function DeleteSource(ByVal SourceId As String, ByVal MediaGroupId As String, ByVal MediaId As String) As String
         Dim BL1 As New DataAccessLayer.MediaTransactionDL
-        Dim BL2 As New DataAccessLayer.EmployeeDL
         Dim params As New Dictionary(Of String, Object)
         params.Add("@SourceId", SourceId)
         params.Add("@MediaGroupId", MediaGroupId)
@@ -918,9 +913,7 @@ Public Class CommonService
     Public Function GetKnowlarityData(ByVal intEnquiryID As String, ByVal JSONData As String) As KnrowModel()
         Dim objList = New List(Of KnrowModel)
         Try
-            Dim objProjectBL As New DataAccessLayer.ProjectDL
             Dim objDL As New DataAccessLayer.EnquiryDL
-            Dim strResult As Object = New Object()
             Dim dt As New DataTable()
             Dim iModeId As Integer
             Dim objBL As New DataAccessLayer.CustomerFollowupDL
@@ -1160,7 +1153,6 @@ Public Class CommonService
                             HttpContext.Current.Session("CallPlace") = "CallPlace"
                             If bllTable.Rows(0)("Booked") = "C" Then
                                 Dim objBLE As New DataAccessLayer.EnquiryDL
-                                Dim snotes = "Enquiry Opened, Enquiry No - " & bllTable.Rows(0)("Enquiry_id")
                                 objBLE.Enquiry_Open(Val(bllTable.Rows(0)("Enquiry_id")))
 
                             End If
@@ -1354,13 +1346,12 @@ Public Class CommonService
         Dim lBuildingId As Integer = 0
         Dim lWingId As Integer = 0
         Dim lUnitId As Integer = 0
-        Dim lFloorId As Integer = 0
         Dim intParentId As Integer
 
-        lProjectId = Convert.ToInt32(intProject)
-        lBuildingId = Convert.ToInt32(intBuildig)
-        lWingId = Convert.ToInt32(intWing)
-        lUnitId = Convert.ToInt32(intUnit)
+        lProjectId = intProject
+        lBuildingId = intBuildig
+        lWingId = intWing
+        lUnitId = intUnit
         Select Case NodeType
             Case "0"
                 Dim obList = objMaster.ProjectListEntity
@@ -1651,7 +1642,7 @@ Public Class CommonService
         Dim obj As New DataAccessLayer.MediaTransactionDL
         ParamList.Add(SourceId)
         ParamList.Add(Source)
-        ParamList.Add(Convert.ToDateTime(DateTime.Now).ToString("yyyy-MM-dd"))
+        ParamList.Add(DateTime.Now.ToString("yyyy-MM-dd"))
         ParamList.Add(0)
         ParamList.Add(0)
         ParamList.Add(Position_Id)
@@ -1662,13 +1653,13 @@ Public Class CommonService
         ParamList.Add(MediaId)
         ParamList.Add(Event_Id)
         If DateFrom = "" Then
-            ParamList.Add(Convert.ToDateTime(DateTime.Now).ToString("yyyy-MM-dd"))
+            ParamList.Add(DateTime.Now.ToString("yyyy-MM-dd"))
         Else
             ParamList.Add(Convert.ToDateTime(DateFrom).ToString("yyyy-MM-dd"))
         End If
 
         If DateTo = "" Then
-            ParamList.Add(Convert.ToDateTime(DateTime.Now).ToString("yyyy-MM-dd"))
+            ParamList.Add(DateTime.Now.ToString("yyyy-MM-dd"))
         Else
             ParamList.Add(Convert.ToDateTime(DateTo).ToString("yyyy-MM-dd"))
         End If
@@ -1743,9 +1734,7 @@ Public Class CommonService
         Dim objBL As New DataAccessLayer.EmployeeDL
         Dim intResult As Integer
         intResult = objBL.SaveNewRule(Rule_Id, RuleDesc, GUID, Status, UserName)
-        Dim sResult As Integer
-        sResult = intResult
-        Return sResult
+        Return intResult
     End Function
 
     <WebMethod(EnableSession:=True)>
@@ -1764,9 +1753,7 @@ Public Class CommonService
         Dim objBL As New DataAccessLayer.EmployeeDL
         Dim intResult As Integer
         intResult = objBL.DeleteRule(Rule_Id)
-        Dim sResult As Integer
-        sResult = intResult
-        Return sResult
+        Return intResult
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetEnquiryAllocationRuleList(ByVal Rule_Id As Integer) As String

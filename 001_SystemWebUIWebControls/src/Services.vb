@@ -78,7 +78,7 @@ Public Class Services
             struct.ProductVersion = System.Configuration.ConfigurationManager.AppSettings("ProductVersion")
 
             'log the error to the file using the error handling service..
-            Dim status As Boolean = objErrorLogService.WriteErrorLog(struct, False)
+            objErrorLogService.WriteErrorLog(struct, False)
 
         Catch ex As System.Exception
             Throw ex
@@ -108,7 +108,7 @@ Public Class Services
             struct.ErrorMessageDate = Now
 
             'fill application specific information..
-            struct.ErrorMessageDescription = "[MSG:" + ex.Message.ToString().Trim + "];  [DEBUG_INFO:" + additionalInfo + "]; " + "[STACK_TRACE: " + ex.StackTrace.ToString().Trim + "]"
+            struct.ErrorMessageDescription = "[MSG:" + ex.Message.Trim + "];  [DEBUG_INFO:" + additionalInfo + "]; " + "[STACK_TRACE: " + ex.StackTrace.Trim + "]"
 
             struct.ModuleName = System.Configuration.ConfigurationManager.AppSettings("ModuleName")
             struct.ModuleVersion = SessionManager.BuildVersion
@@ -122,7 +122,7 @@ Public Class Services
                 additionalInfo = additionalInfo + " ;SPName= " + errSqlException.Procedure
                 ' The description is rebuilt so that the SPName added above is logged. Only SQL
                 ' errors carry the procedure name.
-                struct.ErrorMessageDescription = "[MSG:" + ex.Message.ToString().Trim + "];  [DEBUG_INFO:" + additionalInfo + "]; " + "[STACK_TRACE: " + ex.StackTrace.ToString().Trim + "]"
+                struct.ErrorMessageDescription = "[MSG:" + ex.Message.Trim + "];  [DEBUG_INFO:" + additionalInfo + "]; " + "[STACK_TRACE: " + ex.StackTrace.Trim + "]"
 
                 If Not (errSqlException Is Nothing) Then
                     ' SQL Server gives 50000 and above to messages raised by procedure code, so
@@ -334,7 +334,6 @@ Public Class Services
         Else
             ShowPopup_Pending_Followup = 0
         End If
-        ShowPopup_Pending_Followup = ShowPopup_Pending_Followup
         Return ShowPopup_Pending_Followup
     End Function
 #Region "UserRight Maretting_ShowPopup_Pending_Followup"
@@ -347,13 +346,8 @@ Public Class Services
                 ' Val never throws. Val("1") is 1 and Val("abc") is 0. Val("2.6") is 2.6, which
                 ' CInt rounds to 3.
                 ShowPopup_Pending_Followup = CInt(Val(objTable.Rows(0).Item("Right")))
-            Else
-                ShowPopup_Pending_Followup = ShowPopup_Pending_Followup
             End If
-        Else
-            ShowPopup_Pending_Followup = ShowPopup_Pending_Followup
         End If
-        ShowPopup_Pending_Followup = ShowPopup_Pending_Followup
         Return ShowPopup_Pending_Followup
     End Function
 #End Region
@@ -367,11 +361,7 @@ Public Class Services
         If objTable IsNot Nothing AndAlso objTable.Rows.Count > 0 Then
             If Not (IsDBNull(objTable.Rows(0).Item("Right"))) Then
                 IsTransfer_Enquiry_Followup = CInt(Val(objTable.Rows(0).Item("Right")))
-            Else
-                IsTransfer_Enquiry_Followup = IsTransfer_Enquiry_Followup
             End If
-        Else
-            IsTransfer_Enquiry_Followup = IsTransfer_Enquiry_Followup
         End If
         Return IsTransfer_Enquiry_Followup
     End Function
@@ -393,7 +383,7 @@ Public Class Services
         Dim arrEventNo As String() = strEventNoList.Split(","c)
         Dim bCheckEvent As Boolean = False
         For iIndex As Integer = 0 To arrEventNo.Length - 1
-            If arrEventNo(iIndex) = EventNo.ToString() Then
+            If arrEventNo(iIndex) = EventNo Then
                 bCheckEvent = True
                 Exit For
             End If
