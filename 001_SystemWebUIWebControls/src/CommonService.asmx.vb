@@ -29,87 +29,87 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function GetBudgetHeads(ByVal ProjectId As Integer, ByVal TaskId As Integer) As String
         Dim dtHeads As DataTable
-        Dim strDate As String
+        Dim strData As String
         Dim ob As New DataAccessLayer.MediaTransactionDL
         dtHeads = ob.GetBudgetHeads(ProjectId, TaskId)
-        strDate = JsonConvert.SerializeObject(dtHeads)
-        Return strDate
+        strData = JsonConvert.SerializeObject(dtHeads)
+        Return strData
     End Function
 
     <WebMethod(EnableSession:=True)>
     Public Function GetSourceWiseEnquiries(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer, ByVal ProjectId As String) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetSourceWiseEnquiries(FromDate, ToDate, GUID, EmployeeId, ProjectId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetSourceWiseBookingEnquiries(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer, ByVal ProjectId As String) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetSourceWiseBookingEnquiries(FromDate, ToDate, GUID, EmployeeId, ProjectId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetSourceWiseCostPerEnquiries(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer, ByVal ProjectId As String) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetSourceWiseCostPerEnquiries(FromDate, ToDate, GUID, EmployeeId, ProjectId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetSourceWiseCostPerClosureEnquiries(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer, ByVal ProjectId As String) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetSourceWiseCostPerClosureEnquiries(FromDate, ToDate, GUID, EmployeeId, ProjectId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
 
 
     <WebMethod(EnableSession:=True)>
     Public Function GetOpenEnquiryAgeWise(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer, ByVal ProjectId As String) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetOpenEnquiryAgeWise(FromDate, ToDate, GUID, EmployeeId, ProjectId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetEmployeeWiseEnquiries(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer, ByVal ProjectId As String) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetEmployeeWiseEnquiries(FromDate, ToDate, GUID, EmployeeId, ProjectId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetEmployeeWiseBookedEnquiries(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer, ByVal ProjectId As String) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetEmployeeWiseBookedEnquiries(FromDate, ToDate, GUID, EmployeeId, ProjectId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
 
     <WebMethod(EnableSession:=True)>
     Public Function GetEmployeePerformance(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer, ByVal ProjectId As String) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetEmployeePerformance(FromDate, ToDate, GUID, EmployeeId, ProjectId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
 
     <WebMethod(EnableSession:=True)>
@@ -125,87 +125,87 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function GetAdvertisemonthwise(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer, ByVal ProjectId As String) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetAdvertisemonthwise(FromDate, ToDate, GUID, EmployeeId, ProjectId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
 
     <WebMethod(EnableSession:=True)>
     Public Function GetEnquirySummaryDashboard(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetEnquirySummaryDashboard(FromDate, ToDate, GUID, EmployeeId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetStageWiseSummaryDashboard(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetStageWiseSummaryDashboard(FromDate, ToDate, GUID, EmployeeId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetClosedEnquiriesDashboard(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetClosedEnquiriesDashboard(FromDate, ToDate, GUID, EmployeeId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetProjectWiseSiteVisitDashboard(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetProjectWiseSiteVisitDashboard(FromDate, ToDate, GUID, EmployeeId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetTotalEnquiriesDashboard(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetTotalEnquiriesDashboard(FromDate, ToDate, GUID, EmployeeId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetEmployeeWiseEnquiriesDashboard(ByVal FromDate As String, ByVal ToDate As String, ByVal GUID As Integer, ByVal EmployeeId As Integer) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.DashboardDL
         ds = objDL.GetEmployeeWiseEnquiriesDashboard(FromDate, ToDate, GUID, EmployeeId)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
 
 
     <WebMethod(EnableSession:=True)>
     Public Function GetFinalResult(ByVal GUID As String) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.FinalResultDL
         ds = objDL.GetAllMaster(0, 0, GUID)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
 
     <WebMethod(EnableSession:=True)>
     Public Function GetProjects(ByVal RoleId As String, ByVal GUID As Integer) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.EnquiryDL
         ds = objDL.GetProjects(Session("UserId"), GUID)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
     ''EndProject
 
@@ -213,11 +213,11 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function GetEmployees(ByVal GUID As String) As String
         Dim ds As DataSet
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.EmployeeDL
         ds = objDL.GetEmployees(GUID)
-        strDate = JsonConvert.SerializeObject(ds)
-        Return strDate
+        strData = JsonConvert.SerializeObject(ds)
+        Return strData
     End Function
     ''EndGetEmployees
 
@@ -225,11 +225,11 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function GetSOI(ByVal GUID As String) As String
         Dim DT As DataTable
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.ControlPanelDL
         DT = objDL.GetSourceList(GUID)
-        strDate = JsonConvert.SerializeObject(DT)
-        Return strDate
+        strData = JsonConvert.SerializeObject(DT)
+        Return strData
     End Function
     ''EndGetSOI
 
@@ -237,11 +237,11 @@ Public Class CommonService
     <WebMethod(EnableSession:=True)>
     Public Function GetEmailTemplateDropdown(ByVal GUID As String, ByVal TemplateFor As Integer) As String
         Dim DT As DataTable
-        Dim strDate As String
+        Dim strData As String
         Dim objDL As New DataAccessLayer.EmployeeDL
         DT = objDL.GetEmailTemplateDropdown(GUID, TemplateFor)
-        strDate = JsonConvert.SerializeObject(DT)
-        Return strDate
+        strData = JsonConvert.SerializeObject(DT)
+        Return strData
     End Function
     ''EndGetEmailTemplateDropdown
 
@@ -270,8 +270,8 @@ Public Class CommonService
         Dim objDL As New DataAccessLayer.EmployeeDL
         Dim ds As DataSet
         ds = objDL.SetEmailAccountAsperUserName(Session("UserId"), SessionManager.GUID)
-        Dim strDate As String = JsonConvert.SerializeObject(ds.Tables(0))
-        Return strDate
+        Dim strData As String = JsonConvert.SerializeObject(ds.Tables(0))
+        Return strData
     End Function
 
     <WebMethod(EnableSession:=True)>
@@ -1140,11 +1140,11 @@ Public Class CommonService
                                     iModeId = dv.ToTable().Rows(0)("Followup_Mode_Id")
                                 End If
 
-                                Dim dtFollowup As String = objBL.Insert(objFollowup, iModeId)
+                                Dim strFollowup As String = objBL.Insert(objFollowup, iModeId)
 
                                 Dim mArr As String()
 
-                                mArr = dtFollowup.Split("#")
+                                mArr = strFollowup.Split("#")
                                 Dim mResult As String = mArr(0)
                                 If mResult = "true" AndAlso mArr.Length > 1 Then
                                     Integer.TryParse(mArr(1), ifollowUpId)
@@ -1215,11 +1215,11 @@ Public Class CommonService
                                 End If
 
 
-                                Dim dtFollowup As String = objBL.Insert(objFollowup, iModeId)
+                                Dim strFollowup As String = objBL.Insert(objFollowup, iModeId)
 
                                 Dim mArr As String()
 
-                                mArr = dtFollowup.Split("#")
+                                mArr = strFollowup.Split("#")
                                 Dim mResult As String = mArr(0)
 
                                 If mResult = "true" AndAlso mArr.Length > 1 Then
@@ -1546,29 +1546,29 @@ Public Class CommonService
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetAssignEmpDropdown(ByVal GUID As Integer) As String
-        Dim ds As DataTable
+        Dim dt As DataTable
         Dim strData As String
         Dim obj As New DataAccessLayer.ControlPanelDL
-        ds = obj.GetAssignEmpDropdown(GUID)
-        strData = JsonConvert.SerializeObject(ds)
+        dt = obj.GetAssignEmpDropdown(GUID)
+        strData = JsonConvert.SerializeObject(dt)
         Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetVirtualNumberList(ByVal GUID As Integer) As String
-        Dim ds As DataTable
+        Dim dt As DataTable
         Dim strData As String
         Dim obj As New DataAccessLayer.VirtualNumberDL
-        ds = obj.GetVirtualNumberList(GUID)
-        strData = JsonConvert.SerializeObject(ds)
+        dt = obj.GetVirtualNumberList(GUID)
+        strData = JsonConvert.SerializeObject(dt)
         Return strData
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetDuplicateVirtualNo(ByVal Number As String, ByVal Type As String, ByVal Guid As Integer) As String
-        Dim ds As DataTable
+        Dim dt As DataTable
         Dim strData As String
         Dim obj As New DataAccessLayer.VirtualNumberDL
-        ds = obj.ISExitsKNumber(Number, Type, Guid)
-        strData = JsonConvert.SerializeObject(ds)
+        dt = obj.ISExitsKNumber(Number, Type, Guid)
+        strData = JsonConvert.SerializeObject(dt)
         Return strData
     End Function
     <WebMethod(EnableSession:=True)>
@@ -1583,11 +1583,11 @@ Public Class CommonService
     End Function
     <WebMethod(EnableSession:=True)>
     Public Function GetSourceInfoVirtualNoDetails(ByVal VirtualNumber As String, ByVal GUID As Integer) As String
-        Dim ds As DataTable
+        Dim dt As DataTable
         Dim strData As String
         Dim obj As New DataAccessLayer.VirtualNumberDL
-        ds = obj.GetSourceInfo_VirtualNumberDetails(VirtualNumber, GUID)
-        strData = JsonConvert.SerializeObject(ds)
+        dt = obj.GetSourceInfo_VirtualNumberDetails(VirtualNumber, GUID)
+        strData = JsonConvert.SerializeObject(dt)
         Return strData
     End Function
     <WebMethod(EnableSession:=True)>

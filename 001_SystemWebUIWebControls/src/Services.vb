@@ -336,7 +336,7 @@ Public Class Services
         End If
         Return ShowPopup_Pending_Followup
     End Function
-#Region "UserRight Maretting_ShowPopup_Pending_Followup"
+#Region "UserRight Marketing_ShowPopup_Pending_Followup"
     Public Shared Function Marketing_ShowPopup_Pending_Followup_Right() As Integer
         Dim ShowPopup_Pending_Followup As Integer = 0
         Dim objTable As New DataTable
