@@ -8,7 +8,7 @@
 set -eu
 here=$(cd "$(dirname "$0")" && pwd)
 root=$(dirname "$here")
-app=$root/001_SystemWebUIWebControls/src
+app=$root/SystemWebUIWebControls
 services=$root/stubs/Services
 port=${1:-8080}
 data=$(realpath -m "${2:-$here/data}")

@@ -34,7 +34,7 @@ Public Class Program
                 Threading.Thread.Sleep(500)
             End Try
         Loop
-        File.Copy(Path.Combine(root.FullName, "001_SystemWebUIWebControls", "src", "start.config"), Path.Combine(Web, "start.config"), True)
+        File.Copy(Path.Combine(root.FullName, "SystemWebUIWebControls", "start.config"), Path.Combine(Web, "start.config"), True)
     End Sub
 
     ''' <summary>A port that is free together with the two after it, which start.sh takes too.</summary>
