@@ -5,7 +5,7 @@ Public Class AdvertismentDL
     Private mobjSQLHelper As New SqlHelper
 
     Public Function InsertUpdateRecord(ByVal params As System.Collections.Generic.Dictionary(Of String, Object), ByVal outparams As System.Collections.Generic.List(Of String)) As Integer
-        Dim intReturn As Integer = mobjSQLHelper.ExecuteStoredProcedure("SP_Source_InsertUpdate", params, outparams)
+        mobjSQLHelper.ExecuteStoredProcedure("SP_Source_InsertUpdate", params, outparams)
         Return CInt(params("@Source_id"))
     End Function
 
@@ -41,7 +41,7 @@ Public Class AdvertismentDL
     End Function
 
     Public Function GetEnquiryCount(ByVal params As System.Collections.Generic.Dictionary(Of String, Object), ByVal outparams As System.Collections.Generic.List(Of String)) As Integer
-        Dim intReturn As Integer = mobjSQLHelper.ExecuteStoredProcedure("SP_GetEnquiryCount_Source", params, outparams)
+        mobjSQLHelper.ExecuteStoredProcedure("SP_GetEnquiryCount_Source", params, outparams)
         Return CInt(params("@count"))
     End Function
     Public Function CheckBeforeDelete(ByVal params As System.Collections.Generic.Dictionary(Of String, Object)) As DataTable

@@ -117,11 +117,6 @@ Public Class ContactDL
         Dim storedProcedureName As String = "HighriseAlerts..SP_web_InsertMassContactFromDatabase"
         Dim sqlHelper As New SqlHelper
         Dim parameters As Dictionary(Of String, Object)
-        Dim result As New Data.DataSet
-        Dim Contact As New BusinessLogicLayer.Contact
-        Dim rowCount As Integer = 0
-        Dim ContactList As New List(Of BusinessLogicLayer.Contact)
-        Dim RowList As New List(Of Object)
         Dim outParamList As List(Of String)
         parameters = New Dictionary(Of String, Object)
 
@@ -177,11 +172,6 @@ Public Class ContactDL
         Dim storedProcedureName As String = "HighriseAlerts..SP_Web_AlertSelectInsert"
         Dim sqlHelper As New SqlHelper
         Dim parameters As Dictionary(Of String, Object)
-        Dim result As New Data.DataSet
-        Dim Contact As New BusinessLogicLayer.Contact
-        Dim rowCount As Integer = 0
-        Dim ContactList As New List(Of BusinessLogicLayer.Contact)
-        Dim RowList As New List(Of Object)
         parameters = New Dictionary(Of String, Object)
 
         parameters.Add("@GUID", alert.GUID) 'Guid
@@ -231,11 +221,6 @@ Public Class ContactDL
         Dim storedProcedureName As String = "TELDAREXAdmin..SP_Web_AlertSelectInsert"
         Dim sqlHelper As New SqlHelper
         Dim parameters As Dictionary(Of String, Object)
-        Dim result As New Data.DataSet
-        Dim Contact As New BusinessLogicLayer.Contact
-        Dim rowCount As Integer = 0
-        Dim ContactList As New List(Of BusinessLogicLayer.Contact)
-        Dim RowList As New List(Of Object)
         Dim outParamList As List(Of String)
         parameters = New Dictionary(Of String, Object)
 

@@ -75,7 +75,7 @@ Public Class CustomerFollowupDL
             objDataAccessLayer.ExecuteStoredProcedure(strStoredProcedure, lstParams, _outputParameters)
             Return "true#" + lstParams("@NewID").ToString
         Catch ex As SqlException
-            str = "false#" & ex.Message.ToString
+            str = "false#" & ex.Message
         End Try
         Return str
 

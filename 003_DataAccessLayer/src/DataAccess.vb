@@ -265,7 +265,6 @@ Public Class DataAccess
         Dim dictionary As New Dictionary(Of String, Object)
         dictionary.Add("@RoleName", RoleName)
         dictionary.Add("@GUID", GUID)
-        Dim dsFinal As New DataTable
         Return objSqlHelper.ExecuteStoredProcedure(strProcedureName, dictionary, Nothing)
     End Function
     Public Function RoleExists(ByVal RoleName As String, ByVal GUID As Integer) As Boolean
@@ -279,7 +278,6 @@ Public Class DataAccess
         ' to mark it as output.
         dictionary.Add("@Exist", False)
         outputList.Add("@Exist")
-        Dim dsFinal As New DataTable
         objSqlHelper.ExecuteStoredProcedure(strProcedureName, dictionary, outputList)
         ' Read from the dictionary after the call. The output name and the dictionary key must be
         ' spelled identically for this to work.
@@ -315,7 +313,6 @@ Public Class DataAccess
         dictionary.Add("@UserId", New Guid())
         outputList.Add("@UserId")
         outputList.Add("@Result")
-        Dim dsFinal As New DataTable
         objSqlHelper.ExecuteStoredProcedure(strProcedureName, dictionary, outputList)
 
         ' Example: if @UserId comes back as some Guid g and @Result as 1, the return is
@@ -426,7 +423,6 @@ Public Class DataAccess
         Dim objSqlHelper As New SqlHelper
         Dim strProcedureName As String = "AdminTool..SP_Web_UserLogs_Close"
         Dim dictionary As New Dictionary(Of String, Object)
-        Dim outputList As New List(Of String)
         dictionary.Add("@UserName", UserName)
         dictionary.Add("@IPAddress", IPAddress)
         Return objSqlHelper.ExecuteStoredProcedure(strProcedureName, dictionary, Nothing)

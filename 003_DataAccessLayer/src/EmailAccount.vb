@@ -167,14 +167,9 @@ End Class
 Public Class EmailAcountDL
     Public Function GetAllEmailAccount(ByVal LoginID As String, ByVal GUID As Integer) As DataTable
 
-        Dim FiterSortValueDetails As DataTable = New DataTable
-        Dim Values As List(Of Object) = New List(Of Object)
-
         ' Runs in the HighriseAlerts database. Only @GUID is sent to the procedure.
         Dim strProcedurename As String = "HighriseAlerts..SP_Web_GetEmailAccounts"
         Dim objSqlHelper As New SqlHelper
-
-        Dim AccountDetails As New EmailAccount
 
         Dim inputs As New Dictionary(Of String, Object)
         inputs.Add("@GUID", GUID)

@@ -58,7 +58,7 @@ Public Class EmployeeDL
         Catch ex As SqlClient.SqlException
             ' A SqlException is not rethrown; the caller gets its message text in place of the
             ' result, so callers must tell a message apart from a normal result.
-            result = ex.Message.ToString()
+            result = ex.Message
         End Try
         Return result
     End Function

@@ -1047,7 +1047,6 @@ Public Class EnquiryDL
 
     Public Function GetUpdatedData() As DataTable
         Dim StrSpName As String = "SP_Web_GetUpdatedData"
-        Dim aResult As New Dictionary(Of String, Object)
         Dim dsData As DataSet = objDataAccessLayer.GetMultipleResultSets(StrSpName, Nothing)
         Return dsData.Tables(0)
     End Function
@@ -1226,7 +1225,6 @@ Public Class EnquiryDL
         Try
             Dim sp_name = "SP_Knowlarity_Temp_CDR_Insert"
             Dim arParameters As New Dictionary(Of String, Object)
-            Dim inttotRows As Integer = KnowlarityData.Rows.Count
             Dim strMP3File As String = ""
             Dim strresurl As String = ""
             arParameters.Add("@CDRId", 0)
@@ -1828,7 +1826,6 @@ Public Class EnquiryDL
     ''' procedure can only pair values by position.
     ''' </summary>
     Public Function SaveLeads(ByVal ExcelData As EntityFramework.Leads.ExcelInfo, ByVal Category1 As String, ByVal Category2 As String, ByVal Category3 As String, ByVal Category4 As String, ByVal Category5 As String) As DataTable
-        Dim objHelper As New SqlHelper
         Dim SPName As String = "SP_Web_ExcelImport_RowWise"
 
         Dim sbName As New Text.StringBuilder("")
@@ -1854,8 +1851,6 @@ Public Class EnquiryDL
         Dim sbCategory3 As New Text.StringBuilder("")
         Dim sbCategory4 As New Text.StringBuilder("")
         Dim sbCategory5 As New Text.StringBuilder("")
-
-        Dim MessageStr As New Text.StringBuilder("")
 
         ' Each column becomes one string holding every row's value followed by "•", with a blank
         ' value sent as "N/A". Two rows with names "R1" and "" give "R1•N/A•", including the

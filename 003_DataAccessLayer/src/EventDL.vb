@@ -52,7 +52,6 @@ Public Class EventDL
     ''' </summary>
     Public Function GetCampaignList(ByVal GUID As Integer, ByVal ProjectId As Integer, ByVal Type As Integer, ByVal Parent_Id As Integer, ByVal PageIndex As Integer, ByVal PageSize As Integer) As DataSet
         Dim dsCampaign As DataSet
-        Dim objCon As New SqlHelper
         Dim strSPname As String = "SP_Web_GetCampaignList_V1"
         Dim objsql As New SqlHelper
 
@@ -73,7 +72,6 @@ Public Class EventDL
     ''' </summary>
     Public Function checkDuplicateCampaign(ByVal CampaignName As String, ByVal GUID As Integer) As DataTable
         Dim dtCampaign As DataTable
-        Dim objCon As New SqlHelper
         Dim objsql As New SqlHelper
         Dim params As New Dictionary(Of String, Object)
         params.Add("@CampaignName", CampaignName)
@@ -131,7 +129,6 @@ Public Class EventDL
     ''' </summary>
     Public Function GetCRMEnquiryBrowse(ByVal Project As String, ByVal Source As String, ByVal EnquiryName As String, ByVal Mobile As String, ByVal Email As String, ByVal Method As String, ByVal FromDate As Date, ByVal ToDate As Date, ByVal EmployeeId As Integer, ByVal PageIndex As Integer, ByVal PageSize As Integer, ByVal GUID As Integer) As DataSet
         Dim dsEnquiry As DataSet
-        Dim objCon As New SqlHelper
         Dim strSPname As String = "SP_Web_GetCRMEnquiryBrowse"
         Dim objsql As New SqlHelper
         Dim params As New Dictionary(Of String, Object)
@@ -153,7 +150,6 @@ Public Class EventDL
 
     Public Function CampaignAnalysis_GetMasters(ByVal GUID As Integer) As DataSet
         Dim dsEnquiry As DataSet
-        Dim objCon As New SqlHelper
         Dim strSPname As String = "SP_Web_CampaignAnalysis_GetMasters"
         Dim objsql As New SqlHelper
         Dim params As New Dictionary(Of String, Object)
@@ -178,7 +174,6 @@ Public Class EventDL
                                                 ByVal To_Date As String) As DataSet
         Dim dsFollowups As New DataSet
         Try
-            Dim objCon As New SqlHelper
             Dim strSPname As String = "SP_Web_CampaignAnalysis_GetDetails"
             Dim objsql As New SqlHelper
             Dim params As New Dictionary(Of String, Object)
@@ -203,7 +198,6 @@ Public Class EventDL
     ''' </summary>
     Public Function CampaignAnalysis_GetSourceMaster(ByVal GUID As Integer, ByVal Event_Id As String, ByVal Media_Group_Id As String, ByVal Media_Id As String) As DataSet
         Dim dsEnquiry As DataSet
-        Dim objCon As New SqlHelper
         Dim strSPname As String = "SP_Web_CampaignAnalysis_GetSourceMasters"
         Dim objsql As New SqlHelper
         Dim params As New Dictionary(Of String, Object)
@@ -224,7 +218,6 @@ Public Class EventDL
     Public Function GetCRMBrowseData1(ByVal objFilter As EntityFramework.CRMBrowseData) As DataSet
         Dim dsFollowups As New DataSet
         Try
-            Dim objCon As New SqlHelper
             Dim strSPname As String = "SP_Web_CRMBrowse"
             Dim objsql As New SqlHelper
 
@@ -290,7 +283,6 @@ Public Class EventDL
     Public Function GetCRMBrowseData(ByVal GUID As Integer, ByVal Login_User As String, ByVal Ref_Types As String, ByVal Search_Name As String, ByVal Search_Mobile As String, ByVal Search_Email As String, ByVal Browse_As As String, ByVal From_Date As String, ByVal To_Date As String, ByVal Employee_Id As Integer, ByVal DND_YNA As String, ByVal PageIndex As Integer, ByVal PageSize As Integer) As DataSet
         Dim dsFollowups As New DataSet
         Try
-            Dim objCon As New SqlHelper
             Dim strSPname As String = "SP_Web_CRMBrowse"
             Dim objsql As New SqlHelper
             Dim params As New Dictionary(Of String, Object)
@@ -351,7 +343,6 @@ Public Class EventDL
     Public Function CRMBrowse_GetMasters(ByVal GUID As Integer, ByVal UserId As String) As DataSet
         Dim dsMasters As New DataSet
         Try
-            Dim objCon As New SqlHelper
             Dim strSPname As String = "SP_Web_CRMBrowse_GetMasters"
             Dim objsql As New SqlHelper
             Dim params As New Dictionary(Of String, Object)
@@ -370,7 +361,6 @@ Public Class EventDL
     Public Function CRM_GetFollowupRemainders(ByVal Ref_ID As Integer, ByVal Ref_Type As Integer, ByVal GUID As Integer, ByVal Status As Integer, ByVal UserName As String) As DataSet
         Dim dsFollowups As New DataSet
         Try
-            Dim objCon As New SqlHelper
             Dim strSPname As String = "SP_Web_GetCRMFollowups"
             Dim objsql As New SqlHelper
             Dim params As New Dictionary(Of String, Object)

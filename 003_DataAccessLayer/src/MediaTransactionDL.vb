@@ -213,7 +213,7 @@ Public Class MediaTransactionDL
             ' The bill write is the only command run on objSqlTran. The budget delegates receive
             ' neither objConn nor objSqlTran, so a Rollback below undoes the bill write but not
             ' any entry a delegate has already booked.
-            Dim intNewBillId As Integer = objSQlHelper.ExecuteStoredProcedure(objConn, objSqlTran, strSP, htParam, outputParamName)
+            objSQlHelper.ExecuteStoredProcedure(objConn, objSqlTran, strSP, htParam, outputParamName)
             ' Both budget entries take Ref_Id from the @Bill_Id value read back from htParam after
             ' the call, not from ParamList(0).
             Dim intNewId As Integer = CType(htParam("@Bill_Id"), Integer)
@@ -1011,7 +1011,7 @@ Public Class MediaTransactionDL
 
             Return "1"
         Catch ex As Exception
-            Return ex.Message.ToString()
+            Return ex.Message
         End Try
     End Function
 
@@ -1071,7 +1071,7 @@ Public Class MediaTransactionDL
         Try
             response = mobjSQlHelper.ExecuteStoredProcedure("SP_WEB_Campaign_Delete", params)
         Catch ex As SqlClient.SqlException
-            response = ex.Message.ToString()
+            response = ex.Message
         End Try
         Return response
     End Function
@@ -1083,7 +1083,7 @@ Public Class MediaTransactionDL
         Try
             response = mobjSQlHelper.ExecuteStoredProcedure("SP_WEB_MediaGroup_Delete", params)
         Catch ex As SqlClient.SqlException
-            response = ex.Message.ToString()
+            response = ex.Message
         End Try
         Return response
     End Function
@@ -1096,7 +1096,7 @@ Public Class MediaTransactionDL
         Try
             response = mobjSQlHelper.ExecuteStoredProcedure("SP_WEB_Media_Delete", params)
         Catch ex As SqlClient.SqlException
-            response = ex.Message.ToString()
+            response = ex.Message
         End Try
         Return response
     End Function
@@ -1108,7 +1108,7 @@ Public Class MediaTransactionDL
         Try
             response = mobjSQlHelper.ExecuteStoredProcedure("SP_WEB_CampaignSource_Delete", params)
         Catch ex As SqlClient.SqlException
-            response = ex.Message.ToString()
+            response = ex.Message
         End Try
         Return response
     End Function
@@ -1206,7 +1206,7 @@ Public Class MediaTransactionDL
             Dim outputParamName As New List(Of String)
             outputParamName.Add("@Bill_Id")
 
-            Dim intNewBillId As Integer = objSQlHelper.ExecuteStoredProcedure(objConn, objSqlTran, strSP, htParam, outputParamName)
+            objSQlHelper.ExecuteStoredProcedure(objConn, objSqlTran, strSP, htParam, outputParamName)
             Dim intNewId As Integer = CType(htParam("@Bill_Id"), Integer)
 
             Dim intBudgetResult As Integer = 1
