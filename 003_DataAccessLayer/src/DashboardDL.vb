@@ -11,7 +11,7 @@ Public Class DashboardDL
     Dim objSqlHelper As New SqlHelper
     Public Function GetSourceWiseEnquiries(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer, ByVal ProjectID As String) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         ' The ten home page methods differ only in the procedure suffix, 1 to 10. A change to the
         ' parameter set has to be repeated in each of them.
@@ -19,150 +19,150 @@ Public Class DashboardDL
 
         ' Dates are sent as Date values with any time part left intact. FromDate is not checked to
         ' be earlier than ToDate, so a reversed range reaches the procedure as it is.
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
         ' The key is "@Project_Id" with an underscore, unlike "@ProjectId" in ControlPanelDL. Each
         ' key must match the parameter name of its own procedure.
-        enquiryStoredProcedures.Add("@Project_Id", ProjectID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@Project_Id", ProjectID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
     Public Function GetSourceWiseBookingEnquiries(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer, ByVal ProjectID As String) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_Dashboard_HomePage_2"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        enquiryStoredProcedures.Add("@Project_Id", ProjectID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        params.Add("@Project_Id", ProjectID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
     Public Function GetSourceWiseCostPerEnquiries(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer, ByVal ProjectID As String) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_Dashboard_HomePage_3"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        enquiryStoredProcedures.Add("@Project_Id", ProjectID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        params.Add("@Project_Id", ProjectID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
     Public Function GetSourceWiseCostPerClosureEnquiries(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer, ByVal ProjectID As String) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_Dashboard_HomePage_4"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        enquiryStoredProcedures.Add("@Project_Id", ProjectID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        params.Add("@Project_Id", ProjectID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
     Public Function GetOpenEnquiryAgeWise(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer, ByVal ProjectID As String) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_Dashboard_HomePage_5"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        enquiryStoredProcedures.Add("@Project_Id", ProjectID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        params.Add("@Project_Id", ProjectID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
 
     Public Function GetEmployeeWiseEnquiries(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer, ByVal ProjectID As String) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_Dashboard_HomePage_6"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        enquiryStoredProcedures.Add("@Project_Id", ProjectID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        params.Add("@Project_Id", ProjectID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
 
     Public Function GetEmployeeWiseBookedEnquiries(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer, ByVal ProjectID As String) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_Dashboard_HomePage_7"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        enquiryStoredProcedures.Add("@Project_Id", ProjectID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        params.Add("@Project_Id", ProjectID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
     Public Function GetEmployeePerformance(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer, ByVal ProjectID As String) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_Dashboard_HomePage_8"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        enquiryStoredProcedures.Add("@Project_Id", ProjectID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        params.Add("@Project_Id", ProjectID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
     Public Function GetAverageclosetime(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer, ByVal ProjectID As String) As DataSet
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_Dashboard_HomePage_9"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        enquiryStoredProcedures.Add("@Project_Id", ProjectID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        params.Add("@Project_Id", ProjectID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
     End Function
 
     Public Function GetAdvertisemonthwise(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer, ByVal ProjectID As String) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_Dashboard_HomePage_10"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        enquiryStoredProcedures.Add("@Project_Id", ProjectID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        params.Add("@Project_Id", ProjectID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
@@ -173,16 +173,16 @@ Public Class DashboardDL
     ''' </summary>
     Public Function Getsummary(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer, ByVal ProjectID As String) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_MarketingSummary"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        enquiryStoredProcedures.Add("@Project_Id", ProjectID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        params.Add("@Project_Id", ProjectID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
@@ -192,85 +192,85 @@ Public Class DashboardDL
     ''' </summary>
     Public Function GetEnquirySummaryDashboard(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_GetEnquirySummaryDashboard"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
     Public Function GetStageWiseSummaryDashboard(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_GetStageWiseSummaryDashboard"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
     Public Function GetClosedEnquiriesDashboard(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_GetClosedEnquiriesDashboard"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
     Public Function GetProjectWiseSiteVisitDashboard(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_GetProjectWiseSiteVisitDashboard"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
     Public Function GetTotalEnquiriesDashboard(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_GetTotalEnquiriesDashboard"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function
     Public Function GetEmployeeWiseEnquiriesDashboard(ByVal FromDate As Date, ByVal ToDate As Date, ByVal GUID As Integer, ByVal EmpID As Integer) As DataSet
 
-        Dim enquiryStoredProcedures As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim result As DataSet
         Dim strStoredProcedure As String = "SP_Web_GetEmployeeWiseEnquiriesDashboard"
 
-        enquiryStoredProcedures.Add("@From_Date", FromDate)
-        enquiryStoredProcedures.Add("@To_Date", ToDate)
-        enquiryStoredProcedures.Add("@GUID", GUID)
-        enquiryStoredProcedures.Add("@Emp_id", EmpID)
-        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, enquiryStoredProcedures)
+        params.Add("@From_Date", FromDate)
+        params.Add("@To_Date", ToDate)
+        params.Add("@GUID", GUID)
+        params.Add("@Emp_id", EmpID)
+        result = objSqlHelper.GetMultipleResultSets(strStoredProcedure, params)
         Return result
 
     End Function

@@ -33,178 +33,178 @@ Public Class EnquiryDL
     Public Function GetEmployeeName(ByVal EmpId As Integer, ByVal GUID As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strsp_Name As String = "SP_Web_GetEmployeeName"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@EmpId", EmpId)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strsp_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@EmpId", EmpId)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strsp_Name, params)
         Return ds.Tables(0)
     End Function
     Public Function GetTitleConfig(ByVal GUID As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strsp_Name As String = "SP_Web_GetTitleConfig"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strsp_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strsp_Name, params)
         Return ds.Tables(0)
     End Function
 
     Public Function GetLatestFollowup(ByVal EnquiryId As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strsp_Name As String = "SP_Web_GetLatestFollowup"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@EnquiryId", EnquiryId)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strsp_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@EnquiryId", EnquiryId)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strsp_Name, params)
         Return ds.Tables(0)
     End Function
     Public Function GetFollowupMode(ByVal GUID As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "SP_GetFollowupMode"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
 
     Public Function LatestFollowupModeInsert(ByVal Enquiry_id As Integer, ByVal FollowupMode As String,
                         ByVal Remark1 As String, ByVal Employee_Id As Integer) As Integer
         Dim sp_Name = "Sp_Web_FollowupModeLast_Insert"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Enquiry_id", Enquiry_id)
-        arResult.Add("@FollowupMode", FollowupMode)
-        arResult.Add("@Remark1", Remark1)
-        arResult.Add("@Employee_Id", Employee_Id)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Enquiry_id", Enquiry_id)
+        params.Add("@FollowupMode", FollowupMode)
+        params.Add("@Remark1", Remark1)
+        params.Add("@Employee_Id", Employee_Id)
         Dim lst As New List(Of String)
         lst.Add("@Enquiry_id")
-        objDataAccessLayer.ExecuteStoredProcedure(sp_Name, arResult, lst)
+        objDataAccessLayer.ExecuteStoredProcedure(sp_Name, params, lst)
 
-        Return arResult("@Enquiry_id")
+        Return params("@Enquiry_id")
     End Function
 
     Public Function GetMissedCallList(ByVal EnquiryType As Integer, ByVal Call_Type As Integer, ByVal Agent As Integer,
                                       ByVal FromDate As Date, ByVal ToDate As Date, ByVal intPageIndex As Integer, ByVal intPageSize As Integer, ByVal GUID As Integer, ByVal TrannsferEmpId As Integer, ByVal VirtualNo As String, ByVal SourceId As Integer) As DataSet
         Dim strSPName As String = "SP_Web_GetMissedCallEntries"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@EnquiryType", EnquiryType)
-        arResult.Add("@Call_Type", Call_Type)
-        arResult.Add("@Agent", Agent)
-        arResult.Add("@FromDate", FromDate)
-        arResult.Add("@ToDate", ToDate)
-        arResult.Add("@Page", intPageIndex)
-        arResult.Add("@PageSize", intPageSize)
-        arResult.Add("@GUID", GUID)
-        arResult.Add("@TrannsferEmpId", TrannsferEmpId)
-        arResult.Add("@VirtualNo", VirtualNo)
-        arResult.Add("@Source_Id", SourceId)
-        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@EnquiryType", EnquiryType)
+        params.Add("@Call_Type", Call_Type)
+        params.Add("@Agent", Agent)
+        params.Add("@FromDate", FromDate)
+        params.Add("@ToDate", ToDate)
+        params.Add("@Page", intPageIndex)
+        params.Add("@PageSize", intPageSize)
+        params.Add("@GUID", GUID)
+        params.Add("@TrannsferEmpId", TrannsferEmpId)
+        params.Add("@VirtualNo", VirtualNo)
+        params.Add("@Source_Id", SourceId)
+        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return ds
     End Function
 
     Public Function SwapPhysicalNymber(ByVal MyDetailId As Integer, ByVal Flag As String, ByVal UserDetailId As Integer) As DataTable
         Dim strSPName As String = "SP_Web_SwapPhysicalNymber"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@MyDetailId", MyDetailId)
-        arResult.Add("@Flag", Flag)
-        arResult.Add("@UserDetailId", UserDetailId)
-        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@MyDetailId", MyDetailId)
+        params.Add("@Flag", Flag)
+        params.Add("@UserDetailId", UserDetailId)
+        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
 
     Public Function GetVirtuaNoData(ByVal GUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetVirtualNoList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
 
 
     Public Function GetAgentList(ByVal GUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetAgentList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
 
     Public Function GetEmployeeeDataByPhysicalno(ByVal GUID As Integer) As DataTable
         Dim strSPName As String = "sp_web_Get_GetEmployeeeDataByPhysicalno"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
 
 
     Public Function LoadMasterData(ByVal strUserName As String, ByVal intGUID As Integer) As DataSet
         Dim strSP_Name As String = "SP_Web_Enquiry_Master_Show"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@UserId", strUserName)
-        arResult.Add("@GUID", intGUID)
-        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@UserId", strUserName)
+        params.Add("@GUID", intGUID)
+        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, params)
         Return ds
     End Function
     Public Function GetBrokerDetailsByBrokerID(ByVal intBrokerID As Integer) As DataTable
         Dim strSP_Name As String = "Sp_Web_GetBrokerDtlByBrokerID"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Broker_id", intBrokerID)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Broker_id", intBrokerID)
 
-        Dim dtBroker As DataTable = objDataAccessLayer.GetMultipleResultSets(strSP_Name, arResult).Tables(0)
+        Dim dtBroker As DataTable = objDataAccessLayer.GetMultipleResultSets(strSP_Name, params).Tables(0)
         Return dtBroker
     End Function
 
     Public Function LoadEnqAnalysisStageSearch(ByVal intGuid As Integer) As DataSet
         Dim strSP_Name As String = "SP_Web_EnqAnalysis_Master_StageSearch"
-        Dim arResult As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
 
-        arResult.Add("@GUID", intGuid)
-        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, arResult)
+        params.Add("@GUID", intGuid)
+        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, params)
         Return ds
     End Function
 
 
     Public Function LoadEnqAnalysisOfficialSearch(ByVal roleID As String, ByVal intGuid As Integer) As DataSet
         Dim strSP_Name As String = "SP_Web_EnqAnalysis_Master_OfficialSearch"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@UserId", roleID)
-        arResult.Add("@GUID", intGuid)
-        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@UserId", roleID)
+        params.Add("@GUID", intGuid)
+        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, params)
         Return ds
     End Function
 
 
     Public Function LoadEnqAnalysisREQSearch(ByVal intGuid As Integer) As DataSet
         Dim strSP_Name As String = "SP_Web_EnqAnalysis_Master_ReqSearch"
-        Dim arResult As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
 
-        arResult.Add("@GUID", intGuid)
-        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, arResult)
+        params.Add("@GUID", intGuid)
+        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, params)
         Return ds
     End Function
 
     Public Function LoadEnqAnalysisPersonalInfoSearch(ByVal intGuid As Integer) As DataSet
         Dim strSP_Name As String = "SP_Web_EnqAnalysis_Master_PersonSearch"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGuid)
-        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGuid)
+        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, params)
         Return ds
     End Function
 
     Public Function UpdateTransferEnquiryCall(ByVal uuid As String, ByVal Employee_id As Integer, ByVal TransferBy As Integer) As Integer
         Dim SP_name As String = "SP_Web_UpdateTransferEnquiryCall"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@uuid", uuid)
-        arResult.Add("@Employee_id", Employee_id)
-        arResult.Add("@TransferBy", TransferBy)
-        Return objDataAccessLayer.ExecuteStoredProcedure(SP_name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@uuid", uuid)
+        params.Add("@Employee_id", Employee_id)
+        params.Add("@TransferBy", TransferBy)
+        Return objDataAccessLayer.ExecuteStoredProcedure(SP_name, params)
     End Function
 
     Public Function UpdateUnEnquiryCallData(ByVal uuid As String, ByVal Enquiry_id As Integer, ByVal Followup_id As Integer) As Integer
         Dim SP_name As String = "Sp_web_UpdateUnEnquiryCallData"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@uuid", uuid)
-        arResult.Add("@Enquiry_id", Enquiry_id)
-        arResult.Add("@Followup_id", Followup_id)
-        Return objDataAccessLayer.ExecuteStoredProcedure(SP_name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@uuid", uuid)
+        params.Add("@Enquiry_id", Enquiry_id)
+        params.Add("@Followup_id", Followup_id)
+        Return objDataAccessLayer.ExecuteStoredProcedure(SP_name, params)
     End Function
 
     Public Function GetUnEnquiryCallData(ByVal Mobile As String, ByVal Mobile2 As String, ByVal Phone_Resi As String,
@@ -212,26 +212,26 @@ Public Class EnquiryDL
                                          ByVal Phone_Offi2 As String,
                                          ByVal Enquiry_id As Integer, ByVal GUID As Integer) As DataTable
         Dim SP_name As String = "Sp_web_GetUnEnquiryCallData"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Mobile", Mobile)
-        arResult.Add("@Mobile2", Mobile2)
-        arResult.Add("@Phone_Resi", Phone_Resi)
-        arResult.Add("@Phone_Resi2", Phone_Resi2)
-        arResult.Add("@Phone_Office", Phone_Office)
-        arResult.Add("@Phone_Offi2", Phone_Offi2)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Mobile", Mobile)
+        params.Add("@Mobile2", Mobile2)
+        params.Add("@Phone_Resi", Phone_Resi)
+        params.Add("@Phone_Resi2", Phone_Resi2)
+        params.Add("@Phone_Office", Phone_Office)
+        params.Add("@Phone_Offi2", Phone_Offi2)
 
-        arResult.Add("@Enquiry_id", Enquiry_id)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(SP_name, arResult)
+        params.Add("@Enquiry_id", Enquiry_id)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(SP_name, params)
         Return ds.Tables(0)
     End Function
     Public Function GetCustomerForTempBooking(ByVal intProjno As Integer, ByVal intUnitno As Integer, ByVal intGUID As Integer) As DataTable
         Dim strSP_Name As String = "[SP_Web_GetCustNameforTempBooking]"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Projno", intProjno)
-        arResult.Add("@unit", intUnitno)
-        arResult.Add("@GUID", intGUID)
-        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Projno", intProjno)
+        params.Add("@unit", intUnitno)
+        params.Add("@GUID", intGUID)
+        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, params)
         Return ds.Tables(0)
     End Function
 
@@ -339,9 +339,9 @@ Public Class EnquiryDL
 
     Public Function GetEnquiryDetails(ByVal Enquiry_Id As Integer) As DataSet
         Dim strsp_Name As String = "SP_Web_GetEnquiry"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Enquiry_id", Enquiry_Id)
-        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strsp_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Enquiry_id", Enquiry_Id)
+        Dim ds As DataSet = objDataAccessLayer.GetMultipleResultSets(strsp_Name, params)
         Return ds
     End Function
 
@@ -353,99 +353,99 @@ Public Class EnquiryDL
     Public Function GetEnquiryAnalysis_Details(ByVal objEnquiry As EntityFramework.Enquiry, ByVal intGUID As Integer, ByVal Employee_Id As Integer, ByVal intPageIndex As Integer, ByVal intPageSize As Integer, Optional ByVal intCreatedBy As String = "", Optional ByVal intEnquiryHandledBy As String = "", Optional ByVal intActionTakenID As String = "", Optional ByVal intEnqType As String = "", Optional ByVal intSalesPoint As String = "", Optional ByVal intBroker As String = "", Optional ByVal intFirstQuestion As String = "", Optional ByVal intPrimarySource As String = "", Optional ByVal intSecondarySource As String = "", Optional ByVal intSourceOfInfo As String = "", Optional ByVal strBudget As String = "", Optional ByVal strUnitType As String = "", Optional ByVal strSourceOfFunding As String = "", Optional ByVal strArea As String = "", Optional ByVal strRooms As String = "", Optional ByVal strParking As String = "", Optional ByVal strFinance As String = "", Optional ByVal strIntLocation As String = "", Optional ByVal strFloor As String = "", Optional ByVal strSourceofEnquiry As String = "", Optional ByVal strFinalResult As String = "", Optional ByVal strCustomerTypeId As String = "", Optional ByVal strOccupation As String = "", Optional ByVal strOrganizationID As String = "", Optional ByVal intEnquiryStage_Id As String = "", Optional ByVal intProspectGrade_Id As String = "", Optional ByVal dtStageFrom As String = "", Optional ByVal dtStageTo As String = "", Optional ByVal strBooked As String = "", Optional ByVal intEnqNo As String = "", Optional ByVal strEmail As String = "", Optional ByVal Event_Id As String = "", Optional ByVal Tags As String = "") As DataSet
         Dim ds As New DataSet
         Dim strsp_Name As String = "SP_Web_EnquiryAnalysis_Details"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Community_Id", objEnquiry.CommunityID)
-        arResult.Add("@Ready_Possession", objEnquiry.ReadyPossession)
-        arResult.Add("@Under_Construction", objEnquiry.UnderConstruction)
-        arResult.Add("@Luxurious", objEnquiry.Luxurious)
-        arResult.Add("@Email", objEnquiry.Email)
-        arResult.Add("@Reffered_project1", objEnquiry.RefferedProject1)
-        arResult.Add("@Reffered_project2", objEnquiry.RefferedProject2)
-        arResult.Add("@DecisionWithin", objEnquiry.DecisionWithin)
-        arResult.Add("@Mobile", objEnquiry.Mobile)
-        arResult.Add("@Age", objEnquiry.Age)
-        arResult.Add("@Site_Visit1", objEnquiry.SiteVisit1)
-        arResult.Add("@Site_Visit2", objEnquiry.SiteVisit2)
-        arResult.Add("@Site_Visit3", objEnquiry.SiteVisit3)
-        arResult.Add("@Bldg_Id", objEnquiry.BuildingID)
-        arResult.Add("@Loan_required", objEnquiry.LoanRequired)
-        arResult.Add("@Name", objEnquiry.EnquiryName)
-        arResult.Add("@Phone_Resi", objEnquiry.PhoneResidence)
-        arResult.Add("@NRI", objEnquiry.IsNRI)
-        arResult.Add("@ProspectLocation_Id", objEnquiry.ProspectLocationID)
-        arResult.Add("@City_id", objEnquiry.CityID)
-        arResult.Add("@Nationality", objEnquiry.Nationality)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Community_Id", objEnquiry.CommunityID)
+        params.Add("@Ready_Possession", objEnquiry.ReadyPossession)
+        params.Add("@Under_Construction", objEnquiry.UnderConstruction)
+        params.Add("@Luxurious", objEnquiry.Luxurious)
+        params.Add("@Email", objEnquiry.Email)
+        params.Add("@Reffered_project1", objEnquiry.RefferedProject1)
+        params.Add("@Reffered_project2", objEnquiry.RefferedProject2)
+        params.Add("@DecisionWithin", objEnquiry.DecisionWithin)
+        params.Add("@Mobile", objEnquiry.Mobile)
+        params.Add("@Age", objEnquiry.Age)
+        params.Add("@Site_Visit1", objEnquiry.SiteVisit1)
+        params.Add("@Site_Visit2", objEnquiry.SiteVisit2)
+        params.Add("@Site_Visit3", objEnquiry.SiteVisit3)
+        params.Add("@Bldg_Id", objEnquiry.BuildingID)
+        params.Add("@Loan_required", objEnquiry.LoanRequired)
+        params.Add("@Name", objEnquiry.EnquiryName)
+        params.Add("@Phone_Resi", objEnquiry.PhoneResidence)
+        params.Add("@NRI", objEnquiry.IsNRI)
+        params.Add("@ProspectLocation_Id", objEnquiry.ProspectLocationID)
+        params.Add("@City_id", objEnquiry.CityID)
+        params.Add("@Nationality", objEnquiry.Nationality)
 
         ' A date equal to Nothing (Date.MinValue) is sent as a Nothing string rather than 1
         ' January 0001, so the procedure sees no lower bound. The parameter key must match the
         ' procedure's parameter exactly.
         If objEnquiry.FromEdate = Nothing Then
             Dim nulldate As String = Nothing
-            arResult.Add("@FromEdate ", nulldate)
+            params.Add("@FromEdate ", nulldate)
         Else
-            arResult.Add("@FromEdate ", Convert.ToDateTime(objEnquiry.FromEdate))
+            params.Add("@FromEdate ", Convert.ToDateTime(objEnquiry.FromEdate))
         End If
         If objEnquiry.ToEdate = Nothing Then
             Dim nulldate As String = Nothing
-            arResult.Add("@ToEdate ", nulldate)
+            params.Add("@ToEdate ", nulldate)
         Else
-            arResult.Add("@ToEdate ", Convert.ToDateTime(objEnquiry.ToEdate))
+            params.Add("@ToEdate ", Convert.ToDateTime(objEnquiry.ToEdate))
         End If
-        arResult.Add("@FlagEnqBooking", objEnquiry.FlagEnqBooking)
-        arResult.Add("@PageIndex", intPageIndex)
-        arResult.Add("@PageSize", intPageSize)
+        params.Add("@FlagEnqBooking", objEnquiry.FlagEnqBooking)
+        params.Add("@PageIndex", intPageIndex)
+        params.Add("@PageSize", intPageSize)
 
-        arResult.Add("@Handled_By", intEnquiryHandledBy)
+        params.Add("@Handled_By", intEnquiryHandledBy)
 
-        arResult.Add("@EnquiryStage_Id", intEnquiryStage_Id)
-        arResult.Add("@ProspectGrade_Id", intProspectGrade_Id)
-        arResult.Add("@Actiontaken_id", intActionTakenID)
-        arResult.Add("@Enquirytype_id", intEnqType)
-        arResult.Add("@SalesPoints_Id", intSalesPoint)
-        arResult.Add("@Broker", intBroker)
-        arResult.Add("@FirstQuestion_Id", intFirstQuestion)
-        arResult.Add("@Primary_Source", intPrimarySource)
-        arResult.Add("@Secondary_Source", intSecondarySource)
-        arResult.Add("@Information_Source", intSourceOfInfo)
+        params.Add("@EnquiryStage_Id", intEnquiryStage_Id)
+        params.Add("@ProspectGrade_Id", intProspectGrade_Id)
+        params.Add("@Actiontaken_id", intActionTakenID)
+        params.Add("@Enquirytype_id", intEnqType)
+        params.Add("@SalesPoints_Id", intSalesPoint)
+        params.Add("@Broker", intBroker)
+        params.Add("@FirstQuestion_Id", intFirstQuestion)
+        params.Add("@Primary_Source", intPrimarySource)
+        params.Add("@Secondary_Source", intSecondarySource)
+        params.Add("@Information_Source", intSourceOfInfo)
 
-        arResult.Add("@Budget_id", strBudget)
-        arResult.Add("@UnitType_No", strUnitType)
-        arResult.Add("@SOFunding_Id", strSourceOfFunding)
-        arResult.Add("@AreaRequirement_Id", strArea)
-        arResult.Add("@Rooms_id", strRooms)
-        arResult.Add("@Parking_Id", strParking)
-        arResult.Add("@Finance_id", strFinance)
-        arResult.Add("@Preffered_Location", strIntLocation)
-        arResult.Add("@Floor_id", strFloor)
-        arResult.Add("@SOEnquiry_Id", strSourceofEnquiry)
+        params.Add("@Budget_id", strBudget)
+        params.Add("@UnitType_No", strUnitType)
+        params.Add("@SOFunding_Id", strSourceOfFunding)
+        params.Add("@AreaRequirement_Id", strArea)
+        params.Add("@Rooms_id", strRooms)
+        params.Add("@Parking_Id", strParking)
+        params.Add("@Finance_id", strFinance)
+        params.Add("@Preffered_Location", strIntLocation)
+        params.Add("@Floor_id", strFloor)
+        params.Add("@SOEnquiry_Id", strSourceofEnquiry)
 
-        arResult.Add("@Final_Result", strFinalResult)
-        arResult.Add("@CustType_Id", strCustomerTypeId)
-        arResult.Add("@Occupation_id", strOccupation)
-        arResult.Add("@Organization_id", strOrganizationID)
+        params.Add("@Final_Result", strFinalResult)
+        params.Add("@CustType_Id", strCustomerTypeId)
+        params.Add("@Occupation_id", strOccupation)
+        params.Add("@Organization_id", strOrganizationID)
 
         ' An empty or Nothing string counts as Nothing here and is passed through unchanged. Any
         ' other text must parse as a date, or Convert.ToDateTime throws FormatException.
         If dtStageFrom = Nothing Then
-            arResult.Add("@StageFromDate", dtStageFrom)
+            params.Add("@StageFromDate", dtStageFrom)
         Else
-            arResult.Add("@StageFromDate", Convert.ToDateTime(dtStageFrom))
+            params.Add("@StageFromDate", Convert.ToDateTime(dtStageFrom))
         End If
         If dtStageTo = Nothing Then
-            arResult.Add("@StageToDate", dtStageTo)
+            params.Add("@StageToDate", dtStageTo)
         Else
-            arResult.Add("@StageToDate", Convert.ToDateTime(dtStageTo))
+            params.Add("@StageToDate", Convert.ToDateTime(dtStageTo))
         End If
-        arResult.Add("@Booked", strBooked)
-        arResult.Add("@EnqNo", intEnqNo)
-        arResult.Add("@Email1", strEmail)
-        arResult.Add("@CreatedBy", intCreatedBy)
-        arResult.Add("@GUID", intGUID)
-        arResult.Add("@Employee_Id", Employee_Id)
-        arResult.Add("@Event_Id", Event_Id)
-        arResult.Add("@Tag", Tags)
+        params.Add("@Booked", strBooked)
+        params.Add("@EnqNo", intEnqNo)
+        params.Add("@Email1", strEmail)
+        params.Add("@CreatedBy", intCreatedBy)
+        params.Add("@GUID", intGUID)
+        params.Add("@Employee_Id", Employee_Id)
+        params.Add("@Event_Id", Event_Id)
+        params.Add("@Tag", Tags)
 
-        ds = objDataAccessLayer.GetMultipleResultSets(strsp_Name, arResult, Nothing, Nothing)
+        ds = objDataAccessLayer.GetMultipleResultSets(strsp_Name, params, Nothing, Nothing)
 
         Return ds
     End Function
@@ -457,16 +457,16 @@ Public Class EnquiryDL
     Public Function GetEnquiryAnalysis_Details(ByVal intPageIndex As Integer, ByVal intPageSize As Integer, ByVal intEnquiryStage_Id As Integer, ByVal intProspectGrade_Id As Integer, ByVal dtStageFrom As String, ByVal dtStageTo As String, ByVal intCreatedBy As Integer, ByVal intGUID As Integer, ByVal Employee_Id As Integer) As DataSet
         Dim ds As New DataSet
         Dim strsp_Name As String = "SP_Web_EnquiryAnalysis_Details"
-        Dim arResult As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
 
-        arResult.Add("@PageIndex", intPageIndex)
-        arResult.Add("@PageSize", intPageSize)
+        params.Add("@PageIndex", intPageIndex)
+        params.Add("@PageSize", intPageSize)
 
-        arResult.Add("@EnquiryStage_Id", intEnquiryStage_Id)
-        arResult.Add("@ProspectGrade_Id", intProspectGrade_Id)
-        arResult.Add("@GUID", intGUID)
-        arResult.Add("@Employee_Id", Employee_Id)
-        ds = objDataAccessLayer.GetMultipleResultSets(strsp_Name, arResult)
+        params.Add("@EnquiryStage_Id", intEnquiryStage_Id)
+        params.Add("@ProspectGrade_Id", intProspectGrade_Id)
+        params.Add("@GUID", intGUID)
+        params.Add("@Employee_Id", Employee_Id)
+        ds = objDataAccessLayer.GetMultipleResultSets(strsp_Name, params)
 
         Return ds
     End Function
@@ -474,10 +474,10 @@ Public Class EnquiryDL
 
     Public Function GetAllEmployeesByGUID(ByVal intGUID As Integer) As DataTable
         Dim strsp_Name As String = "SP_WEB_GetAllEmployeesByGUID"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
         Dim dtEmployees As New DataTable
-        dtEmployees = objDataAccessLayer.GetMultipleResultSets(strsp_Name, arResult).Tables(0)
+        dtEmployees = objDataAccessLayer.GetMultipleResultSets(strsp_Name, params).Tables(0)
         Return dtEmployees
     End Function
 
@@ -487,11 +487,11 @@ Public Class EnquiryDL
     ''' </summary>
     Public Function GetEnquirySearchByTreeID(ByVal intGUID As Integer) As Boolean
         Dim strsp_Name As String = "SP_Web_GetEnquirySearchByTreeID"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
         Dim dsTreeResult As New DataSet
 
-        dsTreeResult = objDataAccessLayer.GetMultipleResultSets(strsp_Name, arResult)
+        dsTreeResult = objDataAccessLayer.GetMultipleResultSets(strsp_Name, params)
 
 
         If Not dsTreeResult Is Nothing Then
@@ -517,33 +517,33 @@ Public Class EnquiryDL
 
     Public Function GetEnquirySearchResults(ByVal objEnquiry As EntityFramework.Enquiry, ByVal boolEnquirySearchByTreeID As Boolean, ByVal boolFetchBookedEnquiries As Boolean, ByVal boolFetchOpenEnquiries As Boolean, ByVal intLoginID As Integer, ByVal intPageIndex As Integer, ByVal intPageSize As Integer, ByVal strBooked As String, ByVal intGUID As Integer) As DataSet
         Dim strsp_Name As String = "SP_Web_Enquiry_Search"
-        Dim arResult As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         ' In VB, a Nothing string compares equal to "", so each text filter is sent only when it
         ' holds characters. An unset date equals Date.MinValue and an unset integer equals 0, and
         ' those are skipped the same way.
         If DEFAULT_STRING <> objEnquiry.EnquiryName Then
-            arResult.Add("@Name", Trim(objEnquiry.EnquiryName))
+            params.Add("@Name", Trim(objEnquiry.EnquiryName))
         End If
         If DEFAULT_INT <> objEnquiry.EnquiryID Then
-            arResult.Add("@Enquiry_id", objEnquiry.EnquiryID)
+            params.Add("@Enquiry_id", objEnquiry.EnquiryID)
         End If
         If DEFAULT_STRING <> objEnquiry.Mobile Then
-            arResult.Add("@Mobile", Trim(objEnquiry.Mobile))
+            params.Add("@Mobile", Trim(objEnquiry.Mobile))
         End If
         If DEFAULT_STRING <> objEnquiry.PhoneResidence Then
-            arResult.Add("@Phone_Resi", Trim(objEnquiry.PhoneResidence))
+            params.Add("@Phone_Resi", Trim(objEnquiry.PhoneResidence))
         End If
         If DEFAULT_STRING <> objEnquiry.PhoneOffice Then
-            arResult.Add("@Phone_Office", Trim(objEnquiry.PhoneOffice))
+            params.Add("@Phone_Office", Trim(objEnquiry.PhoneOffice))
         End If
         If DEFAULT_DATE <> objEnquiry.FromEdate Then
-            arResult.Add("@EStartDate", objEnquiry.FromEdate)
+            params.Add("@EStartDate", objEnquiry.FromEdate)
         End If
         If DEFAULT_DATE <> objEnquiry.ToEdate Then
-            arResult.Add("@EEndDate", objEnquiry.ToEdate)
+            params.Add("@EEndDate", objEnquiry.ToEdate)
         End If
         If DEFAULT_INT <> objEnquiry.RefferedProject1 Then
-            arResult.Add("@Reffered_project", objEnquiry.RefferedProject1)
+            params.Add("@Reffered_project", objEnquiry.RefferedProject1)
         End If
 
         If Not IsNothing(boolFetchBookedEnquiries) And Not IsNothing(boolFetchOpenEnquiries) Then
@@ -553,14 +553,14 @@ Public Class EnquiryDL
             If boolFetchBookedEnquiries And boolFetchOpenEnquiries Then
             Else
                 If boolFetchBookedEnquiries Then
-                    arResult.Add("@FetchBookedEnquiries", 1)
+                    params.Add("@FetchBookedEnquiries", 1)
                 Else
-                    arResult.Add("@FetchBookedEnquiries", 0)
+                    params.Add("@FetchBookedEnquiries", 0)
                 End If
                 If boolFetchOpenEnquiries Then
-                    arResult.Add("@FetchOpenEnquiries", 1)
+                    params.Add("@FetchOpenEnquiries", 1)
                 Else
-                    arResult.Add("@FetchOpenEnquiries", 0)
+                    params.Add("@FetchOpenEnquiries", 0)
                 End If
             End If
         End If
@@ -568,82 +568,82 @@ Public Class EnquiryDL
         ' branches.
         If Not IsNothing(boolEnquirySearchByTreeID) Then
             If boolEnquirySearchByTreeID Then
-                arResult.Add("@EnquirySearchByTreeID", 1)
-                arResult.Add("@LoginID", intLoginID)
+                params.Add("@EnquirySearchByTreeID", 1)
+                params.Add("@LoginID", intLoginID)
             Else
-                arResult.Add("@EnquirySearchByTreeID", 0)
-                arResult.Add("@LoginID", intLoginID)
+                params.Add("@EnquirySearchByTreeID", 0)
+                params.Add("@LoginID", intLoginID)
             End If
         End If
-        arResult.Add("@PageIndex", intPageIndex)
-        arResult.Add("@PageSize", intPageSize)
-        arResult.Add("@Booked", strBooked)
-        arResult.Add("@GUID", intGUID)
+        params.Add("@PageIndex", intPageIndex)
+        params.Add("@PageSize", intPageSize)
+        params.Add("@Booked", strBooked)
+        params.Add("@GUID", intGUID)
         Dim dsSearchResult As New DataSet
-        dsSearchResult = objDataAccessLayer.GetMultipleResultSets(strsp_Name, arResult)
+        dsSearchResult = objDataAccessLayer.GetMultipleResultSets(strsp_Name, params)
         Return dsSearchResult
     End Function
 
     Public Function GetEnquirySearchDetails(ByVal strName As String, ByVal intEnquiryid As Integer, ByVal strMobile As String, ByVal strPhoneOffice As String, ByVal strPhoneResi As String, ByVal dtEStartDate As Date, ByVal dtEEndDate As Date, ByVal intRefferedProject As String, ByVal strBooked As String, ByVal strTreeId As String, ByVal intPageIndex As Integer, ByVal intPageSize As Integer, ByVal intGUID As Integer, ByVal Employee_Id As Integer) As DataSet
         Dim strsp_Name As String = "SP_Web_Enquiry_Search_New"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Name", strName)
-        arResult.Add("@Enquiry_id", intEnquiryid)
-        arResult.Add("@Mobile", strMobile)
-        arResult.Add("@Phone_Office", strPhoneOffice)
-        arResult.Add("@Phone_Resi", strPhoneResi)
-        arResult.Add("@EStartDate", dtEStartDate)
-        arResult.Add("@EEndDate", dtEEndDate)
-        arResult.Add("@Reffered_project", intRefferedProject)
-        arResult.Add("@Booked", strBooked)
-        arResult.Add("@TreeId", strTreeId)
-        arResult.Add("@PageIndex", intPageIndex)
-        arResult.Add("@PageSize", intPageSize)
-        arResult.Add("@GUID", intGUID)
-        arResult.Add("@Employee_Id", Employee_Id)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Name", strName)
+        params.Add("@Enquiry_id", intEnquiryid)
+        params.Add("@Mobile", strMobile)
+        params.Add("@Phone_Office", strPhoneOffice)
+        params.Add("@Phone_Resi", strPhoneResi)
+        params.Add("@EStartDate", dtEStartDate)
+        params.Add("@EEndDate", dtEEndDate)
+        params.Add("@Reffered_project", intRefferedProject)
+        params.Add("@Booked", strBooked)
+        params.Add("@TreeId", strTreeId)
+        params.Add("@PageIndex", intPageIndex)
+        params.Add("@PageSize", intPageSize)
+        params.Add("@GUID", intGUID)
+        params.Add("@Employee_Id", Employee_Id)
         Dim dsSearchResult As New DataSet
-        dsSearchResult = objDataAccessLayer.GetMultipleResultSets(strsp_Name, arResult)
+        dsSearchResult = objDataAccessLayer.GetMultipleResultSets(strsp_Name, params)
         Return dsSearchResult
     End Function
     Public Function GetUnitTreeDetails(ByVal intProjectId As Integer, ByVal intGUID As Integer) As DataSet
         Dim strsp_Name As String = "SP_Web_TreeviewProjects"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@projno", intProjectId)
-        arResult.Add("@GUID", intGUID)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@projno", intProjectId)
+        params.Add("@GUID", intGUID)
         Dim dsTreeResult As New DataSet
-        dsTreeResult = objDataAccessLayer.GetMultipleResultSets(strsp_Name, arResult)
+        dsTreeResult = objDataAccessLayer.GetMultipleResultSets(strsp_Name, params)
         Return dsTreeResult
     End Function
 
     Public Function LoadEnquiryName(ByVal intGUID As Integer) As DataTable
         Dim strSP_Name As String = "SP_Web_EnquiryName_Show"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
         Dim dsEnquiryName As New DataSet
-        dsEnquiryName = objDataAccessLayer.GetMultipleResultSets(strSP_Name, arResult)
+        dsEnquiryName = objDataAccessLayer.GetMultipleResultSets(strSP_Name, params)
         Return dsEnquiryName.Tables(0)
     End Function
 
     Public Function CheckDuplicateEnquiry(ByVal intGUID As Integer, ByVal intEnquiryID As Integer, ByVal strEnqName As String, ByVal strMobileNo As String, ByVal strEmail As String, ByVal intProjno As Integer, ByRef msg As String) As DataTable
         Dim strSP_Name As String = "SP_Web_CheckDuplicate_Enq"
-        Dim arResult As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
         Dim ds As New DataSet
         Dim dt As New DataTable
         dt.Columns.Add("MessageText")
-        arResult.Add("@GUID", intGUID)
-        arResult.Add("@Enquiry_Id", intEnquiryID)
-        arResult.Add("@Name", strEnqName)
-        arResult.Add("@Mobile", strMobileNo)
-        arResult.Add("@Email", strEmail)
-        arResult.Add("@Projno", intProjno)
-        arResult.Add("@Message", "")
+        params.Add("@GUID", intGUID)
+        params.Add("@Enquiry_Id", intEnquiryID)
+        params.Add("@Name", strEnqName)
+        params.Add("@Mobile", strMobileNo)
+        params.Add("@Email", strEmail)
+        params.Add("@Projno", intProjno)
+        params.Add("@Message", "")
         Dim _lstParameters As New List(Of Integer)()
         Dim _lstOutputParameters As New List(Of String)()
         _lstOutputParameters.Add("@Message")
         ' 500 is the size given to the @Message output parameter; a longer message from the
         ' procedure does not fit.
         _lstParameters.Add(500)
-        ds = objDataAccessLayer.GetMultipleResultSets(strSP_Name, arResult, _lstOutputParameters, _lstParameters)
+        ds = objDataAccessLayer.GetMultipleResultSets(strSP_Name, params, _lstOutputParameters, _lstParameters)
         ' With one result set the message is read from it. With two, the message comes from the
         ' second, while the first is still the table returned. Either way the table read for the
         ' message must have at least one row.
@@ -658,243 +658,243 @@ Public Class EnquiryDL
 
     Public Function CheckUserRights(ByVal strUserName As String, ByVal intRightId As Integer, ByVal intGUID As Integer) As DataTable
         Dim strSP_Name As String = "SP_Web_CheckUserRight"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@PCUSer_Name", strUserName)
-        arResult.Add("@rightid", intRightId)
-        arResult.Add("@GUID", intGUID)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@PCUSer_Name", strUserName)
+        params.Add("@rightid", intRightId)
+        params.Add("@GUID", intGUID)
         Dim dsCheckRights As New DataSet
-        dsCheckRights = objDataAccessLayer.GetMultipleResultSets(strSP_Name, arResult)
+        dsCheckRights = objDataAccessLayer.GetMultipleResultSets(strSP_Name, params)
         Return dsCheckRights.Tables(0)
     End Function
 
     Public Function GetProspectLocationList(ByVal intGUID As Integer, ByVal CityId As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetProspectLocationList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        arResult.Add("@CityId", CityId)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        params.Add("@CityId", CityId)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetCityList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetCityList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetCommunityList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetCommunityList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetNationalityList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetNationalityList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetOccupationList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetOccupationList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetOrganizationList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetOrganizationList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetUNITTYPEList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetUNITTYPEList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetRoomsList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetRoomsList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetAreaRequirementList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetArea_RequirementList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetParkingList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetParkingList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetLocationList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetLocationList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetFloorList(ByVal BuildNo As Integer, ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetFloorList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@BuildNo", BuildNo)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@BuildNo", BuildNo)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetBudgetList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetBudgetList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetSourceFundingList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetSourceFundingList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetFinanceList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetFinanceList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetEnquirytypeList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetEnquirytypeList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetBrokerList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetBrokerList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetPrimarySourceList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetPrimarySourceList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetSecondarySourceList(ByVal intPrimarySourceId As Integer, ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetSecondarySourceList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@PrimarySourceId", intPrimarySourceId)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@PrimarySourceId", intPrimarySourceId)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function GetProjectSourcebyVirtualNo(ByVal intGUID As Integer, ByVal intVirtualNo As String) As DataTable
         Dim strSPName As String = "SP_Web_GetProjectSourcebyVirtualNo"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        arResult.Add("@VirtualNo", intVirtualNo)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        params.Add("@VirtualNo", intVirtualNo)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetSourceList_ForEnquiry(ByVal intGUID As Integer, ByVal intVirtualNo As String, ByVal intPrimarySourceId As Integer, ByVal intSecondarySourceId As Integer, ByVal intEnquiryId As Integer, ByVal strEnquiryDate As Date) As DataTable
         Dim strSPName As String = "SP_Web_GetSourceList_ForEnquiry"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        arResult.Add("@VirtualNo", intVirtualNo)
-        arResult.Add("@PrimarySourceId", intPrimarySourceId)
-        arResult.Add("@SecondarySourceId", intSecondarySourceId)
-        arResult.Add("@Enquiry_Id", intEnquiryId)
-        arResult.Add("@Date", strEnquiryDate)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        params.Add("@VirtualNo", intVirtualNo)
+        params.Add("@PrimarySourceId", intPrimarySourceId)
+        params.Add("@SecondarySourceId", intSecondarySourceId)
+        params.Add("@Enquiry_Id", intEnquiryId)
+        params.Add("@Date", strEnquiryDate)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetSourceList(ByVal intGUID As Integer, ByVal intVirtualNo As String, ByVal intPrimarySourceId As Integer, ByVal intSecondarySourceId As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetSourceList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        arResult.Add("@PrimarySourceId", intPrimarySourceId)
-        arResult.Add("@SecondarySourceId", intSecondarySourceId)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        params.Add("@PrimarySourceId", intPrimarySourceId)
+        params.Add("@SecondarySourceId", intSecondarySourceId)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetMediaFromSourceList(ByVal intGUID As Integer, ByVal SourceId As Integer, ByVal MediaId As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetMediaFromSourceList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        arResult.Add("@SourceId", SourceId)
-        arResult.Add("@MediaId", MediaId)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        params.Add("@SourceId", SourceId)
+        params.Add("@MediaId", MediaId)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetMediaGroupFromMediaList(ByVal intGUID As Integer, ByVal SourceId As Integer, ByVal MediaId As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetMediaGroupFromMediaList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@MediaId", MediaId)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@MediaId", MediaId)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetFirstQuestionList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetFirstQuestionList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetActionTakenList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetAction_TakenList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetProjectsList(ByVal strUserName As String, ByVal intGUID As Integer) As DataTable
         Dim strSP_Name As String = "SP_Web_GetProjectsList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@UserId", strUserName)
-        arResult.Add("@GUID", intGUID)
-        Dim dsProject As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@UserId", strUserName)
+        params.Add("@GUID", intGUID)
+        Dim dsProject As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, params)
         Return dsProject.Tables(0)
     End Function
     Public Function GetAllProjectsList(ByVal intGUID As Integer) As DataTable
         Dim strSP_Name As String = "SP_Web_GetAllProjects"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsProject As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsProject As DataSet = objDataAccessLayer.GetMultipleResultSets(strSP_Name, params)
         Return dsProject.Tables(0)
     End Function
 
     Public Function GetSalesPointsList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetSalesPointsList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
@@ -905,9 +905,9 @@ Public Class EnquiryDL
     End Function
     Public Function GetsourceEnquiryList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetsourceEnquiryList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
@@ -918,9 +918,9 @@ Public Class EnquiryDL
     End Function
     Public Function GetEducationList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetEducationList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
@@ -954,23 +954,23 @@ Public Class EnquiryDL
 
     Public Function GetSourceofInfoList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetSourceofInfoList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function EnquiryAlertInsert(ByVal enquiryId As Integer, ByVal eventId As Integer, ByVal smsMsg As String, ByVal uname As String, ByVal isSms As Integer, ByVal isEmail As Integer) As Integer
         Dim StrSPName As String = "SP_ENQUIRY_ALERT_INSERT"
-        Dim aResult As New Dictionary(Of String, Object)
-        aResult.Add("@enquiry_id", enquiryId)
-        aResult.Add("@event_id", eventId)
-        aResult.Add("@Sms_Msg", smsMsg)
-        aResult.Add("@uname", uname)
-        aResult.Add("@Is_Sms", isSms)
-        aResult.Add("@Is_Email", isEmail)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@enquiry_id", enquiryId)
+        params.Add("@event_id", eventId)
+        params.Add("@Sms_Msg", smsMsg)
+        params.Add("@uname", uname)
+        params.Add("@Is_Sms", isSms)
+        params.Add("@Is_Email", isEmail)
 
-        Return objDataAccessLayer.ExecuteStoredProcedure(StrSPName, aResult)
+        Return objDataAccessLayer.ExecuteStoredProcedure(StrSPName, params)
     End Function
 
     Public Function EnquiryImportFromExcel(ByVal arrList As ArrayList) As String
@@ -979,57 +979,57 @@ Public Class EnquiryDL
         '@Comment,@Grade,@SourceOfInfo,@SalesExecutiveID,@FollowUpActionDt,@FollowUpComments,@ReminderDays,@FolloupAssignedTo,@Organization,
         '@Designation,@ResAddress,@OfficeMobile,@OfficeEmail,@SpouseWorking,@SpouseCompany,@CurrentlyStaying,@BrokerAddress,@BrokerUniqueCode
         Dim StrSPName As String = "Sp_ImportFromExcel"
-        Dim aResult As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
 
         ' arrList must hold at least 41 items in exactly the order below. Index 39 is the GUID and
         ' index 40 the mandatory-field list. Fewer items make ArrayList throw
         ' ArgumentOutOfRangeException.
-        aResult.Add("@SourceofEnquiry", arrList(0))
-        aResult.Add("@EnquiryStageId", arrList(1))
-        aResult.Add("@SRNO", arrList(2))
-        aResult.Add("@InquiryType", arrList(3))
-        aResult.Add("@Project", arrList(4))
-        aResult.Add("@InqDt", arrList(5))
-        aResult.Add("@Name", arrList(6))
-        aResult.Add("@Place", arrList(7))
-        aResult.Add("@OffPhone", arrList(8))
-        aResult.Add("@ResPhone", arrList(9))
-        aResult.Add("@MoblNo", arrList(10))
-        aResult.Add("@Email", arrList(11))
-        aResult.Add("@UnitType", arrList(12))
-        aResult.Add("@Rooms", arrList(13))
-        aResult.Add("@Budget", arrList(14))
-        aResult.Add("@Occupation", arrList(15))
-        aResult.Add("@SourceOfFund", arrList(16))
-        aResult.Add("@Community", arrList(17))
-        aResult.Add("@BrokerAssisted", arrList(18))
-        aResult.Add("@BrokerPhNo", arrList(19))
-        aResult.Add("@BrokerMobNo", arrList(20))
-        aResult.Add("@Comment", arrList(21))
-        aResult.Add("@Grade", arrList(22))
-        aResult.Add("@SourceOfInfo", arrList(23))
-        aResult.Add("@SalesExecutiveID", arrList(24))
-        aResult.Add("@FollowUpActionDt", arrList(25))
-        aResult.Add("@FollowUpComments", arrList(26))
-        aResult.Add("@ReminderDays", arrList(27))
-        aResult.Add("@FolloupAssignedTo", arrList(28))
-        aResult.Add("@Organization", arrList(29))
-        aResult.Add("@Designation", arrList(30))
-        aResult.Add("@ResAddress", arrList(31))
-        aResult.Add("@OfficeMobile", arrList(32))
-        aResult.Add("@OfficeEmail", arrList(33))
-        aResult.Add("@SpouseWorking", arrList(34))
-        aResult.Add("@SpouseCompany", arrList(35))
-        aResult.Add("@CurrentlyStaying", arrList(36))
-        aResult.Add("@BrokerAddress", arrList(37))
-        aResult.Add("@BrokerUniqueCode", arrList(38))
-        aResult.Add("@GUID", arrList(39))
-        aResult.Add("@Mandetory_Fields", arrList(40))
-        aResult.Add("@Message", "")
+        params.Add("@SourceofEnquiry", arrList(0))
+        params.Add("@EnquiryStageId", arrList(1))
+        params.Add("@SRNO", arrList(2))
+        params.Add("@InquiryType", arrList(3))
+        params.Add("@Project", arrList(4))
+        params.Add("@InqDt", arrList(5))
+        params.Add("@Name", arrList(6))
+        params.Add("@Place", arrList(7))
+        params.Add("@OffPhone", arrList(8))
+        params.Add("@ResPhone", arrList(9))
+        params.Add("@MoblNo", arrList(10))
+        params.Add("@Email", arrList(11))
+        params.Add("@UnitType", arrList(12))
+        params.Add("@Rooms", arrList(13))
+        params.Add("@Budget", arrList(14))
+        params.Add("@Occupation", arrList(15))
+        params.Add("@SourceOfFund", arrList(16))
+        params.Add("@Community", arrList(17))
+        params.Add("@BrokerAssisted", arrList(18))
+        params.Add("@BrokerPhNo", arrList(19))
+        params.Add("@BrokerMobNo", arrList(20))
+        params.Add("@Comment", arrList(21))
+        params.Add("@Grade", arrList(22))
+        params.Add("@SourceOfInfo", arrList(23))
+        params.Add("@SalesExecutiveID", arrList(24))
+        params.Add("@FollowUpActionDt", arrList(25))
+        params.Add("@FollowUpComments", arrList(26))
+        params.Add("@ReminderDays", arrList(27))
+        params.Add("@FolloupAssignedTo", arrList(28))
+        params.Add("@Organization", arrList(29))
+        params.Add("@Designation", arrList(30))
+        params.Add("@ResAddress", arrList(31))
+        params.Add("@OfficeMobile", arrList(32))
+        params.Add("@OfficeEmail", arrList(33))
+        params.Add("@SpouseWorking", arrList(34))
+        params.Add("@SpouseCompany", arrList(35))
+        params.Add("@CurrentlyStaying", arrList(36))
+        params.Add("@BrokerAddress", arrList(37))
+        params.Add("@BrokerUniqueCode", arrList(38))
+        params.Add("@GUID", arrList(39))
+        params.Add("@Mandetory_Fields", arrList(40))
+        params.Add("@Message", "")
         ' These three are always sent as empty strings; the spreadsheet row never supplies them.
-        aResult.Add("@Title", "")
-        aResult.Add("@CustomerType", "")
-        aResult.Add("@Area_Requirement", "")
+        params.Add("@Title", "")
+        params.Add("@CustomerType", "")
+        params.Add("@Area_Requirement", "")
 
         Dim _lstOutputParameters As New List(Of String)()
         Dim _lstParameters As New List(Of Integer)()
@@ -1037,11 +1037,11 @@ Public Class EnquiryDL
         ' 255 is the size given to the @Message output parameter that this function returns.
         _lstParameters.Add(255)
 
-        objDataAccessLayer.ExecuteStoredProcedure(StrSPName, aResult, _lstOutputParameters, _lstParameters)
+        objDataAccessLayer.ExecuteStoredProcedure(StrSPName, params, _lstOutputParameters, _lstParameters)
 
         ' The procedure's message is the only result returned; the helper's own return value is
         ' not used.
-        Return aResult("@Message")
+        Return params("@Message")
 
     End Function
 
@@ -1054,19 +1054,19 @@ Public Class EnquiryDL
     Public Function UpdateRecordingUrl(ByVal resource_url As String, ByVal Recording_url As String, ByVal uuid As String) As Integer
         Dim objHelper As New SqlHelper
         Dim strsp_Name As String = "SP_WEB_UpdateRecordingUrl"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@resource_url", resource_url)
-        arResult.Add("@Recording_url", Recording_url)
-        arResult.Add("@uuid", uuid)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@resource_url", resource_url)
+        params.Add("@Recording_url", Recording_url)
+        params.Add("@uuid", uuid)
         ' Links a call, found by uuid, to both the provider URL and the saved recording file name.
-        Return objHelper.ExecuteStoredProcedure(strsp_Name, arResult)
+        Return objHelper.ExecuteStoredProcedure(strsp_Name, params)
     End Function
 
     Public Function GetEnquiryStageList(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "Sp_Web_GetEnquiryStageList"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
@@ -1077,11 +1077,11 @@ Public Class EnquiryDL
     Public Function Get_Enquiry_Count(ByVal Name As String, ByVal Enquiry_id As Integer, ByVal intGUID As Integer) As Integer
         Dim objHelper As New SqlHelper
         Dim strsp_Name As String = "SP_Web_Enquiry_Count"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Name", Name)
-        arResult.Add("@Enquiry_id", Enquiry_id)
-        arResult.Add("@GUID", intGUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strsp_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Name", Name)
+        params.Add("@Enquiry_id", Enquiry_id)
+        params.Add("@GUID", intGUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strsp_Name, params)
         Return ds.Tables(0).Rows(0)(0)
     End Function
 
@@ -1089,11 +1089,11 @@ Public Class EnquiryDL
                                    ByVal strFinalRemark As String) As Integer
         Dim objHelper As New SqlHelper
         Dim strsp_Name As String = "SP_Enquiry_Cancel"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Enquiry_id", Enquiry_id)
-        arResult.Add("@Final_Result", Final_Result)
-        arResult.Add("@Final_Remark", strFinalRemark)
-        Return objHelper.ExecuteStoredProcedure(strsp_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Enquiry_id", Enquiry_id)
+        params.Add("@Final_Result", Final_Result)
+        params.Add("@Final_Remark", strFinalRemark)
+        Return objHelper.ExecuteStoredProcedure(strsp_Name, params)
     End Function
 
     Public Function AuditTrail_Insert(ByVal Trail_Id As Integer, ByVal Trail_Type As Integer, ByVal User_Name As String,
@@ -1101,46 +1101,46 @@ Public Class EnquiryDL
                                       ByVal Ref_ID As Integer, ByVal intGUID As Integer) As Integer
         Dim objHelper As New SqlHelper
         Dim strsp_Name As String = "SP_AuditTrail_Insert"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Trail_Id", Trail_Id)
-        arResult.Add("@Trail_Type", Trail_Type)
-        arResult.Add("@User_Name", User_Name)
-        arResult.Add("@Host_Name", Host_Name)
-        arResult.Add("@Trail_Date", Trail_Date)
-        arResult.Add("@Remark", Remark)
-        arResult.Add("@Ref_ID", Ref_ID)
-        arResult.Add("@GUID", intGUID)
-        Return objHelper.ExecuteStoredProcedure(strsp_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Trail_Id", Trail_Id)
+        params.Add("@Trail_Type", Trail_Type)
+        params.Add("@User_Name", User_Name)
+        params.Add("@Host_Name", Host_Name)
+        params.Add("@Trail_Date", Trail_Date)
+        params.Add("@Remark", Remark)
+        params.Add("@Ref_ID", Ref_ID)
+        params.Add("@GUID", intGUID)
+        Return objHelper.ExecuteStoredProcedure(strsp_Name, params)
     End Function
 
     Public Function UpdateCallFlow(ByVal strVirtualNo As String, ByVal intGUID As Integer, ByVal strCallFlow As String) As Integer
         Dim objHelper As New SqlHelper
         Dim strsp_Name As String = "SP_Web_UpdateCallFlow"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@VirtualNo", strVirtualNo)
-        arResult.Add("@CallFlow", strCallFlow)
-        arResult.Add("@GUID", intGUID)
-        Return objHelper.ExecuteStoredProcedure(strsp_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@VirtualNo", strVirtualNo)
+        params.Add("@CallFlow", strCallFlow)
+        params.Add("@GUID", intGUID)
+        Return objHelper.ExecuteStoredProcedure(strsp_Name, params)
     End Function
 
     Public Function UpdateSequence(ByVal Preference As Integer, ByVal DetailsId As Integer, ByVal PhysicalNo_HeaderId As Integer, ByVal CallFlow As String, ByVal Virtual_Number As String) As Integer
         Dim objHelper As New SqlHelper
         Dim strsp_Name As String = "SP_Web_UpdateSequence"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Preference", Preference)
-        arResult.Add("@DetailsId", DetailsId)
-        arResult.Add("@PhysicalNo_HeaderId ", PhysicalNo_HeaderId)
-        arResult.Add("@CallFlow ", CallFlow)
-        arResult.Add("@Virtual_Number ", Virtual_Number)
-        Return objHelper.ExecuteStoredProcedure(strsp_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Preference", Preference)
+        params.Add("@DetailsId", DetailsId)
+        params.Add("@PhysicalNo_HeaderId ", PhysicalNo_HeaderId)
+        params.Add("@CallFlow ", CallFlow)
+        params.Add("@Virtual_Number ", Virtual_Number)
+        Return objHelper.ExecuteStoredProcedure(strsp_Name, params)
     End Function
 
     Public Function Enquiry_Open(ByVal Enquiry_id As Integer) As Integer
         Dim objHelper As New SqlHelper
         Dim strsp_Name As String = "SP_Enquiry_Open"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Enquiry_id", Enquiry_id)
-        Return objHelper.ExecuteStoredProcedure(strsp_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Enquiry_id", Enquiry_id)
+        Return objHelper.ExecuteStoredProcedure(strsp_Name, params)
     End Function
 
     ''' <summary>
@@ -1383,78 +1383,78 @@ Public Class EnquiryDL
     Public Function GetEnquiryContactNoWise(ByVal ContactNo As String, ByVal GUID As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "SP_Web_GetEnquiryContactNoWise"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@No", ContactNo)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@No", ContactNo)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
 
     Public Function GetPhysicalNumberByEmployeeId(ByVal EmpId As Integer, ByVal GUID As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "SP_Web_GetPhysicalNumberByEmpID"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@EmpId", EmpId)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@EmpId", EmpId)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
 
     Public Function GetPhysicalNumberWithVirtualByEmpID(ByVal EmpId As Integer, ByVal PhysicalNo As String, ByVal VirtualNo As String, ByVal GUID As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "SP_Web_GetPhysicalNumberWithVirtualByEmpID"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@EmpId", EmpId)
-        arResult.Add("@PhysicalNo", PhysicalNo)
-        arResult.Add("@VirtualNo", VirtualNo)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@EmpId", EmpId)
+        params.Add("@PhysicalNo", PhysicalNo)
+        params.Add("@VirtualNo", VirtualNo)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
     Public Function CheckVaildDatePhysicalNumberByEmpId(ByVal EmpId As Integer, ByVal PhysicalNo As String, ByVal GUID As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "SP_Web_CheckVaildDatePhysicalNumberByEmpId"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@EmpId", EmpId)
-        arResult.Add("@PhysicalNo", PhysicalNo)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@EmpId", EmpId)
+        params.Add("@PhysicalNo", PhysicalNo)
 
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
     Public Function CheckClickToCall(ByVal GUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetClickToCallStatus"
         Dim objDataAccess As New SqlHelper
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", GUID)
-        Dim dsResult As DataSet = objDataAccess.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", GUID)
+        Dim dsResult As DataSet = objDataAccess.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
     Public Function CheckPhoneNumberMasking(ByVal GUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_CheckPhoneNumberMasking"
         Dim objDataAccess As New SqlHelper
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", GUID)
-        Dim dsResult As DataSet = objDataAccess.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", GUID)
+        Dim dsResult As DataSet = objDataAccess.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetPhysicalNumberByVirtualNumber(ByVal VirtualNo As String, ByVal GUID As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "SP_Web_GetPhysicalNumberByVirtualNumber"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@VirtualNo", VirtualNo)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@VirtualNo", VirtualNo)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
     Public Function GetVirtualNumberByPhysical(ByVal PhysicalNo As String, ByVal GUID As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "SP_Web_GetVirtualNumberByPhysical"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@PhysicalNo", PhysicalNo)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@PhysicalNo", PhysicalNo)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
 
@@ -1465,49 +1465,49 @@ Public Class EnquiryDL
     Public Function GetMandatoryData(ByVal SectionId As Integer, ByVal PageId As Integer, ByVal GUID As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "AdminTool..SP_Web_GetMandatoryData"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@SectionId", SectionId)
-        arResult.Add("@PageId", PageId)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@SectionId", SectionId)
+        params.Add("@PageId", PageId)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
 
     Public Function GetDownlineEmployeeFollowUp(ByVal empID As Integer) As DataSet
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "SP_Web_Get_Enquiry_Followup"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Emp_id", empID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Emp_id", empID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds
     End Function
 
     Public Function GetMISData(ByVal empID As Integer, GUID As Integer) As DataSet
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "Sp_Web_Marketing_MyDashboard"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Employee_id", empID)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Employee_id", empID)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds
     End Function
 
     Public Function GetSOEnqBySorceOfInfo(ByVal informationSource As Integer, ByVal GUID As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "SP_Web_GetSOEBySourceOfInfo"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Information_Source", informationSource)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Information_Source", informationSource)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
 
     Public Function GetLeadPullAPIConfig(ByVal GUID As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "SP_Web_GetLeadAPIConfig"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
 
@@ -1516,26 +1516,26 @@ Public Class EnquiryDL
     ByVal Password As String, ByVal Profile_ID As String, ByVal Encryption_Key As String, ByVal intStatus As Integer, ByVal GUID As Integer) As Integer
         Dim objHelper As New SqlHelper
         Dim strsp_Name As String = "SP_WEB_LeadsConfig_InsertUpdate"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Config_ID", Config_ID)
-        arResult.Add("@ServiceProvide", ServiceProvide)
-        arResult.Add("@API_URL", API_URL)
-        arResult.Add("@API_Key", API_Key)
-        arResult.Add("@UserName", UserName)
-        arResult.Add("@Password", Password)
-        arResult.Add("@Profile_ID", Profile_ID)
-        arResult.Add("@Encryption_Key", Encryption_Key)
-        arResult.Add("@Status", intStatus)
-        arResult.Add("@GUID", GUID)
-        Return objHelper.ExecuteStoredProcedure(strsp_Name, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Config_ID", Config_ID)
+        params.Add("@ServiceProvide", ServiceProvide)
+        params.Add("@API_URL", API_URL)
+        params.Add("@API_Key", API_Key)
+        params.Add("@UserName", UserName)
+        params.Add("@Password", Password)
+        params.Add("@Profile_ID", Profile_ID)
+        params.Add("@Encryption_Key", Encryption_Key)
+        params.Add("@Status", intStatus)
+        params.Add("@GUID", GUID)
+        Return objHelper.ExecuteStoredProcedure(strsp_Name, params)
     End Function
 
     Public Function GetLeadPullAPIConfigDetail(ByVal intConfigID As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "SP_WEB_GetLeadAPIConfigDetail"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Config_ID", intConfigID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Config_ID", intConfigID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
 
@@ -1638,9 +1638,9 @@ Public Class EnquiryDL
     Public Function GetMastersForExcel(ByVal GUID As Integer) As DataSet
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "SP_web_GetMastersForExcel"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", GUID)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", GUID)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds
 
     End Function
@@ -1660,10 +1660,10 @@ Public Class EnquiryDL
     Public Function GetProjects(ByVal RoleId As String, ByVal intGUID As Integer) As DataSet
         Dim ds As New DataSet
         Dim objHelper As New SqlHelper
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@UserId", RoleId)
-        arResult.Add("@GUID", intGUID)
-        ds = objHelper.GetMultipleResultSets("SP_Web_GetAllProjects", arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@UserId", RoleId)
+        params.Add("@GUID", intGUID)
+        ds = objHelper.GetMultipleResultSets("SP_Web_GetAllProjects", params)
 
         Return ds
     End Function
@@ -1673,10 +1673,10 @@ Public Class EnquiryDL
         Dim ds As New DataSet
 
         Dim objHelper As New SqlHelper
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Rule_No", intRuleNo)
-        arResult.Add("@GUID", intGUID)
-        ds = objHelper.GetMultipleResultSets("SP_EnquiryAllocationRuleValues_Get", arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Rule_No", intRuleNo)
+        params.Add("@GUID", intGUID)
+        ds = objHelper.GetMultipleResultSets("SP_EnquiryAllocationRuleValues_Get", params)
 
         Return ds
     End Function
@@ -1686,9 +1686,9 @@ Public Class EnquiryDL
         Dim ds As New DataSet
 
         Dim objHelper As New SqlHelper
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        ds = objHelper.GetMultipleResultSets("SP_Web_GetRuleList", arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        ds = objHelper.GetMultipleResultSets("SP_Web_GetRuleList", params)
 
         Return ds
     End Function
@@ -1698,9 +1698,9 @@ Public Class EnquiryDL
         Dim ds As New DataSet
 
         Dim objHelper As New SqlHelper
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Rule_Id", Rule_Id)
-        ds = objHelper.GetMultipleResultSets("SP_EnquiryAllocationRule_Get", arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Rule_Id", Rule_Id)
+        ds = objHelper.GetMultipleResultSets("SP_EnquiryAllocationRule_Get", params)
 
         Return ds
     End Function
@@ -1708,9 +1708,9 @@ Public Class EnquiryDL
     Public Function GetSources(ByVal intEnquiryId As Integer) As DataTable
         Dim objHelper As New SqlHelper
         Dim strSPName As String = "SP_web_GetSourceDetails"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Enquiry_Id", intEnquiryId)
-        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Enquiry_Id", intEnquiryId)
+        Dim ds As DataSet = objHelper.GetMultipleResultSets(strSPName, params)
         Return ds.Tables(0)
     End Function
 
@@ -1775,10 +1775,10 @@ Public Class EnquiryDL
         Dim strSPName As String = "HighriseAlerts..SP_Web_GetAlertTray"
 
         Dim objDataAccess As New SqlHelper
-        Dim arResult As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
 
-        arResult.Add("@GUID", GUID)
-        Dim dtResult As DataTable = objDataAccess.GetMultipleResultSetsdt(strSPName, arResult, Nothing)
+        params.Add("@GUID", GUID)
+        Dim dtResult As DataTable = objDataAccess.GetMultipleResultSetsdt(strSPName, params, Nothing)
         Return dtResult
     End Function
 
@@ -1786,14 +1786,14 @@ Public Class EnquiryDL
         Dim strSPName As String = "HighriseCRM..SP_Web_GetCampaign_Recipients"
 
         Dim objDataAccess As New SqlHelper
-        Dim arResult As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
 
-        arResult.Add("@RecipientsType", RecipientsType)
-        arResult.Add("@Categories", Categories)
-        arResult.Add("@Guid", GUID)
-        arResult.Add("@PageIndex", pageIndex)
-        arResult.Add("@PageSize", PageSize)
-        Dim dtResult As DataTable = objDataAccess.GetMultipleResultSetsdt(strSPName, arResult, Nothing)
+        params.Add("@RecipientsType", RecipientsType)
+        params.Add("@Categories", Categories)
+        params.Add("@Guid", GUID)
+        params.Add("@PageIndex", pageIndex)
+        params.Add("@PageSize", PageSize)
+        Dim dtResult As DataTable = objDataAccess.GetMultipleResultSetsdt(strSPName, params, Nothing)
         Return dtResult
     End Function
 
@@ -1801,11 +1801,11 @@ Public Class EnquiryDL
         Dim strSPName As String = "HighriseCRM..SP_Web_GetProspect_Category_Multiple"
 
         Dim objDataAccess As New SqlHelper
-        Dim arResult As New Dictionary(Of String, Object)
+        Dim params As New Dictionary(Of String, Object)
 
-        arResult.Add("@Category_Type", CategoryType)
-        arResult.Add("@GUID", GUID)
-        Dim dtResult As DataTable = objDataAccess.GetMultipleResultSetsdt(strSPName, arResult, Nothing)
+        params.Add("@Category_Type", CategoryType)
+        params.Add("@GUID", GUID)
+        Dim dtResult As DataTable = objDataAccess.GetMultipleResultSetsdt(strSPName, params, Nothing)
         Return dtResult
     End Function
 
@@ -1813,9 +1813,9 @@ Public Class EnquiryDL
         Dim strSPName As String = "HighriseCRM..SP_Web_GetProspect_Category"
 
         Dim objDataAccess As New SqlHelper
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Category_Type", CategoryType)
-        Dim dsResult As DataSet = objDataAccess.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Category_Type", CategoryType)
+        Dim dsResult As DataSet = objDataAccess.GetMultipleResultSets(strSPName, params)
         Return dsResult
     End Function
 
@@ -2064,35 +2064,35 @@ Public Class EnquiryDL
     Public Function GetCategories(ByVal intGUID As Integer) As DataSet
         Dim ds As New DataSet
         Dim objHelper As New SqlHelper
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
         ' The database-qualified name runs the procedure in that database rather than the
         ' connection's default one.
-        ds = objHelper.GetMultipleResultSets("TELDAREXAdmin..sp_Web_GetContactTypesCategoryWise", arResult)
+        ds = objHelper.GetMultipleResultSets("TELDAREXAdmin..sp_Web_GetContactTypesCategoryWise", params)
         Return ds
     End Function
     Public Function GetParkingLevel(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetParkingLevel"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetParkingType(ByVal intGUID As Integer) As DataTable
         Dim strSPName As String = "SP_Web_GetParkingType"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", intGUID)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", intGUID)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult.Tables(0)
     End Function
 
     Public Function GetEnquiryTag(ByVal GUID As Integer, ByVal Enquiry_Id As Integer) As DataSet
         Dim strSPName As String = "SP_GetEnquiryTag"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@GUID", GUID)
-        arResult.Add("@Enquiry_Id", Enquiry_Id)
-        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@GUID", GUID)
+        params.Add("@Enquiry_Id", Enquiry_Id)
+        Dim dsResult As DataSet = objDataAccessLayer.GetMultipleResultSets(strSPName, params)
         Return dsResult
     End Function
 
@@ -2103,12 +2103,12 @@ Public Class EnquiryDL
     Public Function AddRemoveEnquiryTag(ByVal Enquiry_Id As Integer, ByVal Tag As String, ByVal Status_AddRemove As Integer, ByVal UserName As String) As Integer
         Dim objHelper As New SqlHelper
         Dim SpName As String = "SP_EnquiryTag_AddRemove"
-        Dim arResult As New Dictionary(Of String, Object)
-        arResult.Add("@Enquiry_Id", Enquiry_Id)
-        arResult.Add("@Tag", Tag)
-        arResult.Add("@Status_AddRemove", Status_AddRemove)
-        arResult.Add("@UserName", UserName)
-        Return objHelper.ExecuteStoredProcedure(SpName, arResult)
+        Dim params As New Dictionary(Of String, Object)
+        params.Add("@Enquiry_Id", Enquiry_Id)
+        params.Add("@Tag", Tag)
+        params.Add("@Status_AddRemove", Status_AddRemove)
+        params.Add("@UserName", UserName)
+        Return objHelper.ExecuteStoredProcedure(SpName, params)
     End Function
 
     End Class

@@ -12,12 +12,12 @@ Public Class MasterotherinfoDL
 
 
     Public Function GetAllCity(ByVal intGUID As Integer) As DataTable
-        Dim ds As DataTable
+        Dim dt As DataTable
         Dim htParam As New Dictionary(Of String, Object)
         htParam.Add("@GUID", intGUID)
         ' Tables(0) throws if the procedure returns no result set.
-        ds = objsqlhelper.GetMultipleResultSets("SP_Web_GetCity", htParam).Tables(0)
-        Return (ds)
+        dt = objsqlhelper.GetMultipleResultSets("SP_Web_GetCity", htParam).Tables(0)
+        Return (dt)
     End Function
 
     Public Function InsertUpdateRecord(ByVal intId As Integer, ByVal intId2 As Integer, ByVal strDec1 As String, ByVal strDec2 As String, ByVal strDec3 As String, ByVal strDec4 As String, ByVal strDec5 As String, ByVal strDec6 As String, ByVal strCreatedBy As String, ByVal dtCreatedDate As DateTime, ByVal inttag As Integer, ByVal intCityId As Integer, ByVal intGUID As Integer) As Integer

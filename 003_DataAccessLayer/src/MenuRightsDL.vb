@@ -7,10 +7,10 @@ Public Class MenuRightsDL
 
     ' Retreive Menu Name
     Public Function populateMenuName() As DataTable
-        Dim numbers As DataSet
+        Dim ds As DataSet
         Dim multipleResultSetsSPName As String = "SP_GetMenuName"
-        numbers = objSqlHelper.GetMultipleResultSets(multipleResultSetsSPName, Nothing)
-        Return numbers.Tables(0)
+        ds = objSqlHelper.GetMultipleResultSets(multipleResultSetsSPName, Nothing)
+        Return ds.Tables(0)
     End Function
 
     'Save Modified Menu 
@@ -33,12 +33,12 @@ Public Class MenuRightsDL
     '------------------------------------------------------------------------
     'Retrieve for Menu Rights
     Public Function LoadMenuRights(ByVal CatId As Integer) As DataTable
-        Dim numbers As DataSet
+        Dim ds As DataSet
         Dim multipleResultSetsSPName As String = "SP_GetMenuRights"
         Dim dicParams As New Dictionary(Of String, Object)
         dicParams.Add("@CatId", CatId)
-        numbers = objSqlHelper.GetMultipleResultSets(multipleResultSetsSPName, dicParams)
-        Return numbers.Tables(0)
+        ds = objSqlHelper.GetMultipleResultSets(multipleResultSetsSPName, dicParams)
+        Return ds.Tables(0)
     End Function
 
 
@@ -51,12 +51,12 @@ Public Class MenuRightsDL
 
     ' Validate the duplicate Login Name 
     Public Function ValidateLogin(ByVal LoginName As String) As DataTable
-        Dim numbers As DataSet
+        Dim ds As DataSet
         Dim multipleResultSetsSPName As String = "SP_ValidateLogin"
         Dim dicParams As New Dictionary(Of String, Object)
         dicParams.Add("@LoginName", LoginName)
-        numbers = objSqlHelper.GetMultipleResultSets(multipleResultSetsSPName, dicParams)
-        Return numbers.Tables(0)
+        ds = objSqlHelper.GetMultipleResultSets(multipleResultSetsSPName, dicParams)
+        Return ds.Tables(0)
     End Function
     'Insert Into Login Master 
     Public Function LoginInsert(ByVal params As Dictionary(Of String, Object)) As Integer

@@ -80,10 +80,10 @@ Public Class PositionDL
         dicParams.Add("@GUID", intGUID)
         ' This count uses the class field, while the nationality and occupation counts build their
         ' own helper.
-        Dim numbers As DataSet = objSqlhelper.GetMultipleResultSets("SP_Web_Position_Count", dicParams)
+        Dim ds As DataSet = objSqlhelper.GetMultipleResultSets("SP_Web_Position_Count", dicParams)
         ' The first cell is converted to Integer. An empty result set throws instead of yielding
         ' 0.
-        Return numbers.Tables(0).Rows(0).Item(0)
+        Return ds.Tables(0).Rows(0).Item(0)
 
     End Function
 #End Region

@@ -43,8 +43,8 @@ Public Class PublicationDL
     ''' DataSet instead.
     ''' </summary>
     Public Function GetAllPublication() As DataTable
-        Dim numbers As DataSet = objSqlHelper.GetMultipleResultSets("Sp_GetAllPublication", Nothing)
-        Return numbers.Tables(0)
+        Dim ds As DataSet = objSqlHelper.GetMultipleResultSets("Sp_GetAllPublication", Nothing)
+        Return ds.Tables(0)
     End Function
     ''' <summary>
     ''' The whole DataSet is returned so every result set of the paged procedure reaches the caller.

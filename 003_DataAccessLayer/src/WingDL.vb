@@ -28,21 +28,21 @@ Public Class WingDL
         ' The procedure gets no parameters, so every project's wings are loaded and filtered here
         ' by Proj_no.
         blgdt = mobjSqlHelper.GetMultipleResultSets(strStoredProcedureName, params).Tables(0)
-        Dim Wingetyts = New List(Of EntityFramework.Wing1)
+        Dim lstWings = New List(Of EntityFramework.Wing1)
         For Each dtrw As DataRow In blgdt.Rows
             If intProjectID = dtrw("Proj_no") Then
-                Dim objetyts = New EntityFramework.Wing1
-                objetyts.Wingno = dtrw("Wing_no")
-                objetyts.Wing = dtrw("Wing")
-                objetyts.Projno = dtrw("Proj_no")
-                objetyts.BldgNo = dtrw("Bldg_No")
-                objetyts.Status = dtrw("Status")
+                Dim objWing = New EntityFramework.Wing1
+                objWing.Wingno = dtrw("Wing_no")
+                objWing.Wing = dtrw("Wing")
+                objWing.Projno = dtrw("Proj_no")
+                objWing.BldgNo = dtrw("Bldg_No")
+                objWing.Status = dtrw("Status")
                 ' One unit-list query runs for each matching wing.
-                objetyts.Units = UnitDl.GetWingUnitList(dtrw("Wing_no"), dtrw("Proj_no"))
-                Wingetyts.Add(objetyts)
+                objWing.Units = UnitDl.GetWingUnitList(dtrw("Wing_no"), dtrw("Proj_no"))
+                lstWings.Add(objWing)
             End If
         Next
-        Return Wingetyts
+        Return lstWings
     End Function
 
     Public Function CreateWing(ByVal intBuildingID As Integer, ByVal intWingNumber As Integer) As EntityFramework.Wing1
@@ -52,22 +52,22 @@ Public Class WingDL
         params.Add("@BldgNo", intBuildingID)
         Dim strStoredProcedureName As String = "SP_Web_GetWingBuidingwise"
         blgdt = mobjSqlHelper.GetMultipleResultSets(strStoredProcedureName, params).Tables(0)
-        Dim objetyts = New EntityFramework.Wing1
+        Dim objWing = New EntityFramework.Wing1
         ' If no row matches intWingNumber, the method returns a new Wing1 with default values, not
         ' Nothing; callers cannot tell a missing wing by a null check.
         For Each dtrw As DataRow In blgdt.Rows
             If intWingNumber = dtrw("Wing_no") Then
-                objetyts.Wingno = dtrw("Wing_no")
-                objetyts.Wing = dtrw("Wing")
-                objetyts.Projno = dtrw("Proj_no")
-                objetyts.BldgNo = dtrw("Bldg_No")
-                objetyts.Status = dtrw("Status")
-                objetyts.Units = UnitDl.GetWingUnitList(dtrw("Wing_no"), dtrw("Proj_no"))
+                objWing.Wingno = dtrw("Wing_no")
+                objWing.Wing = dtrw("Wing")
+                objWing.Projno = dtrw("Proj_no")
+                objWing.BldgNo = dtrw("Bldg_No")
+                objWing.Status = dtrw("Status")
+                objWing.Units = UnitDl.GetWingUnitList(dtrw("Wing_no"), dtrw("Proj_no"))
                 Exit For
             End If
         Next
 
-        Return objetyts
+        Return objWing
     End Function
     Public Function InsertUpdateWing(ByVal objWingEntity As EntityFramework.Wing1) As Integer
         Dim params As New Dictionary(Of String, Object)
