@@ -2,7 +2,7 @@ Imports System.Net
 Imports Newtonsoft.Json.Linq
 Imports System.Web.UI.WebControls
 
-''' <summary>001's helpers for pages, run inside the started program through the probe application.</summary>
+''' <summary>SystemWebUIWebControls' helpers for pages, run inside the started program through the probe application.</summary>
 <Collection("Program")>
 Public Class PageHelperTests
     Private ReadOnly App As Program

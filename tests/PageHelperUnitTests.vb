@@ -2,7 +2,7 @@ Imports System.Web
 Imports System.Web.SessionState
 Imports System.Web.UI.WebControls
 
-''' <summary>001's helpers that need no hosted request: a hand-made HttpContext carries their session.</summary>
+''' <summary>SystemWebUIWebControls' helpers that need no hosted request: a hand-made HttpContext carries their session.</summary>
 Public Class PageHelperUnitTests
     Private Shared Sub OpenSession()
         HttpContext.Current = New HttpContext(New HttpRequest("", "http://127.0.0.1/", ""), New HttpResponse(New StringWriter()))

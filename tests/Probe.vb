@@ -8,9 +8,9 @@ Imports System.Web.UI.WebControls
 Imports Newtonsoft.Json
 
 ''' <summary>
-''' The probe application's handler (web/Probe.ashx): runs one of 001's page helpers inside the
-''' request, as the product's pages do, and answers what it returned as JSON. Query items named
-''' "session.Name" set session values first.
+''' The probe application's handler (web/Probe.ashx): runs one of SystemWebUIWebControls' page
+''' helpers inside the request, as the product's pages do, and answers what it returned as JSON.
+''' Query items named "session.Name" set session values first.
 ''' </summary>
 Public Class Probe
     Implements IHttpHandler, IRequiresSessionState
